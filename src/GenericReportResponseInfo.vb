@@ -1,0 +1,31 @@
+Imports Microsoft.VisualBasic
+Imports System.Xml
+Imports System.Xml.Serialization
+
+<XmlRoot("GenericReportResponseInfo")> _
+Public Class GenericReportResponseInfo
+
+    Private _ErrorCode As String
+    Private _ErrorMessage As String
+
+    <XmlElement("ErrorCode")> _
+    Public Property ErrorCode() As String
+        Get
+            Return _ErrorCode
+        End Get
+        Set(ByVal Value As String)
+            _ErrorCode = Value
+        End Set
+    End Property
+
+    <XmlElement("ErrorMessage")> _
+    Public Property ErrorMessage() As String
+        Get
+            Return _ErrorMessage
+        End Get
+        Set(ByVal Value As String)
+            _ErrorMessage = Value
+        End Set
+    End Property
+
+End Class

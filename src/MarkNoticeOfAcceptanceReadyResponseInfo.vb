@@ -1,0 +1,32 @@
+Imports System.Xml.Serialization
+<XmlRoot("MarkNoticeOfAcceptanceReadyResponseInfo")>
+Public Class MarkNoticeOfAcceptanceReadyResponseInfo
+    ''' <summary>
+    ''' Empty strings rather than Nothing mean the ErrorCode and ErrorMessage elements are written
+    ''' even if nothing else sets them.
+    ''' </summary>
+    Public Sub New()
+        ErrorCode = ""
+        ErrorMessage = ""
+    End Sub
+    Private _ErrorCode As String
+    <XmlElement("ErrorCode")>
+    Public Property ErrorCode() As String
+        Get
+            Return _ErrorCode
+        End Get
+        Set(value As String)
+            _ErrorCode = value
+        End Set
+    End Property
+    Private _ErrorMessage As String
+    <XmlElement("ErrorMessage")>
+    Public Property ErrorMessage() As String
+        Get
+            Return _ErrorMessage
+        End Get
+        Set(value As String)
+            _ErrorMessage = value
+        End Set
+    End Property
+End Class

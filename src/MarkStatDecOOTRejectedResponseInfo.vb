@@ -1,0 +1,30 @@
+Imports Microsoft.VisualBasic
+Imports System.Xml.Serialization
+
+<XmlRoot("MarkStatDecOOTRejectedResponseInfo")>
+Public Class MarkStatDecOOTRejectedResponseInfo
+
+    Private _ErrorCode As String
+    Private _ErrorMessage As String
+
+    <XmlElement("ErrorCode")>
+    Public Property ErrorCode() As String
+        Get
+            Return _ErrorCode
+        End Get
+        Set(ByVal value As String)
+            _ErrorCode = value
+        End Set
+    End Property
+
+    <XmlElement("ErrorMessage")>
+    Public Property ErrorMessage() As String
+        Get
+            Return _ErrorMessage
+        End Get
+        Set(ByVal value As String)
+            _ErrorMessage = value
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,84 @@
+Imports System.Xml.Serialization
+
+<XmlRoot("ResubmitToLicensingAuthorityRequestInfo")> _
+Public Class ResubmitToLicensingAuthorityRequestInfo
+
+    Private _intAttendantID As Integer
+    <XmlElement("intAttendantId")> _
+    Public Property intAttendantId() As Integer
+        Get
+            Return _intAttendantID
+        End Get
+        Set(ByVal value As Integer)
+            _intAttendantID = value
+        End Set
+    End Property
+
+    Private _intTicketID As Integer
+    <XmlElement("intTicketID")> _
+    Public Property intTicketID() As Integer
+        Get
+            Return _intTicketID
+        End Get
+        Set(ByVal value As Integer)
+            _intTicketID = value
+        End Set
+    End Property
+
+    Private _intUserAssignedTo As Integer
+    <XmlElement("intUserAssignedTo")> _
+    Public Property intUserAssignedTo() As Integer
+        Get
+            Return _intUserAssignedTo
+        End Get
+        Set(ByVal value As Integer)
+            _intUserAssignedTo = value
+        End Set
+    End Property
+
+    Private _intStageID As String
+
+    <XmlElement("intStageID")> _
+    Public Property intStageID() As Integer
+        Get
+            Return _intStageID
+        End Get
+        Set(ByVal value As Integer)
+            _intStageID = value
+        End Set
+    End Property
+
+    Private _dtEventDateTime As DateTime
+    <XmlElement("dtEventDateTime")> _
+    Public Property dtEventDateTime() As DateTime
+        Get
+            Return _dtEventDateTime
+        End Get
+        Set(ByVal value As DateTime)
+            _dtEventDateTime = value
+        End Set
+    End Property
+
+    Private _strNotes As String
+    <XmlElement("strNotes")> _
+    Public Property strNotes() As String
+        Get
+            Return _strNotes
+        End Get
+        Set(ByVal value As String)
+            _strNotes = value
+        End Set
+    End Property
+
+    Private _intReasonID As Integer
+    <XmlElement("intReasonID")> _
+    Public Property intReasonID() As Integer
+        Get
+            Return _intReasonID
+        End Get
+        Set(ByVal value As Integer)
+            _intReasonID = value
+        End Set
+    End Property
+
+End Class

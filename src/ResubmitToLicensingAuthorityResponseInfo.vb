@@ -1,0 +1,27 @@
+Imports System.Xml.Serialization
+
+<XmlRoot("ResubmitToLicensingAuthorityResponseInfo")> _
+Public Class ResubmitToLicensingAuthorityResponseInfo
+
+    Private _ErrorCode As String
+    <XmlElement("ErrorCode")> _
+    Public Property ErrorCode() As String
+        Get
+            Return _ErrorCode
+        End Get
+        Set(ByVal value As String)
+            _ErrorCode = value
+        End Set
+    End Property
+
+    Private _ErrorMessage As String
+    <XmlElement("ErrorMessage")> _
+    Public Property ErrorMessage() As String
+        Get
+            Return _ErrorMessage
+        End Get
+        Set(ByVal value As String)
+            _ErrorMessage = value
+        End Set
+    End Property
+End Class

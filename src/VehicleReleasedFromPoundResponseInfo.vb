@@ -1,0 +1,29 @@
+Imports System.Xml.Serialization
+
+<XmlRoot("VehicleReleasedFromPoundResponseInfo")>
+Public Class VehicleReleasedFromPoundResponseInfo
+
+    Dim _ErrorCode As String
+    Dim _ErrorMessage As String
+
+    <XmlElement("ErrorCode")>
+    Public Property ErrorCode() As String
+        Get
+            Return _ErrorCode
+        End Get
+        Set(ByVal value As String)
+            _ErrorCode = value
+        End Set
+    End Property
+
+    <XmlElement("ErrorMessage")>
+    Public Property ErrorMessage() As String
+        Get
+            Return _ErrorMessage
+        End Get
+        Set(ByVal value As String)
+            _ErrorMessage = value
+        End Set
+    End Property
+
+End Class

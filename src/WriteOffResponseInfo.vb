@@ -1,0 +1,36 @@
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Xml
+Imports System.Xml.Serialization
+Imports System.Web.Services.Description
+
+''' <summary>
+''' Result of a write-off. Both strings start as Nothing, and a Nothing member is left out of the
+''' serialized response rather than sent empty.
+''' </summary>
+<XmlRoot("WriteOffResponseInfo")> _
+Public Class WriteOffResponseInfo
+
+    Private _ErrorCode As String
+    Private _ErrorMessage As String
+
+    <XmlElement("ErrorCode")> _
+    Public Property ErrorCode() As String
+        Get
+            Return Me._ErrorCode
+        End Get
+        Set(ByVal Value As String)
+            Me._ErrorCode = Value
+        End Set
+    End Property
+    <XmlElement("ErrorMessage")> _
+    Public Property ErrorMessage() As String
+        Get
+            Return Me._ErrorMessage
+        End Get
+        Set(ByVal Value As String)
+            Me._ErrorMessage = Value
+        End Set
+    End Property
+
+End Class
