@@ -510,6 +510,7 @@ Public Class RenewPermitResponse
 
 End Class
 
+#If False Then ' RevokePermitRequest/Response stand in RevokePermitRequest.vb and PermitResponse.vb
 <XmlRoot("RevokePermitRequest")> _
 Public Class RevokePermitRequest
 
@@ -552,3 +553,4 @@ End Class
 Public Class RevokePermitResponse
 
 End Class
+#End If

@@ -7,6 +7,7 @@ Imports torriZa.BO
 ''' ToolboxItem(False) keeps this class out of the designer toolbox. It has no effect on the service
 ''' itself.
 ''' </summary>
+#If False Then ' the service is built from MarkStatDecAcceptedTMA2004.asmx.vb
 <System.Web.Services.WebServiceBinding(ConformsTo:=WsiProfiles.BasicProfile1_1)> _
 <ToolboxItem(False)> _
 <WebService(Namespace:="http://www.pcnservice.example/", Description:="This web service contains the functions for Mark Statutory Declaration Accepted operation for TMA 2004.")> _
@@ -40,6 +41,7 @@ Public Class MarkStatDecAcceptedTMA2004
     End Function
 
 End Class
+#End If
 
 ''' <summary>
 ''' The XmlRoot name leaves out TMA2004 and so differs from the class name. Keep the attribute as it

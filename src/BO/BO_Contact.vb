@@ -106,7 +106,7 @@ Public Class BO_Contact
         Try
             ' The procedure's scalar result becomes ErrorMessage, so the outcome text comes from
             ' the database.
-            message = SqlHelper.ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_AddUpdateContact]", arrParams)
+            message = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_AddUpdateContact]", arrParams)
             _AddUpdateContactResponseInfo.ErrorCode = "000"
             _AddUpdateContactResponseInfo.ErrorMessage = message
         Catch ex As SqlException

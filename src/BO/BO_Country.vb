@@ -38,7 +38,7 @@ Public Class BO_Country
         Dim dt As DataTable = Nothing
 
         ' Only the first result set is returned, so the procedure must produce at least one table.
-        dt = SqlHelper.ExecuteDataset(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_Country]", param).Tables(0)
+        dt = SqlHelper.ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_Country]", param).Tables(0)
 
         param = Nothing
 

@@ -47,7 +47,7 @@ Public Class BO_HandHeld
         arrPara(2).Value = _intAttendantId
 
         Dim dt As DataTable = Nothing
-        dt = SqlHelper.ExecuteDataset(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_HandHeld]", arrPara).Tables(0)
+        dt = SqlHelper.ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_HandHeld]", arrPara).Tables(0)
         arrPara = Nothing
 
         Return dt
@@ -77,7 +77,7 @@ Public Class BO_HandHeld
         Dim objResp As New HHQueryWSResponse
         ' When no row matches, the response keeps its default values and statusMessage is never
         ' set to "Success", so callers must check that field.
-        Dim dtrHHQuery As SqlDataReader = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_HHQueryWS", sqlParams)
+        Dim dtrHHQuery As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, "GTKT_SP_HHQueryWS", sqlParams)
         With objResp
             If dtrHHQuery.Read Then
                 .country = dtrHHQuery("nv_VehiclePlateCountry")
@@ -117,7 +117,7 @@ Public Class BO_HandHeld
         ' Any failure is rethrown to the caller, so the "Fail" default is never what comes back.
         ' On success it is always replaced by the procedure's value.
         Try
-            isValid = SqlHelper.ExecuteScalar(strConnStr, "GTKT_SP_CheckTicketRangeAllocations", sqlParamsAction)
+            isValid = SqlHelper.ExecuteScalar(BO_Common.strConnStr, "GTKT_SP_CheckTicketRangeAllocations", sqlParamsAction)
         Catch ex As SqlException
             Throw ex
         Catch ex As Exception

@@ -50,7 +50,7 @@ Public Class BO_LetterStrings : Implements IDisposable
         sqlPrmtr(1) = New SqlParameter("@int_TicketID", SqlDbType.BigInt)
         sqlPrmtr(1).Value = intTicketId
 
-        Dim dtLetterStrings As DataTable = ExecuteDataset(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr).Tables(0)
+        Dim dtLetterStrings As DataTable = ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr).Tables(0)
 
         sqlPrmtr = Nothing
 
@@ -70,7 +70,7 @@ Public Class BO_LetterStrings : Implements IDisposable
         sqlPrmtr(1) = New SqlParameter("@int_LetterStringID", SqlDbType.BigInt)
         sqlPrmtr(1).Value = Me._intLetterStringId
 
-        Dim objLetterStringText As Object = ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr)
+        Dim objLetterStringText As Object = ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr)
 
         Me._ntxtLetterString = IIf(IsDBNull(objLetterStringText), "", objLetterStringText.ToString().Trim())
 
@@ -91,7 +91,7 @@ Public Class BO_LetterStrings : Implements IDisposable
         sqlPrmtr(1) = New SqlParameter("@intPermitID", SqlDbType.BigInt)
         sqlPrmtr(1).Value = intPermitId
 
-        Dim dtLetterStrings As DataTable = ExecuteDataset(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr).Tables(0)
+        Dim dtLetterStrings As DataTable = ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr).Tables(0)
 
         sqlPrmtr = Nothing
 

@@ -240,7 +240,6 @@ Partial Public Class BO_Ticket
 
 
 #Region "SP_RemovalForceLogOut"
-    Public Property removalForceLogOutResponseInfo As RemovalForceLogOutResponseInfo
 
     ''' <summary>
     ''' Both the request field and removalForceLogOutResponseInfo must be non-null before this runs,

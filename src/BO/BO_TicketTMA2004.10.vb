@@ -55,7 +55,7 @@ Partial Public Class BO_TicketTMA2004
             ' On success the response carries code "000", and ErrorMessage holds the procedure's
             ' scalar result, not an error. If the procedure returns no row, ErrorMessage is
             ' Nothing and the code is still "000".
-            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInformalRepresentationAcceptedTMA2004]", sqlParameters)
+            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInformalRepresentationAcceptedTMA2004]", sqlParameters)
 
             _MarkInformalRepresentationAcceptedTMA2004ResponseInfo.ErrorCode = "000"
             _MarkInformalRepresentationAcceptedTMA2004ResponseInfo.ErrorMessage = dtPVRReceivedDateTime
@@ -122,7 +122,7 @@ Partial Public Class BO_TicketTMA2004
 
 
         Try
-            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInformalRepresentationRejectedTMA2004]", sqlParameters)
+            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInformalRepresentationRejectedTMA2004]", sqlParameters)
 
             _MarkInformalRepresentationRejectedTMA2004ResponseInfo.ErrorCode = "000"
             _MarkInformalRepresentationRejectedTMA2004ResponseInfo.ErrorMessage = dtPVRReceivedDateTime
@@ -187,7 +187,7 @@ Partial Public Class BO_TicketTMA2004
 
 
         Try
-            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInRepresentationWithAcknowledgementTMA2004]", sqlParameters)
+            Dim dtPVRReceivedDateTime As String = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkInRepresentationWithAcknowledgementTMA2004]", sqlParameters)
 
             _MarkInRepresentationWithAcknowledgementTMA2004ResponseInfo.ErrorCode = "000"
             _MarkInRepresentationWithAcknowledgementTMA2004ResponseInfo.ErrorMessage = dtPVRReceivedDateTime
@@ -283,7 +283,7 @@ Partial Public Class BO_TicketTMA2004
 
             ' The result is the ticket state as returned by the procedure, passed back in
             ' ErrorMessage on success.
-            Dim TicketState As String = SqlHelper.ExecuteScalar(strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkFormalRepresentationReceivedTMA2004]", sqlParameters)
+            Dim TicketState As String = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkFormalRepresentationReceivedTMA2004]", sqlParameters)
             _MarkFormalRepresentationReceivedTMA2004ResponseInfo.ErrorCode = "000"
             _MarkFormalRepresentationReceivedTMA2004ResponseInfo.ErrorMessage = TicketState
 

@@ -13,7 +13,7 @@ Public Class UnpayPCN
     Inherits System.Web.Services.WebService
 
     <WebMethod(Description:="Receives RequestInfo class object which contains required information to perform the UnPay PCN action. In return it will return ResponseInfo class object which will tell whether an operation was successfull, if not it will return ErrorCode and ErrorMessage.")> _
-    Public Function unPayPCN(ByVal objRequest As torriZa.WS.unPayPCNRequestInfo) As torriZa.WS.unPayPCNResponseInfo
+    Public Function unPayPCN(ByVal objRequest As torriZa.unPayPCNRequestInfo) As torriZa.unPayPCNResponseInfo
         Dim objResponse As New unPayPCNResponseInfo()
         ' Dispose runs after the Try/Catch, so a failure inside Dispose is not caught and surfaces
         ' as a SOAP fault.
