@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddAudio.asmx.vb" Class="torriZa.AddAudio" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddContact.asmx.vb" Class="torriZa.AddContact" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddCourtFile.asmx.vb" Class="torriZa.AddCourtFile" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddDocument.asmx.vb" Class="torriZa.AddDocument" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddFixedAdjustChargePermit.vb" Class="torriZa.AddFixedAdjustChargePermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddFixedAdjustChargeTicket.asmx.vb" Class="torriZa.AddFixedAdjustChargeTicket" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddHearingDate.asmx.vb" Class="torriZa.AddHearingDate" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddHearingDateTMA2004.asmx.vb" Class="torriZa.AddHearingDateTMA2004" %>

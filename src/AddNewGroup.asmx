@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddNewGroup.vb" Class="torriZa.AddNewGroup" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddNewUser.asmx.vb" Class="torriZa.AddNewUser" %>

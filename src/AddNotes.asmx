@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddNotes.vb" Class="torriZa.AddNotes" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddPaymentReceipt.asmx.vb" Class="torriZa.AddPaymentReceipt" %>

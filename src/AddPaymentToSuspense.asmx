@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="Reference.vb" Class="torriZa.AddPaymentToSuspense" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddPermit.vb" Class="torriZa.AddPermit" %>

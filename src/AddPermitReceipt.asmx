@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddPermitReceipt.vb" Class="torriZa.AddPermitReceipt" %>

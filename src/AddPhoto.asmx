@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddPhoto.asmx.vb" Class="torriZa.AddPhoto" %>

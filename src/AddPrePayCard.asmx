@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddPrePayCard.asmx.vb" Class="torriZa.AddPrePayCard" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="addProofOfOwnership.asmx.vb" Class="torriZa.AddProofOfOwnership" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddScratchCard.vb" Class="torriZa.AddScratchCard" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddTextMessage.asmx.vb" Class="torriZa.AddTextMessage" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="addTicket.asmx.vb" Class="torriZa.AddTicket" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddUPdateContact.asmx.vb" Class="torriZa.AddUPdateContact" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddVideo.vb" Class="torriZa.AddVideo" %>

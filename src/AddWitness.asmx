@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AddWitness.vb" Class="torriZa.AddWitness" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="New_adjustpermitbalance.VB" Class="torriZa.AdjustPermitBalance" %>

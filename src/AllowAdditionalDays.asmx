@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="Class1.vb" Class="torriZa.AllowAdditionalDays" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealAllowed.asmx.vb" Class="torriZa.AppealAllowed" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealAllowedTMA2004.vb" Class="torriZa.AppealAllowedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealContested.asmx.vb" Class="torriZa.AppealContested" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealNotContested.vb" Class="torriZa.AppealNotContested" %>

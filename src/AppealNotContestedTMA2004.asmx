@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealNotContestedTMA2004.asmx.vb" Class="torriZa.AppealNotContestedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="appealPostponementRequest.asmx.vb" Class="torriZa.AppealPostponementRequestTMA2004" %>

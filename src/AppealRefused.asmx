@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealRefused.asmx.vb" Class="torriZa.AppealRefused" %>

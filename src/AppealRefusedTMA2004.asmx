@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AppealRefusedTMA2004.asmx.vb" Class="torriZa.AppealRefusedTMA2004" %>

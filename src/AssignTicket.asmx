@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AssignTicket.asmx.vb" Class="torriZa.AssignTicket" %>

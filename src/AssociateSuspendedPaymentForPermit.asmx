@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AssociateSuspendedPaymentForPermit.vb" Class="torriZa.AssociateSuspendedPaymentForPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AutoGenerateFineNumber.asmx.vb" Class="torriZa.AutoGenerateFineNumber" %>

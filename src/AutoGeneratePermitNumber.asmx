@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AutoGeneratePermitNumber.asmx.vb" Class="torriZa.AutoGeneratePermitNumber" %>

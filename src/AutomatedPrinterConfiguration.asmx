@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="AutomatedPrinterConfiguration.asmx.vb" Class="torriZa.AutomatedPrinterConfiguration" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMSPermits.vb" Class="torriZa.CPMSPermits" %>

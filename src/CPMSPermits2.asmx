@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMSPermits2.asmx.vb" Class="torriZa.CPMSPermits2" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMSPvt.asmx.vb" Class="torriZa.CPMSPvt" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMSPvt3.asmx.vb" Class="torriZa.CPMSPvt3" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMSWSTest.asmx.vb" Class="torriZa.CPMSWSTest" %>

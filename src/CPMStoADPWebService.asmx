@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CPMStoADPWebService.vb" Class="torriZa.CPMStoADPWebService" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CancelAndSendLetter.vb" Class="torriZa.CancelAndSendLetter" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="BS_CancelTicket.vb" Class="torriZa.CancelTicket" %>

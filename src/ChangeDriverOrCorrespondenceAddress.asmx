@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChangeDriverOrCorrespondenceAddress.asmx.vb" Class="torriZa.ChangeDriverOrCorrespondenceAddress" %>

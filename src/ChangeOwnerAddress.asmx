@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChangeOwnerAddressService.vb" Class="torriZa.ChangeOwnerAddress" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChangeOwnerAddressCCTVParkingEnforcementTMA2004.asmx.vb" Class="torriZa.ChangeOwnerAddressCCTVParkingEnforcementTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChangeOwnerAddressPCNNotServedTMA2004.asmx.vb" Class="torriZa.ChangeOwnerAddressPCNNotServedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChangePVTRemovalStage.2.vb" Class="torriZa.ChangePVTRemovalStage" %>

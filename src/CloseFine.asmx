@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="BS_CloseFine.vb" Class="torriZa.CloseFine" %>

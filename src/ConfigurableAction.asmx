@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ConfigurableAction.asmx.vb" Class="torriZa.ConfigurableAction" %>

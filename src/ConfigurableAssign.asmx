@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ConfigurableAssign.asmx.vb" Class="torriZa.ConfigurableAssign" %>

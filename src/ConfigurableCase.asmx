@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ConfigurableCase.asmx.vb" Class="torriZa.ConfigurableCase" %>

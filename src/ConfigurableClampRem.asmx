@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ConfigurableClampRem.asmx.vb" Class="torriZa.ConfigurableClampRem" %>

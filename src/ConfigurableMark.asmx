@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ConfigurableMark.asmx.vb" Class="torriZa.ConfigurableMark" %>

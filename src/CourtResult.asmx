@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CourtResult.asmx.vb" Class="torriZa.CourtResult" %>

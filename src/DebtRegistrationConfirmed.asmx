@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="DebtRegistrationConfirmed.asmx.vb" Class="torriZa.DebtRegistrationConfirmed" %>

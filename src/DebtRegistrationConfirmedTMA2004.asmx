@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="DebtRegistrationConfirmedTMA2004.asmx.vb" Class="torriZa.DebtRegistrationConfirmedTMA2004" %>

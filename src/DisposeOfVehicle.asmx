@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="disposedOfVehicle.asmx.vb" Class="torriZa.DisposeOfVehicle" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditGroup.asmx.vb" Class="torriZa.EditGroup" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditPermit.asmx.vb" Class="torriZa.EditPermit" %>

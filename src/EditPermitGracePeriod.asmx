@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditPermitGracePeriod.asmx.vb" Class="torriZa.EditPermitGracePeriod" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditTicket.asmx.vb" Class="torriZa.EditTicket" %>

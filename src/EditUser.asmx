@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditUser.asmx.vb" Class="torriZa.EditUser" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditViewPermit.asmx.vb" Class="torriZa.EditViewPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EditViewScratchCardPermit.asmx.vb" Class="torriZa.EditViewScratchCardPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="EvidencePack.asmx.vb" Class="torriZa.EvidencePack" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="FinishState.asmx.vb" Class="torriZa.FinishState" %>

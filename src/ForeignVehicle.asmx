@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ForeignVehicle.asmx.vb" Class="torriZa.ForeignVehicle" %>

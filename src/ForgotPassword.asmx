@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ForgotPassword.asmx.vb" Class="torriZa.ForgotPassword" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="GenerateEvent.vb" Class="torriZa.GenerateEvent" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="GenericReport.asmx.vb" Class="torriZa.GenericReport" %>

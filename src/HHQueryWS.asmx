@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="HHQueryWS.asmx.vb" Class="torriZa.HHQueryWS" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="HHgetPVTsByReg.asmx.vb" Class="torriZa.HHgetPVTData" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="HHgetPermitData.vb" Class="torriZa.HHgetPermitData" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ImportBeatXML.asmx.vb" Class="torriZa.ImportBeatXML" %>

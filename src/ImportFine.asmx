@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ImportFine.asmx.vb" Class="torriZa.ImportFine" %>

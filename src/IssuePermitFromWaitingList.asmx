@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WS/IssuePermitFromWaitingListWS.vb" Class="torriZa.WS.IssuePermitFromWaitingList" %>

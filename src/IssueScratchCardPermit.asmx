@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="IssueScratchCardPermit.asmx.vb" Class="torriZa.IssueScratchCardPermit" %>

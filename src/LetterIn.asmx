@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WS/letterIn.vb" Class="torriZa.WS.LetterIn" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="LetterOut.asmx.vb" Class="torriZa.LetterOut" %>

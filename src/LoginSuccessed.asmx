@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="LoginSuccessed.asmx.vb" Class="torriZa.LoginSuccessed" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MailMergeService.asmx.vb" Class="torriZa.MailMergeService" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MailMergeServiceEx.asmx.vb" Class="torriZa.MailMergeServiceEx" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkAppealWithdrawn.2.asmx.vb" Class="torriZa.MarkAppealWithdrawn" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="markAppealWithdrawn.asmx.vb" Class="torriZa.MarkAppealWithdrawnTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkInAppeal.asmx.vb" Class="torriZa.MarkInAppeal" %>

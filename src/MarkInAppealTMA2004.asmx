@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkInAppealTMA2004.asmx.vb" Class="torriZa.MarkInAppealTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkInRepresentation.vb" Class="torriZa.MarkInRepresentation" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkInRepresentationTMA2004.asmx.vb" Class="torriZa.MarkInRepresentationTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkInformalRepresentationRejectedTMA2004.vb" Class="torriZa.MarkInformalRepresentationRejectedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkNoticeOfAcceptanceReady.asmx.vb" Class="torriZa.MarkNoticeOfAcceptanceReady" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkNoticeOfRejectionReady.asmx.vb" Class="torriZa.MarkNoticeOfRejectionReady" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatDecAccepted.asmx.vb" Class="torriZa.MarkStatDecAccepted" %>

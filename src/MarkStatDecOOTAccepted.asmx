@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStateDeclarationNotOOTPCN.vb" Class="torriZa.MarkStatDecOOTAccepted" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatDecOOTAcceptedTMA2004.asmx.vb" Class="torriZa.MarkStatDecOOTAcceptedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatDecOOTRejected.vb" Class="torriZa.MarkStatDecOOTRejected" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatDecRejected.asmx.vb" Class="torriZa.MarkStatDecRejected" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatDecRejectedTMA2004.vb" Class="torriZa.MarkStatDecRejectedTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatutoryDecReceived.asmx.vb" Class="torriZa.MarkStatutoryDecReceived" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MarkStatutoryDecReceivedTMA2004.asmx.vb" Class="torriZa.MarkStatutoryDecReceivedTMA2004" %>

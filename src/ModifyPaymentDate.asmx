@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ModifyPaymentDate.asmx.vb" Class="torriZa.ModifyPaymentDate" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="MoveToOtherStage.asmx.vb" Class="torriZa.MoveToOtherStage" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="NVDFEvent.asmx.vb" Class="torriZa.NVDFEvent" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="NoticeOfAcceptanceLetterOut.asmx.vb" Class="torriZa.NoticeOfAcceptanceLetterOut" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="NoticeOfRejectionLetterOut.vb" Class="torriZa.NoticeOfRejectionLetterOut" %>

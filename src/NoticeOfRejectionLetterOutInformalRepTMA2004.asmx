@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="NoticeOfRejectionLetterOutInformalRepTMA2004.asmx.vb" Class="torriZa.NoticeOfRejectionLetterOutInformalRepTMA2004" %>

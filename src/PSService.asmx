@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="BO_PMS.vb" Class="torriZa.PSService" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PVTIssued.asmx.vb" Class="torriZa.PVTIssued" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PayPCN.2.asmx.vb" Class="torriZa.PayPCN" %>

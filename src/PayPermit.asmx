@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PayPermit.asmx.vb" Class="torriZa.PayPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PayScratchCard.asmx.vb" Class="torriZa.PayScratchCard" %>

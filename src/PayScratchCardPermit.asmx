@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PayScratchCardPermit.vb" Class="torriZa.PayScratchCardPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PayUnPayTest.asmx.vb" Class="torriZa.PayUnPayTest" %>

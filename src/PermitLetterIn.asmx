@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PermitLetterIn.asmx.vb" Class="torriZa.PermitLetterIn" %>

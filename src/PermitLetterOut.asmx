@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PermitLetterOut.asmx.vb" Class="torriZa.PermitLetterOut" %>

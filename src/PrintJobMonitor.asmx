@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PrintJobMonitor.asmx.vb" Class="torriZa.PrintJobMonitor" %>

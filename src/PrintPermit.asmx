@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PrintPermit.vb" Class="torriZa.PrintPermit" %>

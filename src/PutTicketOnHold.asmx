@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="PutTicketOnHold.asmx.vb" Class="torriZa.PutTicketOnHold" %>

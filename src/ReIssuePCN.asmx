@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReIssuePCN.asmx.vb" Class="torriZa.ReIssuePCN" %>

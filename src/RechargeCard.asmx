@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RechargeCard.asmx.vb" Class="torriZa.RechargeCard" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RecordPhoneCallVisit.vb" Class="torriZa.RecordPhoneCallVisit" %>

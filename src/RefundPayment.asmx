@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RefundPayment.vb" Class="torriZa.RefundPayment" %>

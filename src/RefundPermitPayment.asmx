@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RefundPermitPayment.asmx.vb" Class="torriZa.RefundPermitPayment" %>

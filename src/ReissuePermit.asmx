@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReissuePermit.asmx.vb" Class="torriZa.ReissuePermit" %>

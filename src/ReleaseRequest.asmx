@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="payPCN.asmx.vb" Class="torriZa.ReleaseRequest" %>

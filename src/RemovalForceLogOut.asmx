@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RemovalForceLogOut.asmx.vb" Class="torriZa.RemovalForceLogOut" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WS/RemoveHoldFromTicket.vb" Class="torriZa.WS.RemoveHoldFromTicket" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="BS_RemovePhoto.vb" Class="torriZa.RemovePhoto" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RemoveSuspenseAcPayment.asmx.vb" Class="torriZa.RemoveSuspenseAcPayment" %>

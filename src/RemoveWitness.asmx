@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RemoveWitness.Vb" Class="torriZa.RemoveWitness" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RenewPermit.asmx.vb" Class="torriZa.RenewPermit" %>

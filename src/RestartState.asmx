@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="restartState.vb" Class="torriZa.RestartState" %>

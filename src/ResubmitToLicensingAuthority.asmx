@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ResubmitToLicensingAuthority.asmx.vb" Class="torriZa.ResubmitToLicensingAuthority" %>

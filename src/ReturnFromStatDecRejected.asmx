@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReturnFromStatDecRejected.asmx.vb" Class="torriZa.ReturnFromStatDecRejected" %>

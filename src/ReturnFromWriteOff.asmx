@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReturnFromWriteOff.vb" Class="torriZa.ReturnFromWriteOff" %>

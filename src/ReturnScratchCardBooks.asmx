@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReturnScratchCardBooks.asmx.vb" Class="torriZa.ReturnScratchCardBooks" %>

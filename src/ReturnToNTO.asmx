@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReturnToNTO.asmx.vb" Class="torriZa.ReturnToNTO" %>

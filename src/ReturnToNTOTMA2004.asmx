@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ReturnToNTOTMA2004.asmx.vb" Class="torriZa.ReturnToNTOTMA2004" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RevokePermit.asmx.vb" Class="torriZa.RevokePermit" %>

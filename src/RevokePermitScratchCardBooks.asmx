@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="RevokePermitScratchCardBooks.asmx.vb" Class="torriZa.RevokePermitScratchCardBooks" %>

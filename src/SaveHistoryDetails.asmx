@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="SaveHistoryDetails.vb" Class="torriZa.SaveHistoryDetails" %>

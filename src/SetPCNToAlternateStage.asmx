@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="123.vb" Class="torriZa.SetPCNToAlternateStage" %>

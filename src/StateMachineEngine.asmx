@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="StateMachineEngine-Web-Service.asmx.vb" Class="torriZa.StateMachineEngine" %>

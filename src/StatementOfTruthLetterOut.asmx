@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="StatementOfTruthLetterOut.asmx.vb" Class="torriZa.StatementOfTruthLetterOut" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="SuspendedPayment.vb" Class="torriZa.SuspendedPayment" %>

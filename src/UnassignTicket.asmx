@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UnassignTicket.vb" Class="torriZa.UnassignTicket" %>

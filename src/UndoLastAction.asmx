@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UndoLastAction.vb" Class="torriZa.UndoLastAction" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UndoPayment.asmx.vb" Class="torriZa.UndoPayment" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UndoPaymentForPermit.vb" Class="torriZa.UndoPaymentForPermit" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UndoPrePaidCard.asmx.vb" Class="torriZa.UndoPrePaidCard" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WS/unpayPCN.vb" Class="torriZa.WS.UnpayPCN" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UpdatePassword.asmx.vb" Class="torriZa.UpdatePassword" %>

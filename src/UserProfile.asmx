@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="UserProfile.asmx.vb" Class="torriZa.UserProfile" %>

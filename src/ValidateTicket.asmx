@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="cpn.vb" Class="torriZa.ValidateTicket" %>

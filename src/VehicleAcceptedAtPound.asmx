@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VehicleAcceptedAtPound.vb" Class="torriZa.VehicleAcceptedAtPound" %>

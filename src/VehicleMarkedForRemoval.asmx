@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VehicleMarkedForRemoval.asmx.vb" Class="torriZa.VehicleMarkedForRemoval" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VechileLocation.vb" Class="torriZa.VehicleMovedToAnotherLocation" %>

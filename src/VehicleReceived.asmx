@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VehicleReceived.asmx.vb" Class="torriZa.VehicleReceived" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VehicleReleasedFromPound.vb" Class="torriZa.VehicleReleasedFromPound" %>

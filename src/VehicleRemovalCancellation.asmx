@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="VehicleRemovalCancellation-Web-Service.asmx.vb" Class="torriZa.VehicleRemovalCancellation" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="vehicleRemoveAndEnroute.asmx.vb" Class="torriZa.VehicleRemoved" %>

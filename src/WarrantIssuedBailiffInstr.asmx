@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WarrantIssuedBailiffInstr.vb" Class="torriZa.WarrantIssuedBailiffInstr" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WarrantRequestConfirmed.asmx.vb" Class="torriZa.WarrantRequestConfirmed" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WordLetterOut.asmx.vb" Class="torriZa.WordLetterOut" %>

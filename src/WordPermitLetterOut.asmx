@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WordPermitLetterOut.vb" Class="torriZa.WordPermitLetterOut" %>

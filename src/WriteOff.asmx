@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WriteOff.asmx.vb" Class="torriZa.WriteOff" %>
