@@ -1,5 +1,5 @@
--- The council database's core: organisations, users and groups, stages and the next stages allowed
--- between them, tickets, events and notes, reasons; and the shared steps of every action procedure
+-- The council database's core: organisations, users and groups, settings, stages and the next stages
+-- allowed between them, tickets, permits, events and notes, reasons; and the shared steps of every action procedure
 -- (check the object's current stage, check the next stage is allowed, move it, record the event).
 -- Each area's own tables, seed rows and procedures follow in the later db/ files.
 USE torriza_council;
@@ -79,6 +79,21 @@ CREATE TABLE tbl_Ticket (
   int_AssignedTo INT
 );
 
+CREATE TABLE tbl_Permit (
+  int_PermitID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  nv_PermitNumber VARCHAR(50),
+  int_OrganisationID INT,
+  int_PermitTypeID INT,
+  int_StageID INT NOT NULL,
+  int_PreviousStageID INT,
+  nv_VRM VARCHAR(20),
+  dt_Start DATETIME,
+  dt_End DATETIME,
+  mon_Amount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  mon_Balance DECIMAL(19,4) NOT NULL DEFAULT 0,
+  bit_Cancelled BIT NOT NULL DEFAULT 0
+);
+
 -- Every action on an object (ticket, permit, card, ...) leaves an event; its notes go to tbl_Notes.
 CREATE TABLE tbl_Event (
   int_EventID BIGINT AUTO_INCREMENT PRIMARY KEY,
@@ -108,10 +123,28 @@ CREATE TABLE tbl_Notes (
   dt_Created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
+-- One row of settings for each organisation, read by GTKT_SP_Configuration.
+CREATE TABLE tbl_Configuration (
+  int_OrganisationID INT PRIMARY KEY,
+  int_DaysAfterExpiry INT, int_ServerTimeTolerance INT, int_DaysToExpiry INT, int_WebUserID INT,
+  nv_LocalizationValue VARCHAR(50), int_SearchDays INT, int_AssignmentDays INT, nv_WeekendDays VARCHAR(20),
+  int_SiteID INT, int_DaysFromTo INT, int_RecordThreshold INT, nt_MailMergeXML TEXT,
+  int_KioskUserID INT, int_KioskPaymentType INT, int_ADPPaymentType INT, int_ADPUserID INT, int_WebPaymentType INT,
+  bit_PermitManualGen BIT NOT NULL DEFAULT 0, bit_PermitNumberAutoGenerate BIT NOT NULL DEFAULT 1,
+  nv_PermitPrefix VARCHAR(20), nv_PermitNumPattern VARCHAR(50), nv_PermitNumber VARCHAR(50), nv_PermitNumStartsFrom VARCHAR(50),
+  nv_FinePrefix VARCHAR(20), nv_FineNumPattern VARCHAR(50), nv_FineNumber VARCHAR(50), nv_FineNumStartsFrom VARCHAR(50)
+);
+
 INSERT INTO tbl_Organisation (int_OrganisationID, nv_OrganisationName) VALUES (1, 'Test Council');
 INSERT INTO tbl_Group (int_GroupID, nv_GroupName, int_PasswordPolicy) VALUES (1, 'Administrators', 0);
 INSERT INTO tbl_Attendant (int_AttendantID, nv_OrganisationIDs, int_GroupID, nv_AttendantName, nv_LoginPrintID, bit_Admin)
   VALUES (1, '1', 1, 'Administrator', 'admin', 1);
+
+INSERT INTO tbl_Configuration (int_OrganisationID, int_DaysAfterExpiry, int_ServerTimeTolerance, int_DaysToExpiry, int_WebUserID,
+  nv_LocalizationValue, int_SearchDays, int_AssignmentDays, nv_WeekendDays, int_SiteID, int_DaysFromTo, int_RecordThreshold,
+  int_KioskUserID, int_KioskPaymentType, int_ADPPaymentType, int_ADPUserID, int_WebPaymentType,
+  nv_PermitPrefix, nv_PermitNumPattern, nv_FinePrefix, nv_FineNumPattern)
+  VALUES (1, 30, 5, 30, 1, 'en-GB', 30, 14, '6,0', 1, 30, 500, 1, 1, 1, 1, 1, 'PE', 'FF9999', 'TC', 'FF99999999');
 
 DELIMITER //
 
@@ -121,6 +154,8 @@ BEGIN
   DECLARE v_Stage INT;
   IF p_ObjectType = 'Ticket' THEN
     SELECT IF(bit_Cancelled, NULL, int_StageID) INTO v_Stage FROM tbl_Ticket WHERE int_TicketID = p_ObjectID;
+  ELSEIF p_ObjectType = 'Permit' THEN
+    SELECT IF(bit_Cancelled, NULL, int_StageID) INTO v_Stage FROM tbl_Permit WHERE int_PermitID = p_ObjectID;
   END IF;
   IF v_Stage IS NULL OR v_Stage <> p_StageID THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
@@ -151,20 +186,56 @@ BEGIN
   END IF;
 END //
 
--- The shared action on a ticket: it must be at p_StageID (else 001); with a next stage that stage must
--- be allowed (else 100) and the ticket moves there; the event is recorded and returned in p_EventID.
-CREATE PROCEDURE core_TicketAction(p_TicketID BIGINT, p_StageID INT, p_NextStageID INT, p_AttendantID INT,
+-- The shared action on a ticket or permit (p_ObjectType 'Ticket' or 'Permit'): it must be at p_StageID
+-- (else 001); with a next stage, that stage must be allowed (else 100) and the object moves there; the
+-- event is recorded and returned in p_EventID.
+CREATE PROCEDURE core_Action(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_StageID INT, p_NextStageID INT, p_AttendantID INT,
   p_EventDateTime DATETIME, p_Notes TEXT, p_ReasonID INT, p_Status VARCHAR(200), p_Desc VARCHAR(1000),
   p_EventTypeID INT, p_EventDescID INT, p_OperationID INT, OUT p_EventID BIGINT)
 BEGIN
-  CALL core_CheckStage('Ticket', p_TicketID, p_StageID);
+  CALL core_CheckStage(p_ObjectType, p_ObjectID, p_StageID);
   IF p_NextStageID IS NOT NULL AND p_NextStageID <> 0 AND p_NextStageID <> p_StageID THEN
     CALL core_CheckNextStage(p_StageID, p_NextStageID);
-    UPDATE tbl_Ticket SET int_PreviousStageID = int_StageID, int_StageID = p_NextStageID WHERE int_TicketID = p_TicketID;
+    IF p_ObjectType = 'Ticket' THEN
+      UPDATE tbl_Ticket SET int_PreviousStageID = int_StageID, int_StageID = p_NextStageID WHERE int_TicketID = p_ObjectID;
+    ELSE
+      UPDATE tbl_Permit SET int_PreviousStageID = int_StageID, int_StageID = p_NextStageID WHERE int_PermitID = p_ObjectID;
+    END IF;
   END IF;
-  CALL core_RecordEvent('Ticket', p_TicketID, p_AttendantID, p_EventDateTime, p_StageID,
+  CALL core_RecordEvent(p_ObjectType, p_ObjectID, p_AttendantID, p_EventDateTime, p_StageID,
     IF(p_NextStageID IS NULL OR p_NextStageID = 0, p_StageID, p_NextStageID), p_ReasonID, p_Status, p_Desc,
     p_EventTypeID, p_EventDescID, p_OperationID, p_Notes, p_EventID);
+END //
+
+-- Settings by operation: of the organisation, or of the first organisation of the attendant.
+CREATE PROCEDURE GTKT_SP_Configuration(p_nvOperation VARCHAR(100), p_intOrganisationId INT, p_intAttendantId INT)
+BEGIN
+  DECLARE v_Org INT DEFAULT p_intOrganisationId;
+  IF p_intAttendantId IS NOT NULL THEN
+    SELECT CAST(SUBSTRING_INDEX(nv_OrganisationIDs, ',', 1) AS INT) INTO v_Org FROM tbl_Attendant WHERE int_AttendantID = p_intAttendantId;
+  END IF;
+  CASE p_nvOperation
+    WHEN 'getManualGenPrefixPatternByOrgId' THEN
+      SELECT bit_PermitManualGen, nv_PermitPrefix, nv_PermitNumPattern FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getPatternPrefixByAttendentId' THEN
+      SELECT nv_PermitPrefix, nv_PermitNumPattern FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getAutoGenerateFineDetails' THEN
+      SELECT nv_FineNumPattern, nv_FineNumber, nv_FinePrefix, nv_FineNumStartsFrom FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getAutoGeneratePermitDetails' THEN
+      SELECT nv_PermitNumPattern, nv_PermitNumber, nv_PermitPrefix, nv_PermitNumStartsFrom FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    ELSE
+      SELECT CASE p_nvOperation
+        WHEN 'getDaysAfterExpiryByOrgId' THEN int_DaysAfterExpiry WHEN 'getServerTimeToleranceByOrgId' THEN int_ServerTimeTolerance
+        WHEN 'getDaysToExpiryByOrgId' THEN int_DaysToExpiry WHEN 'getWebUserIDByOrgId' THEN int_WebUserID
+        WHEN 'getLocalizationValueByOrgId' THEN nv_LocalizationValue WHEN 'getSearchDaysByOrgId' THEN int_SearchDays
+        WHEN 'getAssignmentDaysByOrgId' THEN int_AssignmentDays WHEN 'getWeekendDaysByOrgId' THEN nv_WeekendDays
+        WHEN 'getSiteIDByAttendantID' THEN int_SiteID WHEN 'getDaysFromToByAttendantId' THEN int_DaysFromTo
+        WHEN 'getRecordThresholdByAttendantId' THEN int_RecordThreshold WHEN 'getMailMergeXMLByAttendentId' THEN nt_MailMergeXML
+        WHEN 'isPermitNumberAutoGenerate' THEN bit_PermitNumberAutoGenerate WHEN 'getKioskUserIDByOrgId' THEN int_KioskUserID
+        WHEN 'getKioskPaymentTypeByOrgId' THEN int_KioskPaymentType WHEN 'getADPPaymentTypeByOrgId' THEN int_ADPPaymentType
+        WHEN 'getADPUserIDByOrgId' THEN int_ADPUserID WHEN 'getWebPaymentTypeByOrgId' THEN int_WebPaymentType
+      END FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+  END CASE;
 END //
 
 DELIMITER ;
