@@ -10,7 +10,7 @@ start)
   rm -rf "$DATA"
   mariadb-install-db --no-defaults --datadir="$DATA" --user=root --auth-root-authentication-method=normal --skip-test-db >"$RUN/mariadb-install.log" 2>&1
   mariadbd --no-defaults --datadir="$DATA" --user=root --bind-address=127.0.0.1 --port=13306 --socket="$SOCK" \
-    --pid-file="$RUN/mariadb.pid" --log-error="$RUN/mariadb.log" --skip-log-bin --max-connections=500 &
+    --pid-file="$RUN/mariadb.pid" --log-error="$RUN/mariadb.log" --skip-log-bin --max-connections=500 --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci &
   for i in $(seq 1 60); do mariadb --no-defaults -uroot -S "$SOCK" -e "SELECT 1" >/dev/null 2>&1 && break; sleep 0.5; done
   mariadb --no-defaults -uroot -S "$SOCK" -e "CREATE USER 'torriza'@'%' IDENTIFIED BY 'torriza'; GRANT ALL ON *.* TO 'torriza'@'%' WITH GRANT OPTION;"
   for f in db/*.sql; do if [ -e "$f" ]; then mariadb --no-defaults -uroot -S "$SOCK" < "$f"; fi; done

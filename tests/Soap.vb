@@ -25,7 +25,9 @@ Public Module Soap
         Dim body As New Text.StringBuilder()
         Dim parameters = info.GetParameters()
         For i As Integer = 0 To parameters.Length - 1
-            body.Append(ToXml(args(i), parameters(i).ParameterType, parameters(i).Name, ns))
+            ' Mono names a parameter's element after its type's XmlRoot, where the type has one.
+            Dim root = CType(parameters(i).ParameterType.GetCustomAttributes(GetType(XmlRootAttribute), False).FirstOrDefault(), XmlRootAttribute)
+            body.Append(ToXml(args(i), parameters(i).ParameterType, If(root Is Nothing OrElse root.ElementName = "", parameters(i).Name, root.ElementName), ns))
         Next
         Dim envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body><" &
             method & " xmlns=""" & ns & """>" & body.ToString() & "</" & method & "></soap:Body></soap:Envelope>"
@@ -52,9 +54,9 @@ Public Module Soap
         document.LoadXml(answer)
         Dim manager As New XmlNamespaceManager(document.NameTable)
         manager.AddNamespace("r", ns)
-        Dim result As XmlNode = document.SelectSingleNode("//r:" & method & "Response/r:" & method & "Result", manager)
+        Dim result As XmlNode = document.SelectSingleNode("//r:" & method & "Response/*", manager)
         If result Is Nothing OrElse info.ReturnType Is GetType(Void) Then Return Nothing
-        Dim serializer As New XmlSerializer(info.ReturnType, New XmlRootAttribute(method & "Result") With {.Namespace = ns})
+        Dim serializer As New XmlSerializer(info.ReturnType, New XmlRootAttribute(result.LocalName) With {.Namespace = ns})
         Using reader As New XmlNodeReader(result)
             Return serializer.Deserialize(reader)
         End Using
