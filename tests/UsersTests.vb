@@ -16,6 +16,13 @@ Public Class UsersTests
     End Sub
 
     <Fact>
+    Public Sub AnUnmappedDatabaseErrorReachesTheResponseWithItsNumber()
+        Dim response As AddNewUserResponseInfo = Soap.Call(GetType(AddNewUser), "AddNewUser", NewUser(Nothing))
+        Assert.Equal("50000", response.ErrorCode)
+        Assert.Contains("nv_AttendantName", response.ErrorMessage)
+    End Sub
+
+    <Fact>
     Public Sub EditUserChangesTheAttendant()
         Dim id = CInt(CType(Soap.Call(GetType(AddNewUser), "AddNewUser", NewUser("bert")), AddNewUserResponseInfo).ErrorMessage)
         Dim response As EditUserResponseInfo = Soap.Call(GetType(EditUser), "EditUser", New EditUserRequestInfo With {.intAttendantID = id,
