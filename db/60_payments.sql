@@ -553,7 +553,7 @@ BEGIN
 END //
 
 -- What the web and phone payments need of a ticket, by operation: validateTicketDetails(WithPhotos) (number and
--- registration must match, the ticket open), getDetailsForPayment (with the latest quote of tbl_PaymentRelease) and
+-- registration must match, the ticket open; a row for each photo of tbl_ObjectAttachment), getDetailsForPayment (with the latest quote of tbl_PaymentRelease) and
 -- checkIfPaymentRecorded (1 when a quote awaits payment and no payment carries p_nvAuthCode yet).
 CREATE PROCEDURE GTKT_SP_GetIVRTicketDetails(p_nvOperation VARCHAR(100), p_nvTicketNumber VARCHAR(50), p_nvRegNumber VARCHAR(20),
   p_nvAuthCode VARCHAR(50))
@@ -562,16 +562,19 @@ BEGIN
     SELECT t.mon_Balance AS mon_BalanceOutstanding, COALESCE(t.nv_LocationName, '') AS nv_LocationName,
       t.dt_Issued AS dt_DateAndTimeIssued, COALESCE(t.nv_OffenceDescription, '') AS nv_OffenceDescription, t.nv_VRM AS nv_Reg,
       COALESCE(p.nv_CurrencyCode, 'GBP') AS nv_Currency, o.nv_OrganisationName AS nv_Account,
-      COALESCE(t.nv_Latitude, '') AS nv_Latitude, COALESCE(t.nv_Longitude, '') AS nv_Longitude, NULL AS int_PictureID
+      COALESCE(t.nv_Latitude, '') AS nv_Latitude, COALESCE(t.nv_Longitude, '') AS nv_Longitude, a.int_AttachmentID AS int_PictureID
     FROM tbl_Ticket t LEFT JOIN tbl_Organisation o ON o.int_OrganisationID = t.int_OrganisationID
+      LEFT JOIN tbl_ObjectAttachment a ON a.nv_ObjectType = 'Ticket' AND a.int_ObjectID = t.int_TicketID
+        AND a.nv_AttachmentType = 'P' AND a.bit_Removed = 0
       LEFT JOIN tbl_PaymentProcessor p ON p.int_OrganisationID = t.int_OrganisationID AND p.nv_ProcessorName = 'Realex-HPP'
       LEFT JOIN tbl_Stage s ON s.int_StageID = t.int_StageID
     WHERE t.nv_PCNNumber = p_nvTicketNumber AND REPLACE(t.nv_VRM, ' ', '') = REPLACE(p_nvRegNumber, ' ', '')
-      AND t.bit_Cancelled = 0 AND COALESCE(s.bit_FinishState, 0) = 0;
+      AND t.bit_Cancelled = 0 AND COALESCE(s.bit_FinishState, 0) = 0
+    ORDER BY a.int_AttachmentID;
   ELSEIF p_nvOperation = 'getDetailsForPayment' THEN
     SELECT t.int_TicketID, t.int_StageID, t.mon_Balance AS mon_BalanceOutstanding, c.int_WebPaymentType AS int_WebCreditCardPaymentType,
-      c.int_WebUserID, (SELECT COALESCE(SUM(mon_Amount), 0) FROM tbl_Payment WHERE nv_ObjectType = 'Ticket'
-        AND int_ObjectID = t.int_TicketID AND bit_Undone = 0) AS mon_TotalPaid,
+      c.int_WebUserID, CAST((SELECT COALESCE(SUM(mon_Amount), 0) FROM tbl_Payment WHERE nv_ObjectType = 'Ticket'
+        AND int_ObjectID = t.int_TicketID AND bit_Undone = 0) AS DECIMAL(19,4)) AS mon_TotalPaid,
       COALESCE(r.mon_QuotedAmount, t.mon_Balance) AS mon_QuotedAmount, COALESCE(r.dt_QuotedDate, NOW()) AS dt_QuotedDate,
       COALESCE(p.nv_CurrencyCode, 'GBP') AS nv_Currency
     FROM tbl_Ticket t LEFT JOIN tbl_Configuration c ON c.int_OrganisationID = t.int_OrganisationID

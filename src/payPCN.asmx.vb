@@ -73,6 +73,7 @@ Public Class ReleaseRequest
 
                     .bitPayment = True
                     .dtEventDateTime = Now
+                    .dtPaymentDate = .dtEventDateTime
                     .intOperationID = 10
                     .intEventDescID = 1
                     .intEventTypeID = 8

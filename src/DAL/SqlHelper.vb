@@ -24,6 +24,18 @@ Namespace DAL
         End Function
 
         ''' <summary>
+        ''' Runs the command, then takes its parameters off it again: callers send one parameter array twice
+        ''' (the two-phase payments), and a parameter can belong to one command only.
+        ''' </summary>
+        Private Shared Function Detach(Of T)(ByVal command As SqlCommand, ByVal run As Func(Of SqlCommand, T)) As T
+            Try
+                Return run(command)
+            Finally
+                command.Parameters.Clear()
+            End Try
+        End Function
+
+        ''' <summary>
         ''' The value form: the callers hand SqlParameter objects, of which only the name and the value
         ''' are taken, so a value keeps its own type whatever the parameter was declared as.
         ''' </summary>
@@ -53,7 +65,7 @@ Namespace DAL
             Try
                 Using connection As New SqlConnection(connectionString)
                     connection.Open()
-                    Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteNonQuery()
+                    Return Detach(PrepareCommand(connection, Nothing, commandType, commandText, commandParameters), Function(c) c.ExecuteNonQuery())
                 End Using
             Catch ex As SqlException
                 Throw Corrected(ex)
@@ -68,7 +80,7 @@ Namespace DAL
             Try
                 Using connection As New SqlConnection(connectionString)
                     connection.Open()
-                    Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteScalar()
+                    Return Detach(PrepareCommand(connection, Nothing, commandType, commandText, commandParameters), Function(c) c.ExecuteScalar())
                 End Using
             Catch ex As SqlException
                 Throw Corrected(ex)
@@ -77,7 +89,7 @@ Namespace DAL
 
         Public Shared Function ExecuteScalar(ByVal transaction As SqlTransaction, ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As Object
             Try
-                Return PrepareCommand(transaction.Connection, transaction, commandType, commandText, commandParameters).ExecuteScalar()
+                Return Detach(PrepareCommand(transaction.Connection, transaction, commandType, commandText, commandParameters), Function(c) c.ExecuteScalar())
             Catch ex As SqlException
                 Throw Corrected(ex)
             End Try
@@ -91,7 +103,7 @@ Namespace DAL
             Dim connection As New SqlConnection(connectionString)
             Try
                 connection.Open()
-                Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteReader(CommandBehavior.CloseConnection)
+                Return Detach(PrepareCommand(connection, Nothing, commandType, commandText, commandParameters), Function(c) c.ExecuteReader(CommandBehavior.CloseConnection))
             Catch ex As SqlException
                 connection.Dispose()
                 Throw Corrected(ex)
@@ -111,7 +123,7 @@ Namespace DAL
                     connection.Open()
                     Dim dataSet As New DataSet()
                     Using adapter As New SqlDataAdapter(PrepareCommand(connection, Nothing, commandType, commandText, commandParameters))
-                        adapter.Fill(dataSet)
+                        Detach(adapter.SelectCommand, Function(c) adapter.Fill(dataSet))
                     End Using
                     Return dataSet
                 End Using
