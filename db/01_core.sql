@@ -223,15 +223,20 @@ BEGIN
       SELECT nv_FineNumPattern, nv_FineNumber, nv_FinePrefix, nv_FineNumStartsFrom FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
     WHEN 'getAutoGeneratePermitDetails' THEN
       SELECT nv_PermitNumPattern, nv_PermitNumber, nv_PermitPrefix, nv_PermitNumStartsFrom FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getLocalizationValueByOrgId' THEN
+      SELECT nv_LocalizationValue FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getWeekendDaysByOrgId' THEN
+      SELECT nv_WeekendDays FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
+    WHEN 'getMailMergeXMLByAttendentId' THEN
+      SELECT nt_MailMergeXML FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
     ELSE
       SELECT CASE p_nvOperation
         WHEN 'getDaysAfterExpiryByOrgId' THEN int_DaysAfterExpiry WHEN 'getServerTimeToleranceByOrgId' THEN int_ServerTimeTolerance
         WHEN 'getDaysToExpiryByOrgId' THEN int_DaysToExpiry WHEN 'getWebUserIDByOrgId' THEN int_WebUserID
-        WHEN 'getLocalizationValueByOrgId' THEN nv_LocalizationValue WHEN 'getSearchDaysByOrgId' THEN int_SearchDays
-        WHEN 'getAssignmentDaysByOrgId' THEN int_AssignmentDays WHEN 'getWeekendDaysByOrgId' THEN nv_WeekendDays
+        WHEN 'getSearchDaysByOrgId' THEN int_SearchDays WHEN 'getAssignmentDaysByOrgId' THEN int_AssignmentDays
         WHEN 'getSiteIDByAttendantID' THEN int_SiteID WHEN 'getDaysFromToByAttendantId' THEN int_DaysFromTo
-        WHEN 'getRecordThresholdByAttendantId' THEN int_RecordThreshold WHEN 'getMailMergeXMLByAttendentId' THEN nt_MailMergeXML
-        WHEN 'isPermitNumberAutoGenerate' THEN bit_PermitNumberAutoGenerate WHEN 'getKioskUserIDByOrgId' THEN int_KioskUserID
+        WHEN 'getRecordThresholdByAttendantId' THEN int_RecordThreshold
+        WHEN 'isPermitNumberAutoGenerate' THEN bit_PermitNumberAutoGenerate = 1 WHEN 'getKioskUserIDByOrgId' THEN int_KioskUserID
         WHEN 'getKioskPaymentTypeByOrgId' THEN int_KioskPaymentType WHEN 'getADPPaymentTypeByOrgId' THEN int_ADPPaymentType
         WHEN 'getADPUserIDByOrgId' THEN int_ADPUserID WHEN 'getWebPaymentTypeByOrgId' THEN int_WebPaymentType
       END FROM tbl_Configuration WHERE int_OrganisationID = v_Org;
