@@ -68,7 +68,10 @@ Namespace DAL
             Try
                 Using connection As New SqlConnection(connectionString)
                     connection.Open()
-                    Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteScalar()
+                    Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
+                    ExecuteScalar = command.ExecuteScalar()
+                    ' The two-phase payments send one parameter array twice, and a parameter belongs to one command at a time.
+                    command.Parameters.Clear()
                 End Using
             Catch ex As SqlException
                 Throw Corrected(ex)
@@ -77,7 +80,9 @@ Namespace DAL
 
         Public Shared Function ExecuteScalar(ByVal transaction As SqlTransaction, ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As Object
             Try
-                Return PrepareCommand(transaction.Connection, transaction, commandType, commandText, commandParameters).ExecuteScalar()
+                Dim command As SqlCommand = PrepareCommand(transaction.Connection, transaction, commandType, commandText, commandParameters)
+                ExecuteScalar = command.ExecuteScalar()
+                command.Parameters.Clear()
             Catch ex As SqlException
                 Throw Corrected(ex)
             End Try
