@@ -318,6 +318,24 @@ Public Class PermitsTests
     End Sub
 
     <Fact>
+    Public Sub PayPermitByCardIsPaidOnlyWhenTheGatewayApproves()
+        Dim id = NewPermit(105, balance:=50)
+        Dim request = CashPayment(id, 105, 50)
+        request.intPaymentTypeID = 2 : request.intCardTypeID = 1 : request.nvCardNumber = "4111111111111111"
+        request.nvCardExpiryMonth = "12" : request.nvCardExpiryYear = "2030" : request.nvCardSecurityNumber = "123"
+        Dim declined As payPermitResponseInfo = Soap.Call(GetType(PayPermit), "payPermit", request)
+        Assert.Equal("101", declined.ErrorCode)
+        Assert.Equal(105, CInt(PermitValue("int_StageID", id)))
+        Assert.Equal(50D, CDec(PermitValue("mon_Balance", id)))
+
+        File.WriteAllText(Path.Combine(Path.GetTempPath(), "torriZa-gateway-approve"), "")
+        Dim approved As payPermitResponseInfo = Soap.Call(GetType(PayPermit), "payPermit", request)
+        Assert.Equal("000", approved.ErrorCode)
+        Assert.Equal(114, CInt(PermitValue("int_StageID", id)))
+        Assert.NotNull(Db.Scalar("SELECT nv_AuthCode FROM tbl_PermitPayment WHERE nv_ObjectType = 'Permit' AND int_ObjectID = @p0", id))
+    End Sub
+
+    <Fact>
     Public Sub AdjustPermitBalanceAddsTheAmountAndMovesThePermit()
         Dim id = NewPermit(701)
         Dim request As New AdjustPermitBalanceRequestInfo With {.intPermitID = CInt(id), .intAttendantID = 1, .AdjustedAmount = 12.5, .strNotes = "fee",
