@@ -129,7 +129,7 @@ Public Class PermitsTests
         Assert.Equal("001", again.ErrorCode)
     End Sub
 
-    <Fact(Skip:="GTKT_SP_Configuration (db/01_core.sql) returns its scalar settings as bytes, which the configuration getters cannot read")>
+    <Fact>
     Public Sub GetPermitFindsThePermitAndItsRenewalFee()
         Dim number = NewNumber()
         NewPermit(701, number:=number)
@@ -174,7 +174,7 @@ Public Class PermitsTests
         Assert.Equal("702", none.ResponseCode)
     End Sub
 
-    <Fact(Skip:="GTKT_SP_Configuration (db/01_core.sql) returns its scalar settings as bytes, which the configuration getters cannot read")>
+    <Fact>
     Public Sub RenewPermitCPMRenewsAndTakesThePaymentWithTheAdminFee()
         ' 52.00 against a fee of 50.00: the 2.00 admin fee is added to the balance (stage 105), then the payment
         ' moves the permit to 'renewed' (114).
@@ -195,7 +195,7 @@ Public Class PermitsTests
         Next
     End Sub
 
-    <Fact(Skip:="GTKT_SP_Configuration (db/01_core.sql) returns its scalar settings as bytes, which the configuration getters cannot read")>
+    <Fact>
     Public Sub RenewPermitCPMLeavesNothingChangedWhenAStepFails()
         ' Paying the fee exactly adds no admin fee, so the permit is renewed (114) but not in the payment stage 105 that
         ' the payment expects: the payment fails with 001 and the renewal is rolled back with it.
