@@ -108,9 +108,9 @@ Namespace BO
             params(9).Value = _mailMergeExRequestInfo.nvDesc
             params(10) = New SqlParameter("@nv_Status", SqlDbType.NVarChar, 20)
             params(10).Value = _mailMergeExRequestInfo.nvStatus
-            params(11) = New SqlParameter("@int_EventTypeID ", SqlDbType.Int)
+            params(11) = New SqlParameter("@int_EventTypeID", SqlDbType.Int)
             params(11).Value = _mailMergeExRequestInfo.intEventTypeID
-            params(12) = New SqlParameter("@int_EventDescID ", SqlDbType.Int)
+            params(12) = New SqlParameter("@int_EventDescID", SqlDbType.Int)
             params(12).Value = _mailMergeExRequestInfo.intEventDescID
             params(13) = New SqlParameter("@bit_Payment", SqlDbType.Bit)
             params(13).Value = _mailMergeExRequestInfo.bitPayment
@@ -211,9 +211,9 @@ Namespace BO
             params(10).Value = _mailMergeExRequestInfo.nvDesc
             params(11) = New SqlParameter("@nv_Status", SqlDbType.NVarChar, 20)
             params(11).Value = _mailMergeExRequestInfo.nvStatus
-            params(12) = New SqlParameter("@int_EventTypeID ", SqlDbType.Int)
+            params(12) = New SqlParameter("@int_EventTypeID", SqlDbType.Int)
             params(12).Value = _mailMergeExRequestInfo.intEventTypeID
-            params(13) = New SqlParameter("@int_EventDescID ", SqlDbType.Int)
+            params(13) = New SqlParameter("@int_EventDescID", SqlDbType.Int)
             params(13).Value = _mailMergeExRequestInfo.intEventDescID
             params(14) = New SqlParameter("@bit_Payment", SqlDbType.Bit)
             params(14).Value = _mailMergeExRequestInfo.bitPayment
