@@ -441,134 +441,134 @@ BEGIN
     NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NTOMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NTOMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NTOMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NTOMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_ChargeCertificateMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_ChargeCertificateMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_ChargeCertificateMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_ChargeCertificateMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_DebtRegistrationMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
+CREATE PROCEDURE GTKT_SP_DebtRegistrationMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
   p_int_OrganisationID INT, p_nv_TecFileName VARCHAR(500))
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_DebtRegistrationMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, p_int_OrganisationID, p_nv_TecFileName,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_DebtRegistrationMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, p_int_OrganisationID, p_nv_TecFileName, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_CCATecOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_CCATecOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_CCATecOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_CCATecOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_WOETecOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_WOETecOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_WOETecOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_WOETecOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AFWMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
+CREATE PROCEDURE GTKT_SP_AFWMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
   p_int_OrganisationID INT, p_nv_TecFileName VARCHAR(500))
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AFWMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, p_int_OrganisationID, p_nv_TecFileName,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AFWMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, p_int_OrganisationID, p_nv_TecFileName, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_OFRMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_OFRMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_OFRMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_OFRMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_WOEMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_WOEMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_WOEMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_WOEMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_BailiffInstMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_BailiffInstMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_BailiffInstMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_BailiffInstMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealAccMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealAccMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealAccMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealAccMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealRejMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealRejMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealRejMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealRejMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NoticeAccMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NoticeAccMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NoticeAccMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NoticeAccMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NoticeRejMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NoticeRejMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NoticeRejMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NoticeRejMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_EvidPackMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_EvidPackMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_EvidPackMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_EvidPackMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECAcceptMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECAcceptMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECAcceptMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECAcceptMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECRejectMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECRejectMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECRejectMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECRejectMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
 CREATE PROCEDURE GTKT_SP_PermitCorrespondenceMailMerge(p_nv_ObjectID TEXT, p_nv_CorrespondenceID TEXT, p_int_AttendantID INT,
@@ -580,342 +580,342 @@ BEGIN
     NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_PermitIssueMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_PermitIssueMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_PermitIssueMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_PermitIssueMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECAcceptStatDecMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECAcceptStatDecMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECAcceptStatDecMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECAcceptStatDecMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECRejectStatDecMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECRejectStatDecMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECRejectStatDecMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECRejectStatDecMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_1984NTOMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_1984NTOMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_1984NTOMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_1984NTOMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_1984NTOReminderMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_1984NTOReminderMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_1984NTOReminderMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_1984NTOReminderMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_1984NIPMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_1984NIPMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_1984NIPMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_1984NIPMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_CCTVPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_CCTVPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_CCTVPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_CCTVPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NTOMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NTOMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NTOMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NTOMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_ChargeCertificateMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_ChargeCertificateMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_ChargeCertificateMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_ChargeCertificateMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_DREGMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
+CREATE PROCEDURE GTKT_SP_DREGMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
   p_int_OrganisationID INT, p_nv_TecFileName VARCHAR(500))
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_DREGMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, p_int_OrganisationID, p_nv_TecFileName,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_DREGMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, p_int_OrganisationID, p_nv_TecFileName, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_OFRMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_OFRMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_OFRMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_OFRMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_WOEMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_WOEMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_WOEMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_WOEMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_BailiffInstMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_BailiffInstMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_BailiffInstMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_BailiffInstMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealAccMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealAccMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealAccMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealAccMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealRejMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealRejMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealRejMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealRejMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NoticeAccMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NoticeAccMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NoticeAccMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NoticeAccMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_NoticeRejMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_NoticeRejMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_NoticeRejMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_NoticeRejMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_EvidPackMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_EvidPackMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_EvidPackMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_EvidPackMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECAcceptOOTMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECAcceptOOTMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECAcceptOOTMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECAcceptOOTMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECRejectOOTMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECRejectOOTMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECRejectOOTMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECRejectOOTMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECAcceptStatDecMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECAcceptStatDecMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECAcceptStatDecMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECAcceptStatDecMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_TECRejectStatDecMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_TECRejectStatDecMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_TECRejectStatDecMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_TECRejectStatDecMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealNotContestedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealNotContestedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealNotContestedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealNotContestedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealPostponementRequestMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealPostponementRequestMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealPostponementRequestMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealPostponementRequestMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AFWMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
+CREATE PROCEDURE GTKT_SP_AFWMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB,
   p_int_OrganisationID INT, p_nv_TecFileName VARCHAR(500))
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AFWMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, p_int_OrganisationID, p_nv_TecFileName,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AFWMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, p_int_OrganisationID, p_nv_TecFileName, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealNotContestedMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealNotContestedMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealNotContestedMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealNotContestedMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealPostponementRequestMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealPostponementRequestMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealPostponementRequestMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealPostponementRequestMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealContestedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealContestedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealContestedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealContestedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_AppealContestedMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_AppealContestedMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_AppealContestedMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_AppealContestedMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_CCTVMovingContraventionPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_CCTVMovingContraventionPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_CCTVMovingContraventionPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_CCTVMovingContraventionPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_CCTVBusLaneContraventionPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_CCTVBusLaneContraventionPCNMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_CCTVBusLaneContraventionPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_CCTVBusLaneContraventionPCNMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_CCTVBusLaneEnforcementNoticeMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_CCTVBusLaneEnforcementNoticeMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_CCTVBusLaneEnforcementNoticeMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_CCTVBusLaneEnforcementNoticeMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_PCNNotServedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_PCNNotServedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_PCNNotServedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_PCNNotServedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_InformalRepresentationAckMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_InformalRepresentationAckMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_InformalRepresentationAckMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_InformalRepresentationAckMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_IRAcceptedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_IRAcceptedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_IRAcceptedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_IRAcceptedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_IRRejectedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_IRRejectedMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_IRRejectedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_IRRejectedMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_IRReceivedTimeExpiredMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_IRReceivedTimeExpiredMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_IRReceivedTimeExpiredMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_IRReceivedTimeExpiredMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_FormalRepresentationAckMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_FormalRepresentationAckMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_FormalRepresentationAckMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_FormalRepresentationAckMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_PreDebtRegReminderMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_PreDebtRegReminderMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_PreDebtRegReminderMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_PreDebtRegReminderMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_PreDebtRegReminderMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_PreDebtRegReminderMailMergeTMA2004(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_PreDebtRegReminderMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_PreDebtRegReminderMailMergeTMA2004', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_FRTimeExpiredMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_FRTimeExpiredMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_FRTimeExpiredMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_FRTimeExpiredMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
-CREATE PROCEDURE GTKT_SP_PCNCancelledLetterOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME, p_int_StoredMIMETYPE INT,
-  p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
+CREATE PROCEDURE GTKT_SP_PCNCancelledLetterOutMailMerge(p_nv_ObjectID TEXT, p_int_AttendantID INT, p_dt_EventDateTime DATETIME,
+  p_int_StoredMIMETYPE INT, p_int_OutPutMIMETYPE INT, p_nv_OriginalFileName VARCHAR(50), p_vb_StoredData LONGBLOB)
 BEGIN
-  CALL letters_MailMerge('GTKT_SP_PCNCancelledLetterOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime, p_int_StoredMIMETYPE,
-    p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
-    NULL, NULL, NULL, NULL);
+  CALL letters_MailMerge('GTKT_SP_PCNCancelledLetterOutMailMerge', p_nv_ObjectID, NULL, p_int_AttendantID, p_dt_EventDateTime,
+    p_int_StoredMIMETYPE, p_int_OutPutMIMETYPE, p_nv_OriginalFileName, p_vb_StoredData, NULL, NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 END //
 
 -- MailMergeServiceEx: the letters merges and the merges whose stages the caller names.
