@@ -146,6 +146,17 @@ Public Class LettersTests
             .dtEventDateTime = Now, .intStageID = 500, .ntxtNotes = "Reply from the driver", .nvOriginalFilePath = "reply.pdf", .nvDocument = Document}))
         Assert.Equal("reply.pdf|letter|Received", Db.Scalar("SELECT CONCAT_WS('|', nv_OriginalFileName, CAST(vb_StoredData AS CHAR), nv_Status) FROM tbl_Letter WHERE int_EventID = @p0 AND nv_Direction = 'In'", eventId))
         Assert.Equal("Reply from the driver", Db.Scalar("SELECT nt_Notes FROM tbl_Notes WHERE int_EventID = @p0", eventId))
+
+        ' The letter may put the ticket on hold; the hold's own refusal (a finish stage: 002) comes back after the letter is kept.
+        Dim held = Ticket(500)
+        Ok(Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", held, "intStageID", 500, "bitLetterHold", True, "DaysHold", 14)))
+        Assert.Equal(1, CInt(Db.Scalar("SELECT bit_OnHold FROM tbl_Ticket WHERE int_TicketID = @p0", held)))
+        Dim finish = CInt(Db.Scalar("SELECT MIN(int_StageID) FROM tbl_Stage WHERE nv_ObjectType = 'Ticket' AND bit_FinishState = 1"))
+        Dim closed = Ticket(finish)
+        Dim refused = Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", closed, "intStageID", finish, "bitLetterHold", True))
+        Assert.Equal("002", refused.ErrorCode)
+        Assert.StartsWith("This action is not now permitted on this PVT", refused.ErrorMessage)
+        Assert.Equal(0, CInt(Db.Scalar("SELECT bit_OnHold FROM tbl_Ticket WHERE int_TicketID = @p0", closed)))
     End Sub
 
     <Fact>
