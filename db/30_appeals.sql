@@ -4,6 +4,9 @@
 -- of the ticket, and returns the name of the ticket's new stage.
 USE torriza_council;
 
+-- The ticket's next hearing date (also read by other areas).
+ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS dt_HearingDate DATETIME;
+
 -- Stages 300..329: pre-TMA; 350..379: TMA 2004 (both: ticket stages).
 INSERT INTO tbl_Stage (int_StageID, nv_StageName, bit_FinishState) VALUES
   (300, 'Awaiting representation', 0), (301, 'In representation', 0), (302, 'Notice of acceptance ready', 0),
@@ -290,6 +293,7 @@ BEGIN
     'Hearing date added', v_Event);
   INSERT INTO tbl_HearingDate (int_TicketID, bit_TMA2004, nv_CaseNumber, dt_HearingDate, int_AttendantID, int_EventID)
   VALUES (p_TicketID, p_TMA2004, p_CaseNumber, p_HearingDate, p_AttendantID, v_Event);
+  UPDATE tbl_Ticket SET dt_HearingDate = p_HearingDate WHERE int_TicketID = p_TicketID;
   SELECT s.nv_StageName FROM tbl_Ticket t JOIN tbl_Stage s ON s.int_StageID = t.int_StageID WHERE t.int_TicketID = p_TicketID;
 END //
 
