@@ -458,6 +458,7 @@ CREATE PROCEDURE GTKT_SP_AllowAdditionalDays(p_int_TicketID BIGINT, p_dt_NextSta
 BEGIN
   DECLARE v_EventID BIGINT;
   DECLARE v_Date DATETIME;
+  CALL core_CheckStage('Ticket', p_int_TicketID, p_int_StageID);
   IF p_int_AssignedTo IS NOT NULL AND NOT EXISTS (SELECT 1 FROM tbl_Attendant WHERE int_AttendantID = p_int_AssignedTo AND bit_Active = 1) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;
