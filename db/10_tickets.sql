@@ -167,7 +167,7 @@ INSERT INTO tbl_Stage (int_StageID, nv_StageName, nv_ObjectType, bit_FinishState
   (102, 'Keeper enquiry sent to licensing authority', 'Ticket', 0),
   (103, 'Charge certificate', 'Ticket', 0),
   (104, 'Debt registered', 'Ticket', 0),
-  (105, 'Warrant request confirmed', 'Ticket', 0),
+  (111, 'Warrant request confirmed', 'Ticket', 0),
   (106, 'Warrant issued, bailiff instructed', 'Ticket', 0),
   (107, 'Written off', 'Ticket', 0),
   (108, 'Cancelled', 'Ticket', 1),
@@ -182,10 +182,10 @@ INSERT INTO tbl_NextStage (int_StageID, int_NextStageID) VALUES
   (101, 100), (101, 102), (101, 103), (101, 107), (101, 108), (101, 109), (101, 110),
   (102, 101), (102, 108), (102, 109),
   (103, 100), (103, 104), (103, 107), (103, 108), (103, 109),
-  (104, 105), (104, 107), (104, 108), (104, 109),
-  (105, 106), (105, 107), (105, 108), (105, 109),
+  (104, 111), (104, 107), (104, 108), (104, 109),
+  (111, 106), (111, 107), (111, 108), (111, 109),
   (106, 107), (106, 108), (106, 109),
-  (107, 101), (107, 103), (107, 104), (107, 105), (107, 106),
+  (107, 101), (107, 103), (107, 104), (107, 111), (107, 106),
   (180, 181);
 
 INSERT INTO tbl_StageTimeout (int_StageID, int_AutoNextStageID, int_Days) VALUES (100, 101, 28), (101, 103, 28), (103, 104, 14);
@@ -575,7 +575,7 @@ CREATE PROCEDURE GTKT_SP_WarrantRequestConfirmed(p_intAttendantID INT, p_intTick
   p_intEventType INT, p_intEventDesc INT, p_bitPayment BIT, p_isBulkAction BIT)
 BEGIN
   DECLARE v_EventID BIGINT;
-  CALL tkt_Act(p_intTicketID, p_intStageID, 105, '001', '002', NULL, p_intAttendantID, p_dtEventDateTime, p_strNotes,
+  CALL tkt_Act(p_intTicketID, p_intStageID, 111, '001', '002', NULL, p_intAttendantID, p_dtEventDateTime, p_strNotes,
     p_intReasonID, COALESCE(p_nvStatus, 'Warrant request confirmed'), p_nvDesc, v_EventID);
   SELECT 'Warrant request confirmed.';
 END //

@@ -4,7 +4,7 @@ Imports torriZa
 Public Class TicketsTests
 
     ' Stages seeded by db/10_tickets.sql: 100 PCN issued, 101 notice to owner, 102 keeper enquiry, 103 charge
-    ' certificate, 104 debt registered, 105 warrant requested, 106 warrant issued, 107 written off, 108 cancelled,
+    ' certificate, 104 debt registered, 111 warrant requested, 106 warrant issued, 107 written off, 108 cancelled,
     ' 109 closed, 110 cancelled with letter (108..110 finish), 120 awaiting payment (no next stage); fines 180 -> 181.
     Private Shared Function NewTicket(ByVal stage As Integer, Optional ByVal reg As String = "AB12CDE", Optional ByVal amount As Decimal = 70D, Optional ByVal balance As Decimal = 70D) As Long
         Return Db.Insert("INSERT INTO tbl_Ticket (nv_PCNNumber, int_OrganisationID, int_StageID, nv_VRM, mon_Amount, mon_Balance, int_LocationID, int_ContraventionID, dt_Issued) VALUES (@p0, 1, @p1, @p2, @p3, @p4, 1, 1, NOW())",
@@ -411,9 +411,9 @@ Public Class TicketsTests
         Assert.Equal(104, Stage(ticket))
         Check(Soap.Call(GetType(WarrantRequestConfirmed), "WarrantRequestConfirmed", New WarrantRequestConfirmedRequestInfo With {.intAttendantId = 1,
             .intTicketID = CInt(ticket), .intStageID = 104, .dtEventDateTime = Now, .strNotes = "Warrant"}), "000", "Warrant request confirmed.")
-        Assert.Equal(105, Stage(ticket))
+        Assert.Equal(111, Stage(ticket))
         Check(Soap.Call(GetType(WarrantIssuedBailiffInstr), "WarrantIssuedBailiffInstr", New WarrantIssuedBailiffInstrRequestInfo With {.intAttendantId = 1,
-            .intTicketID = CInt(ticket), .intStageID = 105, .intBailiffID = 4, .dtEventDateTime = Now, .strNotes = "Bailiff"}), "000", "Warrant issued and bailiff instructed.")
+            .intTicketID = CInt(ticket), .intStageID = 111, .intBailiffID = 4, .dtEventDateTime = Now, .strNotes = "Bailiff"}), "000", "Warrant issued and bailiff instructed.")
         Assert.Equal(106, Stage(ticket))
         Assert.Equal(4, CInt(Col(ticket, "int_BailiffID")))
 
