@@ -4,7 +4,7 @@
 USE torriza_council;
 
 -- Ticket stages 400..419 (TMA 2004 enforcement) and removal stages 420..439 (object type 'Removal': the
--- stage of a ticket's vehicle removal, kept in tbl_VehicleRemoval beside the ticket's own stage).
+-- stage of a ticket's vehicle removal, kept in tbl_Ticket.int_ClampRemStageID beside the ticket's own stage).
 INSERT INTO tbl_Stage (int_StageID, nv_StageName, nv_ObjectType, bit_FinishState) VALUES
   (400, 'NTO served (TMA 2004)', 'Ticket', 0), (401, 'Keeper enquiry with licensing authority (TMA 2004)', 'Ticket', 0),
   (402, 'Keeper details received (TMA 2004)', 'Ticket', 0), (403, 'PCN re-issued (TMA 2004)', 'Ticket', 0),
@@ -28,7 +28,8 @@ ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_OwnerName VARCHAR(200), ADD C
   ADD COLUMN IF NOT EXISTS nv_OwnerAddress4 VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerAddress5 VARCHAR(200),
   ADD COLUMN IF NOT EXISTS nv_OwnerPostcode VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerCountry VARCHAR(200),
   ADD COLUMN IF NOT EXISTS nv_VehicleMake VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_VehicleModel VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_VehicleColour VARCHAR(200), ADD COLUMN IF NOT EXISTS int_BailiffID INT;
+  ADD COLUMN IF NOT EXISTS nv_VehicleColour VARCHAR(200), ADD COLUMN IF NOT EXISTS int_BailiffID INT,
+  ADD COLUMN IF NOT EXISTS int_ClampRemStageID INT;
 
 CREATE TABLE tbl_Pound (
   int_PoundID INT AUTO_INCREMENT PRIMARY KEY,
@@ -45,10 +46,9 @@ CREATE TABLE tbl_RemovalVehicle (
   dt_LoggedOut DATETIME
 );
 
--- The removal of a ticket's vehicle: its removal stage, pound and bay, removal vehicle and charge.
+-- The removal of a ticket's vehicle: its pound and bay, removal vehicle and charge.
 CREATE TABLE tbl_VehicleRemoval (
   int_TicketID BIGINT PRIMARY KEY,
-  int_RemovalStageID INT NOT NULL,
   int_PoundID INT,
   nv_BayNumber VARCHAR(50),
   int_RVID INT,
@@ -356,12 +356,21 @@ END //
 -- one (else the caller's p_Code), records an event on the ticket and returns the removal stage's name.
 
 CREATE FUNCTION misc_RemovalStage(p_TicketID BIGINT) RETURNS INT READS SQL DATA
-  RETURN (SELECT int_RemovalStageID FROM tbl_VehicleRemoval WHERE int_TicketID = p_TicketID) //
+  RETURN (SELECT int_ClampRemStageID FROM tbl_Ticket WHERE int_TicketID = p_TicketID) //
 
 -- A bay of a pound holds one vehicle at a time (received or accepted at the pound).
 CREATE FUNCTION misc_BayTaken(p_PoundID INT, p_Bay VARCHAR(50), p_TicketID BIGINT) RETURNS BOOL READS SQL DATA
-  RETURN p_Bay IS NOT NULL AND p_Bay <> '' AND EXISTS (SELECT 1 FROM tbl_VehicleRemoval WHERE int_PoundID = p_PoundID
-    AND nv_BayNumber = p_Bay AND int_TicketID <> p_TicketID AND int_RemovalStageID IN (422, 423)) //
+  RETURN p_Bay IS NOT NULL AND p_Bay <> '' AND EXISTS (SELECT 1 FROM tbl_VehicleRemoval r JOIN tbl_Ticket t ON t.int_TicketID = r.int_TicketID
+    WHERE r.int_PoundID = p_PoundID AND r.nv_BayNumber = p_Bay AND r.int_TicketID <> p_TicketID AND t.int_ClampRemStageID IN (422, 423)) //
+
+-- Keeps the removal's details: a NULL leaves a value as it is, an empty bay clears it.
+CREATE PROCEDURE misc_SetRemoval(p_TicketID BIGINT, p_PoundID INT, p_Bay VARCHAR(50), p_RVID INT, p_PoundCharge DATETIME)
+BEGIN
+  INSERT INTO tbl_VehicleRemoval (int_TicketID, int_PoundID, nv_BayNumber, int_RVID, dt_PoundCharge, dt_Updated)
+  VALUES (p_TicketID, p_PoundID, NULLIF(p_Bay, ''), p_RVID, p_PoundCharge, NOW())
+  ON DUPLICATE KEY UPDATE int_PoundID = COALESCE(p_PoundID, int_PoundID), nv_BayNumber = IF(p_Bay IS NULL, nv_BayNumber, NULLIF(p_Bay, '')),
+    int_RVID = COALESCE(p_RVID, int_RVID), dt_PoundCharge = COALESCE(p_PoundCharge, dt_PoundCharge), dt_Updated = NOW();
+END //
 
 CREATE PROCEDURE misc_RemovalEvent(p_TicketID BIGINT, p_AttendantID INT, p_EventDateTime DATETIME, p_Notes TEXT,
   p_ReasonID INT, p_Status VARCHAR(200), p_EventTypeID INT, p_EventDescID INT, p_OperationID INT)
@@ -370,22 +379,22 @@ BEGIN
   DECLARE v_Event BIGINT;
   SELECT int_StageID INTO v_Stage FROM tbl_Ticket WHERE int_TicketID = p_TicketID;
   CALL core_RecordEvent('Ticket', p_TicketID, p_AttendantID, p_EventDateTime, v_Stage, v_Stage, p_ReasonID, p_Status,
-    (SELECT s.nv_StageName FROM tbl_VehicleRemoval r JOIN tbl_Stage s ON s.int_StageID = r.int_RemovalStageID WHERE r.int_TicketID = p_TicketID),
+    (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = misc_RemovalStage(p_TicketID)),
     p_EventTypeID, p_EventDescID, p_OperationID, p_Notes, v_Event);
 END //
 
+-- Moves the removal to p_NextStageID when that stage is allowed after its current one, else signals p_Code.
 CREATE PROCEDURE misc_RemovalMove(p_TicketID BIGINT, p_NextStageID INT, p_Code VARCHAR(200))
 BEGIN
-  IF NOT EXISTS (SELECT 1 FROM tbl_VehicleRemoval r JOIN tbl_NextStage n ON n.int_StageID = r.int_RemovalStageID
-                 WHERE r.int_TicketID = p_TicketID AND n.int_NextStageID = p_NextStageID) THEN
+  IF NOT EXISTS (SELECT 1 FROM tbl_NextStage WHERE int_StageID = misc_RemovalStage(p_TicketID) AND int_NextStageID = p_NextStageID) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = p_Code;
   END IF;
-  UPDATE tbl_VehicleRemoval SET int_RemovalStageID = p_NextStageID, dt_Updated = NOW() WHERE int_TicketID = p_TicketID;
+  UPDATE tbl_Ticket SET int_ClampRemStageID = p_NextStageID WHERE int_TicketID = p_TicketID;
 END //
 
 CREATE PROCEDURE misc_RemovalName(p_TicketID BIGINT)
 BEGIN
-  SELECT s.nv_StageName FROM tbl_VehicleRemoval r JOIN tbl_Stage s ON s.int_StageID = r.int_RemovalStageID WHERE r.int_TicketID = p_TicketID;
+  SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = misc_RemovalStage(p_TicketID);
 END //
 
 -- 002 ticket cancelled, moved or finished; 003 the vehicle's removal stage does not allow marking;
@@ -409,10 +418,9 @@ BEGIN
      AND NOT EXISTS (SELECT 1 FROM tbl_RemovalVehicle WHERE int_RVID = p_intAssignedEnforcementVehicle) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001-The removal vehicle assigned does not exist';
   END IF;
-  INSERT INTO tbl_VehicleRemoval (int_TicketID, int_RemovalStageID, int_PoundID, int_RVID, nv_VSRCode, dt_Updated)
-  VALUES (p_intTicketID, 420, NULLIF(p_intAssignedPound, 0), NULLIF(p_intAssignedEnforcementVehicle, 0), p_nvVSRCode, NOW())
-  ON DUPLICATE KEY UPDATE int_RemovalStageID = 420, int_PoundID = NULLIF(p_intAssignedPound, 0), nv_BayNumber = NULL,
-    int_RVID = NULLIF(p_intAssignedEnforcementVehicle, 0), nv_VSRCode = p_nvVSRCode, dt_Updated = NOW();
+  UPDATE tbl_Ticket SET int_ClampRemStageID = 420 WHERE int_TicketID = p_intTicketID;
+  CALL misc_SetRemoval(p_intTicketID, NULLIF(p_intAssignedPound, 0), '', NULLIF(p_intAssignedEnforcementVehicle, 0), NULL);
+  UPDATE tbl_VehicleRemoval SET nv_VSRCode = p_nvVSRCode WHERE int_TicketID = p_intTicketID;
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
   CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle marked for removal', NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
@@ -427,9 +435,7 @@ BEGIN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
   CALL misc_RemovalMove(p_intTicketID, 421, '001');
-  UPDATE tbl_VehicleRemoval SET int_PoundID = COALESCE(p_intAssignedPound, int_PoundID),
-    int_RVID = COALESCE(p_intAssignedEnforcementVehicle, int_RVID)
-  WHERE int_TicketID = p_intTicketID;
+  CALL misc_SetRemoval(p_intTicketID, p_intAssignedPound, NULL, p_intAssignedEnforcementVehicle, NULL);
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
   CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle removed, en route to pound', NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
@@ -455,13 +461,12 @@ CREATE PROCEDURE misc_PoundStep(p_TicketID BIGINT, p_StageID INT, p_NextStageID 
   p_Desc VARCHAR(1000), p_EventTypeID INT, p_EventDescID INT, p_OperationID INT)
 BEGIN
   DECLARE v_Event BIGINT;
-  IF NOT EXISTS (SELECT 1 FROM tbl_VehicleRemoval r JOIN tbl_NextStage n ON n.int_StageID = r.int_RemovalStageID
-                 WHERE r.int_TicketID = p_TicketID AND n.int_NextStageID = p_NextRemovalStage) THEN
+  IF NOT EXISTS (SELECT 1 FROM tbl_NextStage WHERE int_StageID = misc_RemovalStage(p_TicketID) AND int_NextStageID = p_NextRemovalStage) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = p_Code;
   END IF;
   CALL core_Action('Ticket', p_TicketID, p_StageID, IF(p_SaveStage = 1, p_NextStageID, NULL), p_AttendantID, p_EventDateTime,
     p_Notes, p_ReasonID, p_Status, p_Desc, p_EventTypeID, p_EventDescID, p_OperationID, v_Event);
-  UPDATE tbl_VehicleRemoval SET int_RemovalStageID = p_NextRemovalStage, dt_Updated = NOW() WHERE int_TicketID = p_TicketID;
+  UPDATE tbl_Ticket SET int_ClampRemStageID = p_NextRemovalStage WHERE int_TicketID = p_TicketID;
 END //
 
 -- 001 / 100 / 002|text as above; 112 the vehicle is already accepted; 111 the bay holds another vehicle.
@@ -481,8 +486,7 @@ BEGIN
   CALL misc_PoundStep(p_int_TicketID, p_intStageId, p_intNextStageID, p_bitSaveStageID, COALESCE(NULLIF(p_intNextClampRemStage, 0), 423),
     '002|The vehicle has not been received at the pound', p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonId,
     COALESCE(NULLIF(p_nvStatus, ''), 'Vehicle accepted at pound'), p_nvDesc, p_intEventTypeID, p_intEventDescID, p_intOperationID);
-  UPDATE tbl_VehicleRemoval SET int_PoundID = COALESCE(NULLIF(p_intPoundID, 0), int_PoundID), nv_BayNumber = p_nvBayNumber
-  WHERE int_TicketID = p_int_TicketID;
+  CALL misc_SetRemoval(p_int_TicketID, NULLIF(p_intPoundID, 0), COALESCE(p_nvBayNumber, ''), NULL, NULL);
   CALL misc_RemovalName(p_int_TicketID);
 END //
 
@@ -505,13 +509,11 @@ CREATE PROCEDURE GTKT_SP_VehicleMovedToAnotherLocation(p_intAttendantID INT, p_i
 BEGIN
   CALL misc_CheckTicket(p_intTicketID, p_intStageID, '001', '001');
   IF p_bitFirstTime = 1 AND misc_RemovalStage(p_intTicketID) IS NULL THEN
-    INSERT INTO tbl_VehicleRemoval (int_TicketID, int_RemovalStageID, dt_Updated) VALUES (p_intTicketID, 427, NOW());
+    UPDATE tbl_Ticket SET int_ClampRemStageID = 427 WHERE int_TicketID = p_intTicketID;
   ELSE
     CALL misc_RemovalMove(p_intTicketID, 427, '001');
   END IF;
-  UPDATE tbl_VehicleRemoval SET int_PoundID = COALESCE(NULLIF(p_intAssignedPound, 0), int_PoundID), nv_BayNumber = NULL,
-    int_RVID = COALESCE(NULLIF(p_intAssignedEnforcementVehicle, 0), int_RVID)
-  WHERE int_TicketID = p_intTicketID;
+  CALL misc_SetRemoval(p_intTicketID, NULLIF(p_intAssignedPound, 0), '', NULLIF(p_intAssignedEnforcementVehicle, 0), NULL);
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
   CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle moved to another location', NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
@@ -523,7 +525,7 @@ BEGIN
   DECLARE v_Old DECIMAL(19,4);
   IF p_Charge IS NOT NULL AND p_Charge > 0 THEN
     SELECT mon_Charge INTO v_Old FROM tbl_VehicleRemoval WHERE int_TicketID = p_TicketID;
-    CALL misc_AddCharge(p_TicketID, p_Charge - v_Old);
+    CALL misc_AddCharge(p_TicketID, p_Charge - COALESCE(v_Old, 0));
   END IF;
 END //
 
@@ -579,7 +581,8 @@ BEGIN
       p_strNotes, v_Event);
   END IF;
   UPDATE tbl_RemovalVehicle SET bit_LoggedIn = 0, dt_LoggedOut = COALESCE(p_dtEventDateTime, NOW()) WHERE int_RVID = p_intEnforceVehicleID;
-  UPDATE tbl_VehicleRemoval SET int_RVID = NULL WHERE int_RVID = p_intEnforceVehicleID AND int_RemovalStageID = 420;
+  UPDATE tbl_VehicleRemoval r JOIN tbl_Ticket t ON t.int_TicketID = r.int_TicketID SET r.int_RVID = NULL
+  WHERE r.int_RVID = p_intEnforceVehicleID AND t.int_ClampRemStageID = 420;
   SELECT 'Logged out';
 END //
 
@@ -595,15 +598,12 @@ BEGIN
   IF misc_BayTaken(v_Pound, p_nvBayNumber, p_intObjectID) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
-  IF NULLIF(p_intRVID, 0) IS NOT NULL AND EXISTS (SELECT 1 FROM tbl_VehicleRemoval WHERE int_RVID = p_intRVID
-      AND int_TicketID <> p_intObjectID AND int_RemovalStageID = 421) THEN
+  IF NULLIF(p_intRVID, 0) IS NOT NULL AND EXISTS (SELECT 1 FROM tbl_VehicleRemoval r JOIN tbl_Ticket t ON t.int_TicketID = r.int_TicketID
+      WHERE r.int_RVID = p_intRVID AND r.int_TicketID <> p_intObjectID AND t.int_ClampRemStageID = 421) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;
-  INSERT INTO tbl_VehicleRemoval (int_TicketID, int_RemovalStageID, int_PoundID, nv_BayNumber, int_RVID, dt_PoundCharge, dt_Updated)
-  VALUES (p_intObjectID, p_intNewRemovalStageID, v_Pound, NULLIF(p_nvBayNumber, ''), NULLIF(p_intRVID, 0), p_dtPoundChargeDate, NOW())
-  ON DUPLICATE KEY UPDATE int_RemovalStageID = p_intNewRemovalStageID, int_PoundID = v_Pound,
-    nv_BayNumber = COALESCE(NULLIF(p_nvBayNumber, ''), nv_BayNumber), int_RVID = COALESCE(NULLIF(p_intRVID, 0), int_RVID),
-    dt_PoundCharge = COALESCE(p_dtPoundChargeDate, dt_PoundCharge), dt_Updated = NOW();
+  UPDATE tbl_Ticket SET int_ClampRemStageID = p_intNewRemovalStageID WHERE int_TicketID = p_intObjectID;
+  CALL misc_SetRemoval(p_intObjectID, v_Pound, p_nvBayNumber, NULLIF(p_intRVID, 0), p_dtPoundChargeDate);
   CALL misc_RemovalEvent(p_intObjectID, p_intAttendantID, NULL, p_strNotes, p_intReasonId,
     COALESCE(NULLIF(p_pstrStatus, ''), 'Removal stage changed'), p_pintEventTypeID, p_pintEventDescID, p_intOperationID);
   CALL misc_RemovalName(p_intObjectID);
