@@ -22,14 +22,10 @@ INSERT INTO tbl_NextStage (int_StageID, int_NextStageID) VALUES
   (420, 421), (420, 426), (420, 427), (421, 422), (421, 426), (421, 427), (422, 423), (422, 425), (422, 426),
   (423, 424), (423, 425), (426, 420), (427, 420), (427, 426);
 
--- Owner (registered keeper) and vehicle details on the ticket, and the bailiff instructed.
-ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_OwnerName VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerAddress1 VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_OwnerAddress2 VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerAddress3 VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_OwnerAddress4 VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerAddress5 VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_OwnerPostcode VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_OwnerCountry VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_VehicleMake VARCHAR(200), ADD COLUMN IF NOT EXISTS nv_VehicleModel VARCHAR(200),
-  ADD COLUMN IF NOT EXISTS nv_VehicleColour VARCHAR(200), ADD COLUMN IF NOT EXISTS int_BailiffID INT,
-  ADD COLUMN IF NOT EXISTS int_ClampRemStageID INT;
+-- The bailiff instructed and the removal stage on the ticket. Owners are the ticket's contacts of category 1
+-- (tbl_Contact, tkt_SetAddress) and its vehicle is in nv_Make, nv_Model, nv_Colour (db/10_tickets.sql);
+-- tickets are checked by tkt_Check (cancelled, moved, finish stage) with each caller's codes.
+ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS int_BailiffID INT, ADD COLUMN IF NOT EXISTS int_ClampRemStageID INT;
 
 CREATE TABLE tbl_Pound (
   int_PoundID INT AUTO_INCREMENT PRIMARY KEY,
@@ -140,43 +136,19 @@ CREATE TABLE tbl_ParkingPayment (
 
 DELIMITER //
 
--- The ticket must exist and not be cancelled (else p_CancelledCode) and stand at p_StageID (else p_MovedCode):
--- each caller maps its own codes to "cancelled" and "moved by another user".
-CREATE PROCEDURE misc_CheckTicket(p_TicketID BIGINT, p_StageID INT, p_CancelledCode VARCHAR(200), p_MovedCode VARCHAR(200))
-BEGIN
-  DECLARE v_Stage INT;
-  DECLARE v_Cancelled INT;
-  SELECT int_StageID, bit_Cancelled INTO v_Stage, v_Cancelled FROM tbl_Ticket WHERE int_TicketID = p_TicketID;
-  IF v_Stage IS NULL OR v_Cancelled = 1 THEN
-    SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = p_CancelledCode;
-  END IF;
-  IF p_StageID IS NULL OR v_Stage <> p_StageID THEN
-    SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = p_MovedCode;
-  END IF;
-END //
-
--- A ticket action: the checks above, then core_Action moves the ticket to p_NextStageID when given (100 when
+-- A ticket action: tkt_Check with the caller's codes, then core_Action moves the ticket to p_NextStageID when given (100 when
 -- that stage is not allowed next) and records the event and notes.
 CREATE PROCEDURE misc_TicketAction(p_TicketID BIGINT, p_StageID INT, p_NextStageID INT, p_CancelledCode VARCHAR(3),
   p_MovedCode VARCHAR(3), p_AttendantID INT, p_EventDateTime DATETIME, p_Notes TEXT, p_ReasonID INT,
   p_Status VARCHAR(200), p_Desc VARCHAR(1000), p_EventTypeID INT, p_EventDescID INT, OUT p_EventID BIGINT)
 BEGIN
-  CALL misc_CheckTicket(p_TicketID, p_StageID, p_CancelledCode, p_MovedCode);
+  CALL tkt_Check(p_TicketID, p_StageID, p_CancelledCode, p_MovedCode, NULL);
   CALL core_Action('Ticket', p_TicketID, p_StageID, p_NextStageID, p_AttendantID, p_EventDateTime, p_Notes, p_ReasonID,
     p_Status, p_Desc, p_EventTypeID, p_EventDescID, NULL, p_EventID);
 END //
 
 CREATE FUNCTION misc_StageName(p_TicketID BIGINT) RETURNS VARCHAR(200) READS SQL DATA
   RETURN (SELECT s.nv_StageName FROM tbl_Ticket t JOIN tbl_Stage s ON s.int_StageID = t.int_StageID WHERE t.int_TicketID = p_TicketID) //
-
-CREATE PROCEDURE misc_SetOwner(p_TicketID BIGINT, p_Name VARCHAR(200), p_Address1 VARCHAR(200), p_Address2 VARCHAR(200),
-  p_Address3 VARCHAR(200), p_Address4 VARCHAR(200), p_Address5 VARCHAR(200), p_Postcode VARCHAR(200), p_Country VARCHAR(200))
-BEGIN
-  UPDATE tbl_Ticket SET nv_OwnerName = p_Name, nv_OwnerAddress1 = p_Address1, nv_OwnerAddress2 = p_Address2,
-    nv_OwnerAddress3 = p_Address3, nv_OwnerAddress4 = p_Address4, nv_OwnerAddress5 = p_Address5,
-    nv_OwnerPostcode = p_Postcode, nv_OwnerCountry = p_Country
-  WHERE int_TicketID = p_TicketID;
-END //
 
 -- Adds a charge to the ticket (amount and balance) and to its removal, if it has one.
 CREATE PROCEDURE misc_AddCharge(p_TicketID BIGINT, p_Charge DECIMAL(19,4))
@@ -196,7 +168,8 @@ BEGIN
   DECLARE v_Event BIGINT;
   CALL misc_TicketAction(p_TicketID, p_StageID, NULL, '002', '001', p_AttendantID, p_EventDateTime, p_Notes, p_ReasonID,
     p_Status, IF(p_OldDetails IS NULL OR p_OldDetails = '', NULL, CONCAT('Previous details: ', p_OldDetails)), NULL, NULL, v_Event);
-  CALL misc_SetOwner(p_TicketID, p_Name, p_Address1, p_Address2, p_Address3, p_Address4, p_Address5, p_Postcode, p_Country);
+  CALL tkt_SetAddress(p_TicketID, 1, p_Name, p_Address1, p_Address2, p_Address3, p_Address4, p_Address5, p_Postcode, p_Country,
+    p_AttendantID);
   SELECT misc_StageName(p_TicketID);
 END //
 
@@ -260,10 +233,10 @@ BEGIN
   DECLARE v_Event BIGINT;
   CALL misc_TicketAction(p_intTicketId, p_intStageId, 402, '002', '001', p_intAttendantID, p_dtEventDateTime, p_strNotes,
     p_intReasonId, 'Keeper details received', NULL, NULL, NULL, v_Event);
-  CALL misc_SetOwner(p_intTicketId, p_strNewName, p_strNewAddress1, p_strNewAddress2, p_strNewAddress3, p_strNewAddress4,
-    p_strNewAddress5, p_strNewPostcode, p_strNewCountry);
-  UPDATE tbl_Ticket SET nv_VehicleMake = COALESCE(p_strMake, nv_VehicleMake), nv_VehicleModel = COALESCE(p_strModel, nv_VehicleModel),
-    nv_VehicleColour = COALESCE(p_strColour, nv_VehicleColour)
+  CALL tkt_SetAddress(p_intTicketId, 1, p_strNewName, p_strNewAddress1, p_strNewAddress2, p_strNewAddress3, p_strNewAddress4,
+    p_strNewAddress5, p_strNewPostcode, p_strNewCountry, p_intAttendantID);
+  UPDATE tbl_Ticket SET nv_Make = COALESCE(p_strMake, nv_Make), nv_Model = COALESCE(p_strModel, nv_Model),
+    nv_Colour = COALESCE(p_strColour, nv_Colour)
   WHERE int_TicketID = p_intTicketId;
   SELECT misc_StageName(p_intTicketId);
 END //
@@ -275,7 +248,7 @@ CREATE PROCEDURE GTKT_SP_ReIssuePCNTMA2004(p_intTicketID INT, p_intAttendantID I
   p_nvOwnerPostcode VARCHAR(200), p_nvOwnerCountry VARCHAR(200), p_intCategoryID INT, p_nvLocaleID VARCHAR(10))
 BEGIN
   DECLARE v_Event BIGINT;
-  CALL misc_CheckTicket(p_intTicketID, p_intStageID, '001', '001');
+  CALL tkt_Check(p_intTicketID, p_intStageID, '001', '001', NULL);
   IF EXISTS (SELECT 1 FROM tbl_Ticket WHERE int_TicketID = p_intTicketID AND mon_Amount > 0 AND mon_Balance <= 0) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;
@@ -285,8 +258,8 @@ BEGIN
   CALL misc_TicketAction(p_intTicketID, p_intStageID, 403, '001', '001', p_intAttendantID, p_dtEventDateTime, p_strNotes,
     p_intReasonID, 'PCN re-issued', NULL, NULL, NULL, v_Event);
   IF p_nvOwnerName IS NOT NULL THEN
-    CALL misc_SetOwner(p_intTicketID, p_nvOwnerName, p_nvOwnerAddress1, p_nvOwnerAddress2, p_nvOwnerAddress3,
-      p_nvOwnerAddress4, p_nvOwnerAddress5, p_nvOwnerPostcode, p_nvOwnerCountry);
+    CALL tkt_SetAddress(p_intTicketID, 1, p_nvOwnerName, p_nvOwnerAddress1, p_nvOwnerAddress2, p_nvOwnerAddress3,
+      p_nvOwnerAddress4, p_nvOwnerAddress5, p_nvOwnerPostcode, p_nvOwnerCountry, p_intAttendantID);
   END IF;
   SELECT misc_StageName(p_intTicketID);
 END //
@@ -314,8 +287,8 @@ BEGIN
   CALL misc_TicketAction(p_intTicketID, p_intStageID, 400, '001', '002', p_intAttendantID, p_dtEventDateTime, p_strNotes,
     p_intReasonID, 'Returned to NTO', NULL, NULL, NULL, v_Event);
   IF p_nvOwnerName IS NOT NULL THEN
-    CALL misc_SetOwner(p_intTicketID, p_nvOwnerName, p_nvOwnerAddress1, p_nvOwnerAddress2, p_nvOwnerAddress3,
-      p_nvOwnerAddress4, p_nvOwnerAddress5, p_nvOwnerPostCode, p_nvOwnerCountry);
+    CALL tkt_SetAddress(p_intTicketID, 1, p_nvOwnerName, p_nvOwnerAddress1, p_nvOwnerAddress2, p_nvOwnerAddress3,
+      p_nvOwnerAddress4, p_nvOwnerAddress5, p_nvOwnerPostCode, p_nvOwnerCountry, p_intAttendantID);
   END IF;
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
   SELECT misc_StageName(p_intTicketID);
@@ -403,10 +376,7 @@ CREATE PROCEDURE GTKT_SP_VehicleMarkedForRemoval(p_intAttendantID INT, p_intTick
   p_dtEventDateTime DATETIME, p_strNotes TEXT, p_intReasonID INT, p_monAdditionalCharge DECIMAL(19,4), p_nvVSRCode VARCHAR(10),
   p_intAssignedPound INT, p_intAssignedEnforcementVehicle INT, p_nvLocaleID VARCHAR(10))
 BEGIN
-  CALL misc_CheckTicket(p_intTicketID, p_intStageID, '002', '002');
-  IF EXISTS (SELECT 1 FROM tbl_Stage WHERE int_StageID = p_intStageID AND bit_FinishState = 1) THEN
-    SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
-  END IF;
+  CALL tkt_Check(p_intTicketID, p_intStageID, '002', '002', '002');
   IF misc_RemovalStage(p_intTicketID) IS NOT NULL
      AND NOT EXISTS (SELECT 1 FROM tbl_NextStage WHERE int_StageID = misc_RemovalStage(p_intTicketID) AND int_NextStageID = 420) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '003';
@@ -445,7 +415,7 @@ END //
 CREATE PROCEDURE GTKT_SP_VehicleReceived(p_intAttendantID INT, p_intTicketID INT, p_intStageID INT, p_dtEventDateTime DATETIME,
   p_strNotes TEXT, p_intReasonID INT, p_nvLocaleID VARCHAR(10))
 BEGIN
-  CALL misc_CheckTicket(p_intTicketID, p_intStageID, '002', '002');
+  CALL tkt_Check(p_intTicketID, p_intStageID, '002', '002', NULL);
   IF misc_RemovalStage(p_intTicketID) = 422 THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '003';
   END IF;
@@ -476,7 +446,7 @@ CREATE PROCEDURE GTKT_SP_VehicleAcceptedAtPound(p_intAttendantID INT, p_int_Tick
   p_intNextClampRemStage INT, p_dtEventDateTime DATETIME, p_strNotes TEXT, p_intReasonId INT, p_intPoundID INT,
   p_nvBayNumber VARCHAR(100))
 BEGIN
-  CALL misc_CheckTicket(p_int_TicketID, p_intStageId, '001', '001');
+  CALL tkt_Check(p_int_TicketID, p_intStageId, '001', '001', NULL);
   IF misc_RemovalStage(p_int_TicketID) = 423 THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '112';
   END IF;
@@ -495,7 +465,7 @@ CREATE PROCEDURE GTKT_SP_VehicleReleasedFromPound(p_intAttendantID INT, p_int_Ti
   p_bitSaveStageID BIT, p_bitPayment BIT, p_intOperationID INT, p_nv_LocaleID VARCHAR(20), p_nvOperation VARCHAR(100),
   p_intNextClampRemStage INT, p_dtEventDateTime DATETIME, p_strNotes TEXT, p_intReasonId INT)
 BEGIN
-  CALL misc_CheckTicket(p_int_TicketID, p_intStageId, '001', '001');
+  CALL tkt_Check(p_int_TicketID, p_intStageId, '001', '001', NULL);
   CALL misc_PoundStep(p_int_TicketID, p_intStageId, p_intNextStageID, p_bitSaveStageID, COALESCE(NULLIF(p_intNextClampRemStage, 0), 424),
     '002|The vehicle is not in the pound', p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonId,
     COALESCE(NULLIF(p_nvStatus, ''), 'Vehicle released from pound'), p_nvDesc, p_intEventTypeID, p_intEventDescID, p_intOperationID);
@@ -507,7 +477,7 @@ CREATE PROCEDURE GTKT_SP_VehicleMovedToAnotherLocation(p_intAttendantID INT, p_i
   p_dtEventDateTime DATETIME, p_strNotes TEXT, p_intReasonID INT, p_monAdditionalCharge DECIMAL(19,4), p_intAssignedPound INT,
   p_intAssignedEnforcementVehicle INT, p_bitFirstTime BIT, p_nvLocaleID VARCHAR(10))
 BEGIN
-  CALL misc_CheckTicket(p_intTicketID, p_intStageID, '001', '001');
+  CALL tkt_Check(p_intTicketID, p_intStageID, '001', '001', NULL);
   IF p_bitFirstTime = 1 AND misc_RemovalStage(p_intTicketID) IS NULL THEN
     UPDATE tbl_Ticket SET int_ClampRemStageID = 427 WHERE int_TicketID = p_intTicketID;
   ELSE
@@ -533,7 +503,7 @@ END //
 CREATE PROCEDURE GTKT_SP_DisposeOfVehicle(p_intTicketID INT, p_intAttendantID INT, p_dtEventDateTime DATETIME, p_intStageId INT,
   p_strNotes TEXT, p_intReasonID INT, p_monRecalculateCharge DECIMAL(19,4), p_nvLocaleID VARCHAR(10))
 BEGIN
-  CALL misc_CheckTicket(p_intTicketID, p_intStageId, '001', '001');
+  CALL tkt_Check(p_intTicketID, p_intStageId, '001', '001', NULL);
   IF misc_RemovalStage(p_intTicketID) = 426 THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;
@@ -547,7 +517,7 @@ END //
 CREATE PROCEDURE GTKT_SP_VehicleRemovalCancellation(p_intTicketID INT, p_intAttendantID INT, p_dtEventDateTime DATETIME,
   p_intStageId INT, p_strNotes TEXT, p_intReasonID INT, p_monRecalculateCharge DECIMAL(19,4), p_nvLocaleID VARCHAR(10))
 BEGIN
-  CALL misc_CheckTicket(p_intTicketID, p_intStageId, '001', '001');
+  CALL tkt_Check(p_intTicketID, p_intStageId, '001', '001', NULL);
   IF misc_RemovalStage(p_intTicketID) = 426 THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;

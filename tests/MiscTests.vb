@@ -17,6 +17,11 @@ Public Class MiscTests
         Return Db.Scalar("SELECT " & column & " FROM tbl_Ticket WHERE int_TicketID = @p0", ticket)
     End Function
 
+    ' The ticket's current owner (contact of category 1, db/10_tickets.sql).
+    Private Shared Function Owner(ByVal ticket As Long, ByVal column As String) As Object
+        Return Db.Scalar("SELECT " & column & " FROM tbl_Contact WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0 AND int_ContactCategoryID = 1 AND bit_Current = 1", ticket)
+    End Function
+
     Private Shared Function LastStatus(ByVal ticket As Long) As String
         Return CStr(Db.Scalar("SELECT nv_Status FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0 ORDER BY int_EventID DESC LIMIT 1", ticket))
     End Function
@@ -31,8 +36,8 @@ Public Class MiscTests
             .strNewName = "Ann Owner", .strNewAddress1 = "1 Main St", .strNewPostcode = "AB1 2CD", .strOldDetails = "Old Owner, 9 Back Lane"})
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal("NTO served (TMA 2004)", response.ErrorMessage)
-        Assert.Equal("Ann Owner", Col(ticket, "nv_OwnerName"))
-        Assert.Equal("AB1 2CD", Col(ticket, "nv_OwnerPostcode"))
+        Assert.Equal("Ann Owner", Owner(ticket, "nv_ContactName"))
+        Assert.Equal("AB1 2CD", Owner(ticket, "nv_PostCode"))
         Assert.Equal("Previous details: Old Owner, 9 Back Lane", Db.Scalar("SELECT nv_Desc FROM tbl_Event WHERE int_ObjectID = @p0 AND nv_ObjectType = 'Ticket'", ticket))
     End Sub
 
@@ -43,7 +48,7 @@ Public Class MiscTests
             New ChangeOwnerAddressCCTVBusLaneTMA2004RequestInfo With {.intTicketID = CInt(ticket), .intAttendantID = 1, .intStageID = 400,
             .dtEventDateTime = Now, .strNewName = "Bus Lane Owner", .strNewAddress1 = "2 Bus Rd"})
         Assert.Equal("000", response.ErrorCode)
-        Assert.Equal("Bus Lane Owner", Col(ticket, "nv_OwnerName"))
+        Assert.Equal("Bus Lane Owner", Owner(ticket, "nv_ContactName"))
         Assert.Equal("Owner address changed (CCTV bus lane)", LastStatus(ticket))
     End Sub
 
@@ -54,8 +59,8 @@ Public Class MiscTests
             New ChangeOwnerAddressCCTVMovingContraTMA2004RequestInfo With {.intTicketID = CInt(ticket), .intAttendantID = 1, .intStageID = 400,
             .dtEventDateTime = Now, .strNewName = "Moving Owner", .strNewCountry = "UK"})
         Assert.Equal("000", response.ErrorCode)
-        Assert.Equal("Moving Owner", Col(ticket, "nv_OwnerName"))
-        Assert.Equal("UK", Col(ticket, "nv_OwnerCountry"))
+        Assert.Equal("Moving Owner", Owner(ticket, "nv_ContactName"))
+        Assert.Equal("UK", Owner(ticket, "nv_Country"))
     End Sub
 
     <Fact>
@@ -65,7 +70,7 @@ Public Class MiscTests
             "ChangeOwnerAddressCCTVParkingEnforcementTMA2004", New ChangeOwnerAddressCCTVParkingEnforcementTMA2004RequestInfo With {
             .intTicketID = CInt(ticket), .intAttendantID = 1, .intStageID = 400, .dtEventDateTime = Now, .strNewName = "Parking Owner", .strNewAddress2 = "Flat 3"})
         Assert.Equal("000", response.ErrorCode)
-        Assert.Equal("Flat 3", Col(ticket, "nv_OwnerAddress2"))
+        Assert.Equal("Flat 3", Owner(ticket, "nv_Address2"))
     End Sub
 
     <Fact>
@@ -76,7 +81,7 @@ Public Class MiscTests
             .intTicketID = CInt(ticket), .intAttendantID = 1, .intStageID = 408, .dtEventDateTime = Now, .strNewName = "Unserved Owner"})
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal("PCN not served (TMA 2004)", response.ErrorMessage)
-        Assert.Equal("Unserved Owner", Col(ticket, "nv_OwnerName"))
+        Assert.Equal("Unserved Owner", Owner(ticket, "nv_ContactName"))
     End Sub
 
     <Fact>
@@ -93,7 +98,7 @@ Public Class MiscTests
         response = Soap.Call(GetType(ChangeOwnerAddressTMA2004), "cn", request)
         Assert.Equal("001", response.ErrorCode)
         Assert.StartsWith("This action is not now permitted on this PVT as another user has moved it", response.ErrorMessage)
-        Assert.Null(Col(request.intTicketID, "nv_OwnerName"))
+        Assert.Null(Owner(request.intTicketID, "nv_ContactName"))
     End Sub
 
     <Fact>
@@ -105,8 +110,8 @@ Public Class MiscTests
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal("Keeper details received (TMA 2004)", response.ErrorMessage)
         Assert.Equal(402, CInt(Col(ticket, "int_StageID")))
-        Assert.Equal("Keeper K", Col(ticket, "nv_OwnerName"))
-        Assert.Equal("Focus", Col(ticket, "nv_VehicleModel"))
+        Assert.Equal("Keeper K", Owner(ticket, "nv_ContactName"))
+        Assert.Equal("Focus", Col(ticket, "nv_Model"))
     End Sub
 
     Private Shared Function ReIssue(ByVal ticket As Long, ByVal stage As Integer) As ReIssuePCNTMA2004ResponseInfo
@@ -122,7 +127,7 @@ Public Class MiscTests
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal("PCN re-issued (TMA 2004)", response.ErrorMessage)
         Assert.Equal(403, CInt(Col(ticket, "int_StageID")))
-        Assert.Equal("ZZ1 1ZZ", Col(ticket, "nv_OwnerPostcode"))
+        Assert.Equal("ZZ1 1ZZ", Owner(ticket, "nv_PostCode"))
         Assert.Equal("Re-issued", Db.Scalar("SELECT nt_Notes FROM tbl_Notes WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", ticket))
     End Sub
 
@@ -159,7 +164,7 @@ Public Class MiscTests
             .nvOwnerAddress5 = "", .nvOwnerPostCode = "NT1 0AA", .nvOwnerCountry = "", .monAdditionalCharge = 15D})
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal("NTO served (TMA 2004)", response.ErrorMessage)
-        Assert.Equal("Nora Owner", Col(ticket, "nv_OwnerName"))
+        Assert.Equal("Nora Owner", Owner(ticket, "nv_ContactName"))
         Assert.Equal(85D, CDec(Col(ticket, "mon_Balance")))
     End Sub
 
@@ -248,6 +253,25 @@ Public Class MiscTests
         Dim other As ValidateTicketRangeResponse = Soap.Call(GetType(HHQueryWS), "ValidateTicketRangeAllocation",
             New ValidateTicketRangeRequest With {.Handheld = handheld & "X", .Attendant = "admin", .OrganisationId = 1})
         Assert.Equal("Fail", other.Valid)
+    End Sub
+
+    <Fact>
+    Public Sub HandheldGetsTheOpenPVTsOfARegistration()
+        Dim reg = "R" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper()
+        Dim open = NewTicket(400, 70D, 35D)
+        Dim cancelled = NewTicket(400)
+        Db.Scalar("UPDATE tbl_Ticket SET nv_VRM = @p0, dt_Issued = NOW() WHERE int_TicketID IN (@p1, @p2)", reg, open, cancelled)
+        Db.Scalar("UPDATE tbl_Ticket SET bit_Cancelled = 1 WHERE int_TicketID = @p0", cancelled)
+        Dim request As New HHGetPVTsRequest With {.plateNumber = reg, .IncludeClosed = False, .locale = "en", .operation = "HH"}
+        Dim response As HHGetPVTsResponse = Soap.Call(GetType(HHgetPVTData), "HHgetPVTsByReg", request)
+        Assert.Equal("000", response.ResponseCode)
+        Assert.Equal(1, response.HHPVTList.Count)
+        Assert.Equal("NTO served (TMA 2004)", response.HHPVTList(0).stage)
+        Assert.Equal(35D, response.HHPVTList(0).amount)
+        Assert.True(response.HHPVTList(0).canBePaid)
+        request.IncludeClosed = True
+        response = Soap.Call(GetType(HHgetPVTData), "HHgetPVTsByReg", request)
+        Assert.Equal(2, response.HHPVTList.Count)
     End Sub
 
     <Fact>
