@@ -241,6 +241,8 @@ Public Class MiscTests
         Assert.Equal("Zone A", response.permitZone)
         Assert.Equal("High Street", response.locationName)
         Assert.Equal("Administrator", response.attendantName)
+        Dim unknown As HHQueryWSResponse = Soap.Call(GetType(HHQueryWS), "getDataForHandheld", New HHQueryWSRequest With {.countryID = -1, .attendantID = 1})
+        Assert.StartsWith("HHQueryWS Failure: ", unknown.statusMessage)
     End Sub
 
     <Fact>
