@@ -3,11 +3,6 @@
 -- web payment releases; and the procedures of the payment jobs.
 USE torriza_council;
 
-ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_LocationName VARCHAR(200);
-ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_OffenceDescription VARCHAR(400);
-ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_Latitude VARCHAR(50);
-ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS nv_Longitude VARCHAR(50);
-
 -- bit_None marks the "None" entry that the ...NoNone lookups leave out.
 CREATE TABLE tbl_PaymentType (
   int_PaymentTypeID INT PRIMARY KEY,
@@ -559,11 +554,13 @@ CREATE PROCEDURE GTKT_SP_GetIVRTicketDetails(p_nvOperation VARCHAR(100), p_nvTic
   p_nvAuthCode VARCHAR(50))
 BEGIN
   IF p_nvOperation IN ('validateTicketDetails', 'validateTicketDetailsWithPhotos') THEN
-    SELECT t.mon_Balance AS mon_BalanceOutstanding, COALESCE(t.nv_LocationName, '') AS nv_LocationName,
-      t.dt_Issued AS dt_DateAndTimeIssued, COALESCE(t.nv_OffenceDescription, '') AS nv_OffenceDescription, t.nv_VRM AS nv_Reg,
+    SELECT t.mon_Balance AS mon_BalanceOutstanding, COALESCE(l.nv_LocationName, '') AS nv_LocationName,
+      t.dt_Issued AS dt_DateAndTimeIssued, COALESCE(c.nv_Description, '') AS nv_OffenceDescription, t.nv_VRM AS nv_Reg,
       COALESCE(p.nv_CurrencyCode, 'GBP') AS nv_Currency, o.nv_OrganisationName AS nv_Account,
-      COALESCE(t.nv_Latitude, '') AS nv_Latitude, COALESCE(t.nv_Longitude, '') AS nv_Longitude, a.int_AttachmentID AS int_PictureID
+      COALESCE(l.nv_Latitude, '') AS nv_Latitude, COALESCE(l.nv_Longitude, '') AS nv_Longitude, a.int_AttachmentID AS int_PictureID
     FROM tbl_Ticket t LEFT JOIN tbl_Organisation o ON o.int_OrganisationID = t.int_OrganisationID
+      LEFT JOIN tbl_Location l ON l.int_LocationID = t.int_LocationID
+      LEFT JOIN tbl_Contravention c ON c.int_ContraventionID = t.int_ContraventionID
       LEFT JOIN tbl_ObjectAttachment a ON a.nv_ObjectType = 'Ticket' AND a.int_ObjectID = t.int_TicketID
         AND a.nv_AttachmentType = 'P' AND a.bit_Removed = 0
       LEFT JOIN tbl_PaymentProcessor p ON p.int_OrganisationID = t.int_OrganisationID AND p.nv_ProcessorName = 'Realex-HPP'

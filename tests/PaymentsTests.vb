@@ -305,6 +305,10 @@ Public Class PaymentsTests
         Assert.Equal(601, Stage("Ticket", ticket))
 
         Dim permit = NewPermit(610, 0D)
+        Dim notAllowed As AddPermitReceiptResponseInfo = Soap.Call(GetType(AddPermitReceipt), "AddPermitReceipt", New AddPermitReceiptRequestInfo With {
+            .intObjectID = CInt(permit), .intAttendantID = 1, .intSourceType = 1, .binAttachment = "", .boolIsSaveStage = True, .intNextStageID = 612})
+        Assert.Equal("50000", notAllowed.ErrorCode)
+        Assert.Equal("100", notAllowed.ErrorMessage)
         Dim onPermit As AddPermitReceiptResponseInfo = Soap.Call(GetType(AddPermitReceipt), "AddPermitReceipt", New AddPermitReceiptRequestInfo With {
             .intObjectID = CInt(permit), .intAttendantID = 1, .intSourceType = 1, .binAttachment = "", .nvOriginalFileName = "permit.pdf",
             .monPaidAmount = 40D, .pstrStatus = "Paid", .pstrDescCol = "Receipt", .strNotes = "", .nvLocaleID = "en-GB"})
@@ -317,9 +321,12 @@ Public Class PaymentsTests
         Dim number As String = Nothing
         Dim ticket = NewTicket(600, 50D, number)
         Db.Insert("INSERT INTO tbl_ObjectAttachment (nv_ObjectType, int_ObjectID, nv_AttachmentType, nv_OriginalFileName) VALUES ('Ticket', @p0, 'P', 'a.jpg')", ticket)
+        Dim place = Db.Insert("INSERT INTO tbl_Location (int_OrganisationID, nv_LocationName, nv_Latitude, nv_Longitude) VALUES (1, 'Payment Lane', '51.1', '-0.1')")
+        Db.Scalar("UPDATE tbl_Ticket SET int_LocationID = @p0 WHERE int_TicketID = @p1", place, ticket)
         Dim valid As ValidateTicketResponse = Soap.Call(GetType(ValidateTicket), "ValidateTicket", New ValidateTicketRequest With {.TicketNumber = number, .CarRegistration = "PY12 ABC"})
         Assert.Equal("yes", valid.Valid)
         Assert.Equal(50D, Decimal.Parse(valid.Amount, Globalization.CultureInfo.InvariantCulture))
+        Assert.Equal("Payment Lane", valid.Location)
         Assert.Equal(1, valid.ImageList.Count)
         Assert.Equal(50D, CDec(Db.Scalar("SELECT mon_QuotedAmount FROM tbl_PaymentRelease WHERE nv_TicketNumber = @p0", number)))
         Dim wrongReg As ValidateTicketResponse = Soap.Call(GetType(ValidateTicket), "ValidateTicket", New ValidateTicketRequest With {.TicketNumber = number, .CarRegistration = "ZZ99ZZZ"})

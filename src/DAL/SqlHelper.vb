@@ -96,7 +96,10 @@ Namespace DAL
             Dim connection As New SqlConnection(connectionString)
             Try
                 connection.Open()
-                Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteReader(CommandBehavior.CloseConnection)
+                Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
+                ExecuteReader = command.ExecuteReader(CommandBehavior.CloseConnection)
+                ' Pay PCN reads its event with this array, then sends it again.
+                command.Parameters.Clear()
             Catch ex As SqlException
                 connection.Dispose()
                 Throw Corrected(ex)
