@@ -28,7 +28,8 @@ CREATE TABLE tbl_PaymentProcessor (
   nv_normalPassword VARCHAR(100), nv_rebatePassword VARCHAR(100)
 );
 
--- Payments (and refunds/reversals as negative amounts) of tickets and permits; nv_Source says where one came from.
+-- Payments (and refunds/reversals as negative amounts) of tickets; nv_Source says where one came from. Permits' payments
+-- are in tbl_PermitPayment (db/70_permits.sql), which the procedures here use for permits.
 CREATE TABLE tbl_Payment (
   int_PaymentID BIGINT AUTO_INCREMENT PRIMARY KEY,
   nv_ObjectType VARCHAR(50) NOT NULL,
@@ -137,12 +138,20 @@ CREATE PROCEDURE pay_RecordPayment(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, 
   p_PayeeName VARCHAR(100), p_AuthCode VARCHAR(50), p_TRef VARCHAR(50), p_Source VARCHAR(50), p_SuspenseID BIGINT,
   p_Amount DECIMAL(19,4), p_PaymentDate DATETIME, OUT p_PaymentID BIGINT)
 BEGIN
-  INSERT INTO tbl_Payment (nv_ObjectType, int_ObjectID, int_EventID, int_AttendantID, int_PaymentTypeID, int_CardTypeID,
-    nv_CardNumber, nv_ReceiptNumber, nv_ChequeNumber, nv_PayeeName, nv_AuthCode, nv_TRef, nv_Source, int_SuspenseID,
-    mon_Amount, dt_PaymentDate)
-  VALUES (p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, p_PaymentTypeID, NULLIF(p_CardTypeID, 0),
-    IF(p_CardNumber IS NULL, NULL, RIGHT(p_CardNumber, 4)), p_ReceiptNumber, p_ChequeNumber, p_PayeeName, p_AuthCode, p_TRef,
-    p_Source, p_SuspenseID, COALESCE(p_Amount, 0), COALESCE(p_PaymentDate, NOW()));
+  IF p_ObjectType = 'Permit' THEN
+    INSERT INTO tbl_PermitPayment (nv_ObjectType, int_ObjectID, int_EventID, int_AttendantID, int_PaymentTypeID, int_CardTypeID,
+      nv_CardNumber, nv_ChequeNumber, nv_ReceiptNumber, nv_PayeeName, nv_AuthCode, nv_TRef, mon_Amount, dt_PaymentDate)
+    VALUES (p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, p_PaymentTypeID, NULLIF(p_CardTypeID, 0),
+      IF(p_CardNumber IS NULL, NULL, RIGHT(p_CardNumber, 4)), p_ChequeNumber, p_ReceiptNumber, p_PayeeName, p_AuthCode, p_TRef,
+      COALESCE(p_Amount, 0), COALESCE(p_PaymentDate, NOW()));
+  ELSE
+    INSERT INTO tbl_Payment (nv_ObjectType, int_ObjectID, int_EventID, int_AttendantID, int_PaymentTypeID, int_CardTypeID,
+      nv_CardNumber, nv_ReceiptNumber, nv_ChequeNumber, nv_PayeeName, nv_AuthCode, nv_TRef, nv_Source, int_SuspenseID,
+      mon_Amount, dt_PaymentDate)
+    VALUES (p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, p_PaymentTypeID, NULLIF(p_CardTypeID, 0),
+      IF(p_CardNumber IS NULL, NULL, RIGHT(p_CardNumber, 4)), p_ReceiptNumber, p_ChequeNumber, p_PayeeName, p_AuthCode, p_TRef,
+      p_Source, p_SuspenseID, COALESCE(p_Amount, 0), COALESCE(p_PaymentDate, NOW()));
+  END IF;
   SET p_PaymentID = LAST_INSERT_ID();
   CALL pay_ChangeBalance(p_ObjectType, p_ObjectID, -COALESCE(p_Amount, 0));
 END //
@@ -152,12 +161,18 @@ END //
 CREATE PROCEDURE pay_UndoPayment(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_PaymentID BIGINT)
 BEGIN
   DECLARE v_Amount DECIMAL(19,4);
-  SELECT mon_Amount INTO v_Amount FROM tbl_Payment
-  WHERE int_PaymentID = p_PaymentID AND nv_ObjectType = p_ObjectType AND int_ObjectID = p_ObjectID AND bit_Undone = 0;
+  IF p_ObjectType = 'Permit' THEN
+    SELECT mon_Amount INTO v_Amount FROM tbl_PermitPayment
+    WHERE int_PaymentID = p_PaymentID AND nv_ObjectType = p_ObjectType AND int_ObjectID = p_ObjectID AND bit_Undone = 0;
+  ELSE
+    SELECT mon_Amount INTO v_Amount FROM tbl_Payment
+    WHERE int_PaymentID = p_PaymentID AND nv_ObjectType = p_ObjectType AND int_ObjectID = p_ObjectID AND bit_Undone = 0;
+  END IF;
   IF v_Amount IS NULL THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
-  UPDATE tbl_Payment SET bit_Undone = 1 WHERE int_PaymentID = p_PaymentID;
+  UPDATE tbl_Payment SET bit_Undone = 1 WHERE int_PaymentID = p_PaymentID AND p_ObjectType <> 'Permit';
+  UPDATE tbl_PermitPayment SET bit_Undone = 1 WHERE int_PaymentID = p_PaymentID AND p_ObjectType = 'Permit';
   CALL pay_ChangeBalance(p_ObjectType, p_ObjectID, v_Amount);
 END //
 
@@ -508,9 +523,15 @@ BEGIN
   WHILE v_Rest <> '' DO
     SET v_Item = SUBSTRING_INDEX(v_Rest, '|', 1);
     SET v_Rest = IF(LOCATE('|', v_Rest) > 0, SUBSTRING(v_Rest, LOCATE('|', v_Rest) + 1), '');
-    UPDATE tbl_Payment SET dt_PaymentDate = CAST(SUBSTRING_INDEX(v_Item, '~', -1) AS DATETIME)
-    WHERE int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
-      AND int_ObjectID = p_intTicketId AND bit_Undone = 0;
+    IF v_Type = 'Permit' THEN
+      UPDATE tbl_PermitPayment SET dt_PaymentDate = CAST(SUBSTRING_INDEX(v_Item, '~', -1) AS DATETIME)
+      WHERE int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
+        AND int_ObjectID = p_intTicketId AND bit_Undone = 0;
+    ELSE
+      UPDATE tbl_Payment SET dt_PaymentDate = CAST(SUBSTRING_INDEX(v_Item, '~', -1) AS DATETIME)
+      WHERE int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
+        AND int_ObjectID = p_intTicketId AND bit_Undone = 0;
+    END IF;
     IF ROW_COUNT() = 0 THEN
       SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
     END IF;

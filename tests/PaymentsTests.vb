@@ -16,7 +16,7 @@ Public Class PaymentsTests
     End Function
 
     Private Shared Function NewPayment(ByVal type As String, ByVal id As Long, ByVal amount As Decimal, Optional ByVal receipt As String = Nothing) As Long
-        Return Db.Insert("INSERT INTO tbl_Payment (nv_ObjectType, int_ObjectID, mon_Amount, nv_ReceiptNumber, dt_PaymentDate) VALUES (@p0, @p1, @p2, @p3, NOW())", type, id, amount, receipt)
+        Return Db.Insert("INSERT INTO " & If(type = "Permit", "tbl_PermitPayment", "tbl_Payment") & " (nv_ObjectType, int_ObjectID, mon_Amount, nv_ReceiptNumber, dt_PaymentDate) VALUES (@p0, @p1, @p2, @p3, NOW())", type, id, amount, receipt)
     End Function
 
     Private Shared Function NewSuspense(ByVal amount As Decimal) As Long
@@ -32,7 +32,7 @@ Public Class PaymentsTests
     End Function
 
     Private Shared Function Payments(ByVal type As String, ByVal id As Long) As Integer
-        Return CInt(Db.Scalar("SELECT COUNT(*) FROM tbl_Payment WHERE nv_ObjectType = @p0 AND int_ObjectID = @p1 AND bit_Undone = 0", type, id))
+        Return CInt(Db.Scalar("SELECT COUNT(*) FROM " & If(type = "Permit", "tbl_PermitPayment", "tbl_Payment") & " WHERE nv_ObjectType = @p0 AND int_ObjectID = @p1 AND bit_Undone = 0", type, id))
     End Function
 
     Private Shared Function Pay(ByVal ticket As Long, ByVal stage As Integer, ByVal amount As Decimal, ByVal seen As Decimal, Optional ByVal nextStage As Integer = 601,
@@ -206,6 +206,7 @@ Public Class PaymentsTests
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal(0D, Balance("Permit", permit))
         Assert.Equal(611, Stage("Permit", permit))
+        Assert.Equal(1, Payments("Permit", permit))
         Dim notAllowed = Associate(NewPermit(610, 40D), NewSuspense(40D), 612)
         Assert.Equal("100", notAllowed.ErrorCode)
         Assert.StartsWith("This operation is not permitted on this Permit", notAllowed.ErrorMessage)
