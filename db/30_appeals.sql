@@ -648,3 +648,49 @@ BEGIN
 END //
 
 DELIMITER ;
+
+-- The appeal evidence packs: which evidence (A..J) went with each, the case and the appellant.
+CREATE TABLE tbl_EvidencePack (
+  int_EvidencePackID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  int_TicketID BIGINT NOT NULL,
+  int_EventID BIGINT,
+  nv_Evidence VARCHAR(10),
+  nv_CaseNumber VARCHAR(50),
+  dt_CaseHearing DATETIME,
+  nv_AddressType VARCHAR(100),
+  nv_SelectedName VARCHAR(100),
+  nv_TypeOfAppeal VARCHAR(20),
+  nv_AppellantSurname VARCHAR(100),
+  nv_AppellantInitials VARCHAR(100)
+);
+
+DELIMITER //
+
+-- Records an evidence pack on a ticket at the stage sent (001), moving it on when asked (100 if the stage
+-- may not follow), with its document when one is sent; returns the event id.
+CREATE PROCEDURE GTKT_SP_EvidencePack(p_intAttendantID INT, p_int_TicketID BIGINT, p_intStageId INT, p_dtEventDateTime DATETIME,
+  p_strNotes TEXT, p_intReasonId INT, p_nvStatus VARCHAR(20), p_nvDesc VARCHAR(1000), p_intEventTypeID INT, p_intEventDescID INT,
+  p_intNextStageID INT, p_bitSaveStageID BOOLEAN, p_intOperationID INT, p_bitEvidA BOOLEAN, p_bitEvidB BOOLEAN,
+  p_bitEvidC BOOLEAN, p_bitEvidD BOOLEAN, p_bitEvidE BOOLEAN, p_bitEvidF BOOLEAN, p_bitEvidG BOOLEAN, p_bitEvidH BOOLEAN,
+  p_bitEvidI BOOLEAN, p_bitEvidJ BOOLEAN, p_nvCaseNumber VARCHAR(50), p_dtCaseHearingdt DATETIME, p_nvAddressType VARCHAR(100),
+  p_nvSelectedName VARCHAR(100), p_nvTypeOfAppeal VARCHAR(20), p_nvAppellantSurname VARCHAR(100),
+  p_nvAppellantInitials VARCHAR(100), p_bin_Attachment LONGBLOB, p_nv_OriginalFileName VARCHAR(100))
+BEGIN
+  DECLARE v_EventID BIGINT;
+  CALL core_Action('Ticket', p_int_TicketID, p_intStageId, IF(p_bitSaveStageID, p_intNextStageID, NULL), p_intAttendantID,
+    p_dtEventDateTime, p_strNotes, p_intReasonId, p_nvStatus, p_nvDesc, p_intEventTypeID, p_intEventDescID, p_intOperationID, v_EventID);
+  INSERT INTO tbl_EvidencePack (int_TicketID, int_EventID, nv_Evidence, nv_CaseNumber, dt_CaseHearing, nv_AddressType,
+    nv_SelectedName, nv_TypeOfAppeal, nv_AppellantSurname, nv_AppellantInitials)
+  VALUES (p_int_TicketID, v_EventID, CONCAT(IF(p_bitEvidA, 'A', ''), IF(p_bitEvidB, 'B', ''), IF(p_bitEvidC, 'C', ''),
+    IF(p_bitEvidD, 'D', ''), IF(p_bitEvidE, 'E', ''), IF(p_bitEvidF, 'F', ''), IF(p_bitEvidG, 'G', ''), IF(p_bitEvidH, 'H', ''),
+    IF(p_bitEvidI, 'I', ''), IF(p_bitEvidJ, 'J', '')), p_nvCaseNumber, p_dtCaseHearingdt, p_nvAddressType, p_nvSelectedName,
+    p_nvTypeOfAppeal, p_nvAppellantSurname, p_nvAppellantInitials);
+  IF p_bin_Attachment IS NOT NULL THEN
+    INSERT INTO tbl_ObjectAttachment (nv_ObjectType, int_ObjectID, int_EventID, nv_AttachmentType, nv_OriginalFileName,
+      bin_Attachment, int_AttendantID)
+    VALUES ('Ticket', p_int_TicketID, v_EventID, 'D', p_nv_OriginalFileName, p_bin_Attachment, p_intAttendantID);
+  END IF;
+  SELECT CAST(v_EventID AS CHAR);
+END //
+
+DELIMITER ;

@@ -257,4 +257,21 @@ Public Class AppealsTests
         Assert.Equal(354, StageOf(t))
     End Sub
 
+    <Fact>
+    Public Sub EvidencePackRecordsThePackWithItsDocumentAndChecksTheStages()
+        Dim t = NewTicket(304)
+        Dim response As EvidencePackResponseInfo = Act(GetType(EvidencePack), "EvidencePack", t, 304, "intNextStageID", 305, "bitSaveStageID", True,
+            "bitEvidA", True, "bitEvidC", True, "nvCaseNumber", "C-1", "binAttachement", Convert.ToBase64String(New Byte() {1, 2, 3}), "nvOriginalFileName", "pack.pdf")
+        Assert.Equal("000", response.ErrorCode)
+        Assert.Equal(305, StageOf(t))
+        Assert.Equal("AC", Db.Scalar("SELECT nv_Evidence FROM tbl_EvidencePack WHERE int_TicketID = @p0 AND nv_CaseNumber = 'C-1'", t))
+        Assert.Equal(3L, Convert.ToInt64(Db.Scalar("SELECT LENGTH(bin_Attachment) FROM tbl_ObjectAttachment WHERE int_ObjectID = @p0 AND nv_OriginalFileName = 'pack.pdf'", t)))
+
+        Dim moved As EvidencePackResponseInfo = Act(GetType(EvidencePack), "EvidencePack", t, 304)
+        Assert.Equal("001", moved.ErrorCode)
+        Dim notAllowed As EvidencePackResponseInfo = Act(GetType(EvidencePack), "EvidencePack", t, 305, "intNextStageID", 300, "bitSaveStageID", True)
+        Assert.Equal("100", notAllowed.ErrorCode)
+        Assert.Equal(305, StageOf(t))
+    End Sub
+
 End Class
