@@ -6,7 +6,8 @@ Namespace DAL
     ''' Runs stored procedures and SQL text on SQL Server for the business objects. Each call opens its own
     ''' connection, except ExecuteReader, whose reader closes the connection when it is closed, and the
     ''' transaction form, which runs on the transaction's connection. Nothing slots in a parameter array are
-    ''' skipped and a parameter with no value goes as NULL.
+    ''' skipped and a parameter with no value goes as NULL. A parameter belongs to one command at a time and some
+    ''' callers send one array twice (the two-phase payments), so every call lets its parameters go when it is done.
     ''' </summary>
     Public NotInheritable Class SqlHelper
 
@@ -53,7 +54,9 @@ Namespace DAL
             Try
                 Using connection As New SqlConnection(connectionString)
                     connection.Open()
-                    Return PrepareCommand(connection, Nothing, commandType, commandText, commandParameters).ExecuteNonQuery()
+                    Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
+                    ExecuteNonQuery = command.ExecuteNonQuery()
+                    command.Parameters.Clear()
                 End Using
             Catch ex As SqlException
                 Throw Corrected(ex)
@@ -70,7 +73,6 @@ Namespace DAL
                     connection.Open()
                     Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
                     ExecuteScalar = command.ExecuteScalar()
-                    ' The two-phase payments send one parameter array twice, and a parameter belongs to one command at a time.
                     command.Parameters.Clear()
                 End Using
             Catch ex As SqlException
@@ -98,7 +100,6 @@ Namespace DAL
                 connection.Open()
                 Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
                 ExecuteReader = command.ExecuteReader(CommandBehavior.CloseConnection)
-                ' Pay PCN reads its event with this array, then sends it again.
                 command.Parameters.Clear()
             Catch ex As SqlException
                 connection.Dispose()
@@ -118,9 +119,11 @@ Namespace DAL
                 Using connection As New SqlConnection(connectionString)
                     connection.Open()
                     Dim dataSet As New DataSet()
-                    Using adapter As New SqlDataAdapter(PrepareCommand(connection, Nothing, commandType, commandText, commandParameters))
+                    Dim command As SqlCommand = PrepareCommand(connection, Nothing, commandType, commandText, commandParameters)
+                    Using adapter As New SqlDataAdapter(command)
                         adapter.Fill(dataSet)
                     End Using
+                    command.Parameters.Clear()
                     Return dataSet
                 End Using
             Catch ex As SqlException
