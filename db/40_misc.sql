@@ -65,6 +65,11 @@ CREATE TABLE IF NOT EXISTS tbl_Zone (int_ZoneID INT AUTO_INCREMENT PRIMARY KEY);
 ALTER TABLE tbl_Zone ADD COLUMN IF NOT EXISTS nv_ZoneName VARCHAR(200);
 CREATE TABLE IF NOT EXISTS tbl_Location (int_LocationID INT AUTO_INCREMENT PRIMARY KEY);
 ALTER TABLE tbl_Location ADD COLUMN IF NOT EXISTS nv_LocationName VARCHAR(200), ADD COLUMN IF NOT EXISTS int_ZoneID INT;
+INSERT INTO tbl_VehiclePlateCountry (nv_VehiclePlateCountry) VALUES ('United Kingdom');
+INSERT INTO tbl_VehiclePlateCategory (nv_VehiclePlateCategory) VALUES ('Private');
+INSERT INTO tbl_VehiclePlateType (nv_VehiclePlateType) VALUES ('Car');
+INSERT INTO tbl_Zone (nv_ZoneName) VALUES ('Zone A');
+UPDATE tbl_Location SET int_ZoneID = 1 WHERE int_LocationID = 1 AND int_ZoneID IS NULL;
 
 -- Ticket-number ranges allocated to a handheld for an attendant.
 CREATE TABLE tbl_TicketRangeAllocation (

@@ -176,19 +176,24 @@ BEGIN
   CALL pay_ChangeBalance(p_ObjectType, p_ObjectID, v_Amount);
 END //
 
--- Moves p_Amount of a suspense-account payment onto a ticket or permit as a payment; 001 when the suspense payment
--- is removed, unknown or has not that much left.
-CREATE PROCEDURE pay_FromSuspense(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_SuspenseID BIGINT, p_Amount DECIMAL(19,4),
-  p_EventID BIGINT, p_AttendantID INT)
+-- 001 when the suspense payment is removed, unknown or has not p_Amount left.
+CREATE PROCEDURE pay_CheckSuspense(p_SuspenseID BIGINT, p_Amount DECIMAL(19,4))
 BEGIN
   DECLARE v_Left DECIMAL(19,4);
-  DECLARE v_PaymentID BIGINT;
-  DECLARE v_Type INT;
-  SELECT mon_Amount - mon_Allocated, int_PaymentTypeID INTO v_Left, v_Type FROM tbl_SuspenseAccount
-  WHERE int_SuspenseID = p_SuspenseID AND bit_Removed = 0;
+  SELECT mon_Amount - mon_Allocated INTO v_Left FROM tbl_SuspenseAccount WHERE int_SuspenseID = p_SuspenseID AND bit_Removed = 0;
   IF v_Left IS NULL OR COALESCE(p_Amount, 0) <= 0 OR p_Amount > v_Left THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
+END //
+
+-- Moves p_Amount of a suspense-account payment onto a ticket or permit as a payment (checked by pay_CheckSuspense).
+CREATE PROCEDURE pay_FromSuspense(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_SuspenseID BIGINT, p_Amount DECIMAL(19,4),
+  p_EventID BIGINT, p_AttendantID INT)
+BEGIN
+  DECLARE v_PaymentID BIGINT;
+  DECLARE v_Type INT;
+  CALL pay_CheckSuspense(p_SuspenseID, p_Amount);
+  SELECT int_PaymentTypeID INTO v_Type FROM tbl_SuspenseAccount WHERE int_SuspenseID = p_SuspenseID;
   UPDATE tbl_SuspenseAccount SET mon_Allocated = mon_Allocated + p_Amount WHERE int_SuspenseID = p_SuspenseID;
   CALL pay_RecordPayment(p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, v_Type, NULL, NULL, NULL, NULL, NULL, NULL, NULL,
     'Suspense', p_SuspenseID, p_Amount, NOW(), v_PaymentID);
@@ -407,6 +412,8 @@ CREATE PROCEDURE GTKT_SP_SuspendedPayment(p_intAttendantID INT, p_intTicketID BI
   p_mon_AmountPaidToDate_Display VARCHAR(20), p_mon_AmountEntered DECIMAL(19,4), p_nvLocaleId VARCHAR(10))
 BEGIN
   DECLARE v_EventID BIGINT;
+  CALL core_CheckStage('Ticket', p_intTicketID, p_intStageID);
+  CALL pay_CheckSuspense(p_intSuspenseID, p_mon_AmountEntered);
   CALL core_Action('Ticket', p_intTicketID, p_intStageID, NULL, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID,
     'Suspended payment', 'Suspended payment associated', NULL, NULL, NULL, v_EventID);
   CALL pay_FromSuspense('Ticket', p_intTicketID, p_intSuspenseID, p_mon_AmountEntered, v_EventID, p_intAttendantID);
@@ -423,6 +430,8 @@ CREATE PROCEDURE GTKT_SP_AssociateSuspendedPaymentForPermit(p_intAttendantID INT
   p_intSourceType INT, p_intOperationID INT, p_intNextStage INT, p_isSaveStage TINYINT)
 BEGIN
   DECLARE v_EventID BIGINT;
+  CALL core_CheckStage('Permit', p_intPermitID, p_intStageID);
+  CALL pay_CheckSuspense(p_intSuspenseID, p_mon_AmountEntered);
   CALL core_Action('Permit', p_intPermitID, p_intStageID, IF(p_isSaveStage = 1, p_intNextStage, NULL), p_intAttendantID, NOW(),
     p_strNotes, p_intReasonID, p_pstrStatus, p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
   CALL pay_FromSuspense('Permit', p_intPermitID, p_intSuspenseID, p_mon_AmountEntered, v_EventID, p_intAttendantID);
@@ -438,13 +447,14 @@ BEGIN
   DECLARE v_EventID BIGINT;
   DECLARE v_PaymentID BIGINT;
   DECLARE v_SuspenseID BIGINT;
+  CALL core_CheckStage('Ticket', p_intObjectId, p_intStageID);
+  IF p_boolIsRefundToSuspense = 1 AND (COALESCE(p_monAmount, 0) <= 0 OR p_monAmount > (SELECT COALESCE(SUM(mon_Amount), 0)
+      FROM tbl_Payment WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = p_intObjectId AND bit_Undone = 0)) THEN
+    SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '110';
+  END IF;
   CALL core_Action('Ticket', p_intObjectId, p_intStageID, NULL, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID,
     'Refund', IF(p_boolIsRefundToSuspense = 1, 'Refund to the suspense account', 'Refund'), NULL, NULL, NULL, v_EventID);
   IF p_boolIsRefundToSuspense = 1 THEN
-    IF COALESCE(p_monAmount, 0) <= 0 OR p_monAmount > (SELECT COALESCE(SUM(mon_Amount), 0) FROM tbl_Payment
-        WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = p_intObjectId AND bit_Undone = 0) THEN
-      SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '110';
-    END IF;
     INSERT INTO tbl_SuspenseAccount (int_OrganisationID, int_EventID, int_AttendantID, dt_DateOfPayment, mon_Amount, nv_ReceiptNumber,
       nv_Reg, nv_PCNNumber, nv_Status)
     SELECT int_OrganisationID, v_EventID, p_intAttendantID, NOW(), p_monAmount, p_nv_PaymentReference, nv_VRM, nv_PCNNumber, 'Refund'
@@ -487,9 +497,10 @@ CREATE PROCEDURE GTKT_SP_UndoPayment(p_intTicketId BIGINT, p_intPaymentID BIGINT
   p_PaymentBalance VARCHAR(20), p_intExitFromReapp INT)
 BEGIN
   DECLARE v_EventID BIGINT;
+  CALL core_CheckStage('Ticket', p_intTicketId, p_intStageId);
+  CALL pay_UndoPayment('Ticket', p_intTicketId, p_intPaymentID);
   CALL core_Action('Ticket', p_intTicketId, p_intStageId, NULL, p_intAttendantID, NOW(), p_strNotes, p_intReasonId, p_pstrStatus,
     p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
-  CALL pay_UndoPayment('Ticket', p_intTicketId, p_intPaymentID);
   SELECT 'Payment undone successfully';
 END //
 
@@ -500,9 +511,10 @@ CREATE PROCEDURE GTKT_SP_UndoPaymentForPermit(p_intPermitId BIGINT, p_intPayment
   p_PaymentBalance VARCHAR(20), p_intExitFromReapp INT, p_bitSaveStage TINYINT)
 BEGIN
   DECLARE v_EventID BIGINT;
+  CALL core_CheckStage('Permit', p_intPermitId, p_intStageId);
+  CALL pay_UndoPayment('Permit', p_intPermitId, p_intPaymentID);
   CALL core_Action('Permit', p_intPermitId, p_intStageId, NULL, p_intAttendantID, NOW(), p_strNotes, p_intReasonId, p_pstrStatus,
     p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
-  CALL pay_UndoPayment('Permit', p_intPermitId, p_intPaymentID);
   SELECT 'Permit payment undone successfully';
 END //
 
@@ -518,6 +530,18 @@ BEGIN
   DECLARE v_Rest VARCHAR(4000) DEFAULT COALESCE(p_strModifiedDates, '');
   DECLARE v_Item VARCHAR(200);
   DECLARE v_Count INT DEFAULT 0;
+  CALL core_CheckStage(v_Type, p_intTicketId, p_intStageId);
+  WHILE v_Rest <> '' DO
+    SET v_Item = SUBSTRING_INDEX(v_Rest, '|', 1);
+    SET v_Rest = IF(LOCATE('|', v_Rest) > 0, SUBSTRING(v_Rest, LOCATE('|', v_Rest) + 1), '');
+    IF NOT EXISTS (SELECT 1 FROM tbl_Payment WHERE v_Type = 'Ticket' AND int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT)
+        AND nv_ObjectType = v_Type AND int_ObjectID = p_intTicketId AND bit_Undone = 0 UNION ALL SELECT 1 FROM tbl_PermitPayment
+        WHERE v_Type = 'Permit' AND int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
+        AND int_ObjectID = p_intTicketId AND bit_Undone = 0) THEN
+      SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
+    END IF;
+  END WHILE;
+  SET v_Rest = COALESCE(p_strModifiedDates, '');
   CALL core_Action(v_Type, p_intTicketId, p_intStageId, NULL, p_intAttendantID, NOW(), p_strNotes, p_intReasonId, p_pstrStatus,
     p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
   WHILE v_Rest <> '' DO
@@ -531,9 +555,6 @@ BEGIN
       UPDATE tbl_Payment SET dt_PaymentDate = CAST(SUBSTRING_INDEX(v_Item, '~', -1) AS DATETIME)
       WHERE int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
         AND int_ObjectID = p_intTicketId AND bit_Undone = 0;
-    END IF;
-    IF ROW_COUNT() = 0 THEN
-      SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
     END IF;
     SET v_Count = v_Count + 1;
   END WHILE;

@@ -20,6 +20,6 @@ echo $! > "$RUN/fastcgi.pid"
 sed -e "s|@RUN@|$RUN|g" -e "s|@SRC@|$ROOT/src|g" run/nginx.conf > "$RUN/nginx.conf"
 nginx -c "$RUN/nginx.conf"
 for i in $(seq 1 120); do
-  curl -s -o /dev/null -m 60 "http://127.0.0.1:8080/ForeignVehicle.asmx?wsdl" && break; sleep 0.5
+  curl -sf -o /dev/null -m 60 "http://127.0.0.1:8080/ForeignVehicle.asmx?wsdl" && break; sleep 0.5
 done
 echo "torriZa is served at http://127.0.0.1:8080/ (stop with: bash run/stop.sh)"

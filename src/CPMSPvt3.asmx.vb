@@ -58,6 +58,7 @@ Public Class CPMSPvt3
             .ResponseCode = response.ResponseCode
             .ResponseLevel = response.ResponseLevel
             .ResponseMessage = response.ResponseMessage
+            .IssuedDate = response.IssuedDate
         End With
 
         Return objMyResponse

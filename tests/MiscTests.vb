@@ -228,15 +228,11 @@ Public Class MiscTests
 
     <Fact>
     Public Sub HandheldQueryNamesTheIdsSent()
-        Dim country = Db.Insert("INSERT INTO tbl_VehiclePlateCountry (nv_VehiclePlateCountry) VALUES ('Ireland')")
-        Dim category = Db.Insert("INSERT INTO tbl_VehiclePlateCategory (nv_VehiclePlateCategory) VALUES ('Private')")
-        Dim type = Db.Insert("INSERT INTO tbl_VehiclePlateType (nv_VehiclePlateType) VALUES ('Car')")
-        Dim zone = Db.Insert("INSERT INTO tbl_Zone (nv_ZoneName) VALUES ('Zone A')")
-        Dim location = Db.Insert("INSERT INTO tbl_Location (nv_LocationName, int_ZoneID) VALUES ('High Street', @p0)", zone)
-        Dim response As HHQueryWSResponse = Soap.Call(GetType(HHQueryWS), "getDataForHandheld", New HHQueryWSRequest With {.countryID = CInt(country),
-            .categoryID = CInt(category), .typeID = CInt(type), .locationID = CInt(location), .attendantID = 1})
+        ' The shipped reference rows alone.
+        Dim response As HHQueryWSResponse = Soap.Call(GetType(HHQueryWS), "getDataForHandheld", New HHQueryWSRequest With {.countryID = 1,
+            .categoryID = 1, .typeID = 1, .locationID = 1, .attendantID = 1})
         Assert.Equal("Success", response.statusMessage)
-        Assert.Equal("Ireland", response.country)
+        Assert.Equal("United Kingdom", response.country)
         Assert.Equal("Car", response.type)
         Assert.Equal("Zone A", response.permitZone)
         Assert.Equal("High Street", response.locationName)

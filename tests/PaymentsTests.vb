@@ -31,6 +31,10 @@ Public Class PaymentsTests
         Return CInt(Db.Scalar("SELECT int_StageID FROM tbl_" & type & " WHERE int_" & type & "ID = @p0", id))
     End Function
 
+    Private Shared Function Events(ByVal type As String, ByVal id As Long) As Integer
+        Return CInt(Db.Scalar("SELECT COUNT(*) FROM tbl_Event WHERE nv_ObjectType = @p0 AND int_ObjectID = @p1", type, id))
+    End Function
+
     Private Shared Function Payments(ByVal type As String, ByVal id As Long) As Integer
         Return CInt(Db.Scalar("SELECT COUNT(*) FROM " & If(type = "Permit", "tbl_PermitPayment", "tbl_Payment") & " WHERE nv_ObjectType = @p0 AND int_ObjectID = @p1 AND bit_Undone = 0", type, id))
     End Function
@@ -190,6 +194,7 @@ Public Class PaymentsTests
             .mon_AmountEntered = 20, .nvLocaleId = "en-GB"})
         Assert.Equal("001", tooMuch.ErrorCode)
         Assert.Equal("WSActionMovedToAnotherState", tooMuch.ErrorMessage)
+        Assert.Equal(1, Events("Ticket", ticket))
     End Sub
 
     Private Shared Function Associate(ByVal permit As Long, ByVal suspense As Long, ByVal nextStage As Integer) As AssociateSuspendedPaymentForPermitResponseInfo
@@ -210,6 +215,11 @@ Public Class PaymentsTests
         Dim notAllowed = Associate(NewPermit(610, 40D), NewSuspense(40D), 612)
         Assert.Equal("100", notAllowed.ErrorCode)
         Assert.StartsWith("This operation is not permitted on this Permit", notAllowed.ErrorMessage)
+        ' Too little left in the suspense payment: the permit neither moves nor gets an event.
+        Dim tooLittle = NewPermit(610, 40D)
+        Assert.Equal("001", Associate(tooLittle, NewSuspense(10D), 611).ErrorCode)
+        Assert.Equal(610, Stage("Permit", tooLittle))
+        Assert.Equal(0, Events("Permit", tooLittle))
     End Sub
 
     Private Shared Function Refund(ByVal ticket As Long, ByVal amount As Double) As RefundPaymentResponseInfo
@@ -229,6 +239,7 @@ Public Class PaymentsTests
         Dim tooMuch = Refund(ticket, 100)
         Assert.Equal("110", tooMuch.ErrorCode)
         Assert.Equal("The operation Refund Payment respect to Suspense Account has been failed.", tooMuch.ErrorMessage)
+        Assert.Equal(1, Events("Ticket", ticket))
     End Sub
 
     Private Shared Function RefundPermit(ByVal permit As Long, ByVal amount As Double) As RefundPermitPaymentResponseInfo
@@ -265,6 +276,7 @@ Public Class PaymentsTests
         Dim again As UndoPaymentResponseInfo = Soap.Call(GetType(UndoPayment), "UndoPayment", request)
         Assert.Equal("50000", again.ErrorCode)
         Assert.Equal("001", again.ErrorMessage)
+        Assert.Equal(1, Events("Ticket", ticket))
     End Sub
 
     <Fact>
@@ -288,10 +300,12 @@ Public Class PaymentsTests
         Dim response As ModifyPaymentDateResponseInfo = Soap.Call(GetType(ModifyPaymentDate), "ModifyPaymentDates", request)
         Assert.Equal("000", response.ErrorCode)
         Assert.Equal(New DateTime(2024, 1, 3, 9, 0, 0), CDate(Db.Scalar("SELECT dt_PaymentDate FROM tbl_Payment WHERE int_PaymentID = @p0", second)))
-        request.strModifiedDates = NewPayment("Ticket", NewTicket(601, 0D), 5D) & "~2024-01-04 09:00:00"
+        request.strModifiedDates = first & "~2024-01-05 09:00:00|" & NewPayment("Ticket", NewTicket(601, 0D), 5D) & "~2024-01-04 09:00:00"
         Dim other As ModifyPaymentDateResponseInfo = Soap.Call(GetType(ModifyPaymentDate), "ModifyPaymentDates", request)
         Assert.Equal("002", other.ErrorCode)
         Assert.Equal("OperationNotpermitted", other.ErrorMessage)
+        Assert.Equal(New DateTime(2024, 1, 2, 9, 0, 0), CDate(Db.Scalar("SELECT dt_PaymentDate FROM tbl_Payment WHERE int_PaymentID = @p0", first)))
+        Assert.Equal(1, Events("Ticket", ticket))
     End Sub
 
     <Fact>
@@ -332,6 +346,11 @@ Public Class PaymentsTests
         Assert.Equal(50D, CDec(Db.Scalar("SELECT mon_QuotedAmount FROM tbl_PaymentRelease WHERE nv_TicketNumber = @p0", number)))
         Dim wrongReg As ValidateTicketResponse = Soap.Call(GetType(ValidateTicket), "ValidateTicket", New ValidateTicketRequest With {.TicketNumber = number, .CarRegistration = "ZZ99ZZZ"})
         Assert.Equal("no", wrongReg.Valid)
+        Dim noPhotoNumber As String = Nothing
+        NewTicket(600, 50D, noPhotoNumber)
+        Dim noPhoto As ValidateTicketResponse = Soap.Call(GetType(ValidateTicket), "ValidateTicket", New ValidateTicketRequest With {.TicketNumber = noPhotoNumber, .CarRegistration = "PY12ABC"})
+        Assert.Equal("yes", noPhoto.Valid)
+        Assert.True(noPhoto.ImageList Is Nothing OrElse noPhoto.ImageList.Count = 0)
 
         ' The charge rose after the quote: the web payment of the quoted 50 is recorded and the rise adjusted away.
         Db.Scalar("UPDATE tbl_Ticket SET mon_Balance = 60 WHERE int_TicketID = @p0", ticket)
@@ -402,6 +421,7 @@ Public Class PaymentsTests
         Dim paid As PayTicketResponse = Soap.Call(GetType(CPMSPvt3), "PayTicket", New PayTicketRequestInfo With {.TicketNumber = number, .PaidAmount = 70,
             .PaymentDate = Now, .ReceiptNumber = "WEB-1"})
         Assert.Equal(100, paid.ResponseCode)
+        Assert.Equal(New DateTime(2024, 3, 1, 10, 0, 0), paid.IssuedDate)
         Assert.Equal("realex", Db.Scalar("SELECT nv_Source FROM tbl_Payment WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", ticket))
         Db.Scalar("UPDATE tbl_Ticket SET int_StageID = 602 WHERE int_TicketID = @p0", ticket)
         Dim closed As PayTicketResponse = Soap.Call(GetType(CPMSPvt3), "PayTicket", New PayTicketRequestInfo With {.TicketNumber = number, .PaidAmount = 1,

@@ -211,7 +211,8 @@ Namespace BO
 
                             strImageUrls = strImageUrls & dr("int_PictureID").ToString
 
-                            objResponse.ImageList.Add(strImageUrls)
+                            ' A ticket without photos comes as one row with no picture id: no URL.
+                            If Not IsDBNull(dr("int_PictureID")) Then objResponse.ImageList.Add(strImageUrls)
 
                         Loop While dr.Read
 
