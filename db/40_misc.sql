@@ -126,19 +126,6 @@ CREATE TABLE tbl_ReportEvent (
   dt_Created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
--- Payments reported by the parking (pay and display) machines, read by the PMS feed in id order.
-CREATE TABLE tbl_ParkingPayment (
-  int_PaymentID BIGINT AUTO_INCREMENT PRIMARY KEY,
-  int_PaymentTypeID INT NOT NULL DEFAULT 0,
-  dt_PaymentDate DATETIME,
-  dt_InsertDateAndTime DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
-  mon_PaymentTotal DECIMAL(19,4),
-  nv_CardNumber VARCHAR(50),
-  int_SourceType INT,
-  int_CardTypeID INT,
-  nv_Location VARCHAR(200)
-);
-
 DELIMITER //
 
 -- A ticket action: tkt_Check with the caller's codes, then core_Action moves the ticket to p_NextStageID when given (100 when
@@ -663,12 +650,22 @@ BEGIN
   FROM tbl_Ticket WHERE dt_Issued >= p_dtFrom AND dt_Issued < p_dtTo + INTERVAL 1 DAY;
 END //
 
--- The next p_noRecords parking-machine payments after payment p_paymentID.
+-- The next p_noRecords payments of tickets (source type 0) and permits (1) after payment p_paymentID, in id order (the
+-- two payment tables share the ids of seq_PaymentID), with the place of the ticket or permit.
 CREATE PROCEDURE GTKT_SP_GetPaymentEvents(p_paymentID BIGINT, p_noRecords INT)
 BEGIN
-  SELECT int_PaymentID, int_PaymentTypeID AS PaymentTypeID, dt_PaymentDate, dt_InsertDateAndTime, mon_PaymentTotal,
-    nv_CardNumber AS CardNumber, int_SourceType, int_CardTypeID AS CardTypeID, nv_Location AS Location
-  FROM tbl_ParkingPayment WHERE int_PaymentID > COALESCE(p_paymentID, 0) ORDER BY int_PaymentID LIMIT p_noRecords;
+  SELECT * FROM (
+    SELECT p.int_PaymentID, COALESCE(p.int_PaymentTypeID, 0) AS PaymentTypeID, p.dt_PaymentDate, p.dt_Created AS dt_InsertDateAndTime,
+      p.mon_Amount AS mon_PaymentTotal, p.nv_CardNumber AS CardNumber, 0 AS int_SourceType, p.int_CardTypeID AS CardTypeID,
+      l.nv_LocationName AS Location
+    FROM tbl_Payment p JOIN tbl_Ticket t ON t.int_TicketID = p.int_ObjectID LEFT JOIN tbl_Location l ON l.int_LocationID = t.int_LocationID
+    WHERE p.nv_ObjectType = 'Ticket' AND p.int_PaymentID > COALESCE(p_paymentID, 0)
+    UNION ALL
+    SELECT p.int_PaymentID, COALESCE(p.int_PaymentTypeID, 0), p.dt_PaymentDate, p.dt_Created, p.mon_Amount, p.nv_CardNumber, 1,
+      p.int_CardTypeID, l.nv_LocationName
+    FROM tbl_PermitPayment p JOIN tbl_Permit m ON m.int_PermitID = p.int_ObjectID LEFT JOIN tbl_Location l ON l.int_LocationID = m.int_LocationID
+    WHERE p.nv_ObjectType = 'Permit' AND p.int_PaymentID > COALESCE(p_paymentID, 0)
+  ) e ORDER BY int_PaymentID LIMIT p_noRecords;
 END //
 
 DELIMITER ;

@@ -29,9 +29,11 @@ CREATE TABLE tbl_PaymentProcessor (
 );
 
 -- Payments (and refunds/reversals as negative amounts) of tickets; nv_Source says where one came from. Permits' payments
--- are in tbl_PermitPayment (db/70_permits.sql), which the procedures here use for permits.
+-- are in tbl_PermitPayment (db/70_permits.sql), which the procedures here use for permits. The two take their ids from
+-- one sequence, so that the payment feed (GTKT_SP_GetPaymentEvents) reads them in one order.
+CREATE SEQUENCE seq_PaymentID;
 CREATE TABLE tbl_Payment (
-  int_PaymentID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  int_PaymentID BIGINT NOT NULL DEFAULT NEXT VALUE FOR seq_PaymentID PRIMARY KEY,
   nv_ObjectType VARCHAR(50) NOT NULL,
   int_ObjectID BIGINT NOT NULL,
   int_EventID BIGINT,
@@ -152,7 +154,7 @@ BEGIN
       IF(p_CardNumber IS NULL, NULL, RIGHT(p_CardNumber, 4)), p_ReceiptNumber, p_ChequeNumber, p_PayeeName, p_AuthCode, p_TRef,
       p_Source, p_SuspenseID, COALESCE(p_Amount, 0), COALESCE(p_PaymentDate, NOW()));
   END IF;
-  SET p_PaymentID = LAST_INSERT_ID();
+  SET p_PaymentID = PREVIOUS VALUE FOR seq_PaymentID;
   CALL pay_ChangeBalance(p_ObjectType, p_ObjectID, -COALESCE(p_Amount, 0));
 END //
 

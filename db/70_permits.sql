@@ -72,7 +72,7 @@ CREATE TABLE tbl_PermitGracePeriod (
 
 -- Payments of permits, scratch-card sales, prepay and recharge cards (nv_ObjectType names the object).
 CREATE TABLE tbl_PermitPayment (
-  int_PaymentID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  int_PaymentID BIGINT NOT NULL DEFAULT NEXT VALUE FOR seq_PaymentID PRIMARY KEY,
   nv_ObjectType VARCHAR(50) NOT NULL,
   int_ObjectID BIGINT NOT NULL,
   int_EventID BIGINT,
@@ -87,7 +87,8 @@ CREATE TABLE tbl_PermitPayment (
   nv_TRef VARCHAR(50),
   mon_Amount DECIMAL(19,4) NOT NULL DEFAULT 0,
   dt_PaymentDate DATETIME,
-  bit_Undone TINYINT NOT NULL DEFAULT 0
+  bit_Undone TINYINT NOT NULL DEFAULT 0,
+  dt_Created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
 CREATE TABLE tbl_ScratchCardType (
@@ -229,7 +230,7 @@ BEGIN
     nv_CardNumber, nv_ChequeNumber, nv_ReceiptNumber, nv_PayeeName, nv_AuthCode, nv_TRef, mon_Amount, dt_PaymentDate)
   VALUES (p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, p_PaymentTypeID, NULLIF(p_CardTypeID, 0), p_CardNumber,
     p_ChequeNumber, p_ReceiptNumber, p_PayeeName, p_AuthCode, p_TRef, COALESCE(p_Amount, 0), COALESCE(p_PaymentDate, NOW()));
-  SET p_PaymentID = LAST_INSERT_ID();
+  SET p_PaymentID = PREVIOUS VALUE FOR seq_PaymentID;
 END //
 
 -- 001: the permit number is taken by another permit.

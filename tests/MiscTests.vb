@@ -574,19 +574,6 @@ Public Class MiscTests
     End Sub
 
     <Fact>
-    Public Sub GetParkingEventsReadsThePaymentsAfterTheOneGiven()
-        Dim first = Db.Insert("INSERT INTO tbl_ParkingPayment (int_PaymentTypeID, dt_PaymentDate, mon_PaymentTotal, nv_CardNumber, int_SourceType, int_CardTypeID, nv_Location) VALUES (2, NOW(), 3.5, '4111', 1, 1, 'Car park 1')")
-        Db.Insert("INSERT INTO tbl_ParkingPayment (int_PaymentTypeID, mon_PaymentTotal, nv_Location) VALUES (1, 1.2, 'Car park 2')")
-        Dim events As ParkingEvent() = Soap.Call(GetType(PSService), "GetParkingEvents", CULng(first - 1), 2)
-        Assert.Equal(2, events.Length)
-        Assert.Equal(CULng(first), events(0).eventId)
-        Assert.Equal(PaymentTypes.CreditCard, events(0).paymentType)
-        Assert.Equal(CreditCardTypes.Visa, events(0).creditCardType)
-        Assert.Equal(3.5D, events(0).paymentAmount)
-        Assert.Equal("Car park 2", events(1).location)
-    End Sub
-
-    <Fact>
     Public Sub ParkingMachineStubsAnswerWithNothing()
         Assert.Null(Soap.Call(GetType(PSService), "GetParkingSubsystems"))
         Assert.Null(Soap.Call(GetType(PSService), "GetCollectionData", 1UL, 5))

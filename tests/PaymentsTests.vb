@@ -16,7 +16,7 @@ Public Class PaymentsTests
     End Function
 
     Private Shared Function NewPayment(ByVal type As String, ByVal id As Long, ByVal amount As Decimal, Optional ByVal receipt As String = Nothing) As Long
-        Return Db.Insert("INSERT INTO " & If(type = "Permit", "tbl_PermitPayment", "tbl_Payment") & " (nv_ObjectType, int_ObjectID, mon_Amount, nv_ReceiptNumber, dt_PaymentDate) VALUES (@p0, @p1, @p2, @p3, NOW())", type, id, amount, receipt)
+        Return CLng(Db.Scalar("INSERT INTO " & If(type = "Permit", "tbl_PermitPayment", "tbl_Payment") & " (nv_ObjectType, int_ObjectID, mon_Amount, nv_ReceiptNumber, dt_PaymentDate) VALUES (@p0, @p1, @p2, @p3, NOW()); SELECT PREVIOUS VALUE FOR seq_PaymentID", type, id, amount, receipt))
     End Function
 
     Private Shared Function NewSuspense(ByVal amount As Decimal) As Long
@@ -61,6 +61,28 @@ Public Class PaymentsTests
         Assert.Equal(0D, Balance("Ticket", ticket))
         Assert.Equal(601, Stage("Ticket", ticket))
         Assert.Equal("R-" & ticket, Db.Scalar("SELECT nv_ReceiptNumber FROM tbl_Payment WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", ticket))
+    End Sub
+
+    <Fact>
+    Public Sub TheParkingFeedReadsTicketAndPermitPaymentsAfterTheOneGiven()
+        Dim ticket = NewTicket(600, 70D)
+        Db.Scalar("UPDATE tbl_Ticket SET int_LocationID = 1 WHERE int_TicketID = @p0", ticket)
+        Assert.Equal("000", Pay(ticket, 600, 70D, 70D).ErrorCode)
+        Dim request = PermitsTests.CashPayment(NewPermit(610, 40D), 610, 40D)
+        request.intNextStage = 611
+        Assert.Equal("000", CType(Soap.Call(GetType(PayPermit), "payPermit", request), payPermitResponseInfo).ErrorCode)
+        Dim first = CLng(Db.Scalar("SELECT int_PaymentID FROM tbl_Payment WHERE int_ObjectID = @p0", ticket))
+        Dim events As ParkingEvent() = Soap.Call(GetType(PSService), "GetParkingEvents", CULng(first - 1), 5)
+        Assert.Equal(2, events.Length)
+        Assert.Equal(CULng(first), events(0).eventId)
+        Assert.Equal(PaymentTypes.Cash, events(0).paymentType)
+        Assert.Equal(70D, events(0).paymentAmount)
+        Assert.Equal("High Street", events(0).location)
+        Assert.Equal(0, events(0).sourceType)
+        Assert.Equal(40D, events(1).paymentAmount)
+        Assert.Equal(1, events(1).sourceType)
+        Assert.Equal(1, CType(Soap.Call(GetType(PSService), "GetParkingEvents", CULng(first - 1), 1), ParkingEvent()).Length)
+        Assert.Equal(events(1).eventId, CType(Soap.Call(GetType(PSService), "GetParkingEvents", CULng(first), 5), ParkingEvent())(0).eventId)
     End Sub
 
     <Fact>

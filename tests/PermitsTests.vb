@@ -294,7 +294,7 @@ Public Class PermitsTests
         Assert.Equal("WSActionNotPermitted", finished.ErrorMessage)
     End Sub
 
-    Private Shared Function CashPayment(ByVal id As Long, ByVal stage As Integer, ByVal amount As Decimal) As payPermitRequestInfo
+    Friend Shared Function CashPayment(ByVal id As Long, ByVal stage As Integer, ByVal amount As Decimal) As payPermitRequestInfo
         Return New payPermitRequestInfo With {.intPermitID = CInt(id), .intAttendantID = 1, .dtEventDateTime = Now, .intStageID = stage, .intPaymentTypeID = 1,
             .ntxtEventNotes = "", .nvCardNumber = "", .nvCardExpiryMonth = "", .nvCardExpiryYear = "", .nvCardPin = "", .nvCardSecurityNumber = "",
             .nvReceiptNumber = "R1", .nvChequeNumber = "", .nvContactName = "", .nvPayeeName = "Ann", .nvPayeeAddress = "", .nvVoucherSerialNo = "",
