@@ -839,7 +839,8 @@ BEGIN
 END //
 
 -- Edits a ticket: 'editTicketTopPane' (numbers, registration, assignee), 'editTicketDetails' (tax, refund,
--- write-off, driver, case) or 'editTicket' (all). 001: another ticket has the PCN or warning notice number;
+-- write-off, driver, case), 'editTicketOverview' (vehicle, place, offence, handheld, charges, owner) or 'editTicket'
+-- (all). 001: another ticket has the PCN or warning notice number, or (overview) the handheld is not known;
 -- 002: no such ticket or it is cancelled. With no operation there is nothing to edit.
 CREATE PROCEDURE GTKT_SP_EditTicket(p_strOperation VARCHAR(100), p_int_TicketID BIGINT, p_nv_WarningNoticeNumber VARCHAR(20),
   p_nv_TicketNumber VARCHAR(20), p_nv_Reg VARCHAR(20), p_int_UserAssignedTo INT, p_int_OrganisationID INT, p_nv_Make VARCHAR(50),
@@ -854,7 +855,11 @@ CREATE PROCEDURE GTKT_SP_EditTicket(p_strOperation VARCHAR(100), p_int_TicketID 
   p_bit_IsPaid BIT, p_nv_VehicleDriverName VARCHAR(100), p_nv_VehicleDriverAddr1 VARCHAR(100), p_nv_VehicleDriverAddr2 VARCHAR(100),
   p_nv_VehicleDriverAddr3 VARCHAR(100), p_nv_VehicleDriverAddr4 VARCHAR(100), p_nv_VehicleDriverAddr5 VARCHAR(100),
   p_nv_VehicleDriverPostCode VARCHAR(100), p_nv_VehicleDriverCountry VARCHAR(100), p_int_HearingTypeID INT,
-  p_dt_EvidenceSubmitBy DATETIME)
+  p_dt_EvidenceSubmitBy DATETIME, p_bit_TaxDisplayed BIT, p_nv_HandHeldID VARCHAR(50), p_mon_ContraventionCost DECIMAL(19,4),
+  p_mon_AdditionalCharge DECIMAL(19,4), p_mon_BalanceOutstanding DECIMAL(19,4), p_nv_VehicleOwnerName VARCHAR(100),
+  p_nv_VehicleOwnerAddr1 VARCHAR(100), p_nv_VehicleOwnerAddr2 VARCHAR(100), p_nv_VehicleOwnerAddr3 VARCHAR(100),
+  p_nv_VehicleOwnerAddr4 VARCHAR(100), p_nv_VehicleOwnerAddr5 VARCHAR(100), p_nv_VehicleOwnerPostCode VARCHAR(100),
+  p_nv_VehicleOwnerCountry VARCHAR(100))
 BEGIN
   DECLARE v_EventID BIGINT;
   DECLARE v_Stage INT;
@@ -893,6 +898,22 @@ BEGIN
       CALL tkt_SetAddress(p_int_TicketID, 2, p_nv_VehicleDriverName, p_nv_VehicleDriverAddr1, p_nv_VehicleDriverAddr2,
         p_nv_VehicleDriverAddr3, p_nv_VehicleDriverAddr4, p_nv_VehicleDriverAddr5, p_nv_VehicleDriverPostCode,
         p_nv_VehicleDriverCountry, NULL);
+    ELSEIF p_strOperation = 'editTicketOverview' THEN
+      IF COALESCE(p_nv_HandHeldID, '') <> '' AND NOT EXISTS (SELECT 1 FROM tbl_HandHeld WHERE nv_HandHeldID = p_nv_HandHeldID) THEN
+        SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
+      END IF;
+      UPDATE tbl_Ticket SET nv_Make = p_nv_Make, nv_Model = p_nv_Model, nv_Colour = p_nv_Colour,
+        int_AttendantID = COALESCE(p_int_AttendantID, int_AttendantID), int_LocationID = p_int_LocationID,
+        int_ContraventionID = p_int_ContraventionID, nv_SpecialIndicator = p_nv_SpecialIndicator, int_Priority = p_int_Priority,
+        dt_Issued = COALESCE(p_dt_DateandTimeIssued, dt_Issued), nv_BitValues = p_nv_BitValues, nv_ValvePosition = p_nv_ValvePosition,
+        nv_AffixedVehicle = p_nv_AffixedVehicle, dt_ObservedFrom = p_dt_ObservedFrom, int_ObservedMinutes = p_int_ObservedMinutes,
+        bit_TaxDisplayed = COALESCE(p_bit_TaxDisplayed, 0), nv_HandHeldID = p_nv_HandHeldID,
+        mon_Amount = COALESCE(p_mon_ContraventionCost + COALESCE(p_mon_AdditionalCharge, 0), mon_Amount),
+        mon_Balance = COALESCE(p_mon_BalanceOutstanding, mon_Balance), int_AssignedTo = NULLIF(p_int_UserAssignedTo, 0)
+      WHERE int_TicketID = p_int_TicketID;
+      CALL tkt_SetAddress(p_int_TicketID, 1, p_nv_VehicleOwnerName, p_nv_VehicleOwnerAddr1, p_nv_VehicleOwnerAddr2,
+        p_nv_VehicleOwnerAddr3, p_nv_VehicleOwnerAddr4, p_nv_VehicleOwnerAddr5, p_nv_VehicleOwnerPostCode,
+        p_nv_VehicleOwnerCountry, p_int_AttendantID);
     END IF;
     CALL core_RecordEvent('Ticket', p_int_TicketID, p_int_AttendantID, NULL, v_Stage, v_Stage, NULL, 'PCN edited',
       COALESCE(p_nvUpdateTab, p_strOperation), NULL, NULL, NULL, p_ntxt_Notes, v_EventID);

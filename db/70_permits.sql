@@ -438,8 +438,9 @@ BEGIN
   SELECT 'Permit reissued successfully';
 END //
 
--- Renews a permit to the dates given and charges its type's renewal cost. 001: the permit is cancelled or in a
--- finish state; 100: the new stage is not allowed.
+-- Renews a permit to the dates given and charges its type's renewal cost. A renewal to 'renewed' (114, 115) of a type
+-- that takes payment waits at 'renewal payment due' (105), from which the payment moves it on. 001: the permit is
+-- cancelled or in a finish state; 100: the new stage is not allowed.
 CREATE PROCEDURE GTKT_SP_PermitRenew(p_intPermitID INT, p_intAttendantID INT, p_dtIssueDate DATETIME, p_dtValidUntil DATETIME,
   p_dtDOA DATETIME, p_strNotes TEXT, p_strEventNotes VARCHAR(2000), p_intNewStageID INT, p_intReasonID INT,
   p_boolIsSaveStage TINYINT, p_pstrStatus VARCHAR(20), p_pstrDescCol VARCHAR(50), p_pintEventDescID INT, p_pintEventTypeID INT,
@@ -447,12 +448,15 @@ CREATE PROCEDURE GTKT_SP_PermitRenew(p_intPermitID INT, p_intAttendantID INT, p_
 BEGIN
   DECLARE v_Stage INT;
   DECLARE v_EventID BIGINT;
-  SELECT IF(p.bit_Cancelled OR s.bit_FinishState, NULL, p.int_StageID) INTO v_Stage
-  FROM tbl_Permit p LEFT JOIN tbl_Stage s ON s.int_StageID = p.int_StageID WHERE p.int_PermitID = p_intPermitID;
+  DECLARE v_TakesPayment TINYINT;
+  SELECT IF(p.bit_Cancelled OR s.bit_FinishState, NULL, p.int_StageID), COALESCE(t.bit_ProcessPayment, 0) INTO v_Stage, v_TakesPayment
+  FROM tbl_Permit p LEFT JOIN tbl_Stage s ON s.int_StageID = p.int_StageID LEFT JOIN tbl_PermitType t ON t.int_PermitTypeID = p.int_PermitTypeID
+  WHERE p.int_PermitID = p_intPermitID;
   IF v_Stage IS NULL THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
-  CALL core_Action('Permit', p_intPermitID, v_Stage, IF(p_boolIsSaveStage, p_intNewStageID, NULL), p_intAttendantID, NOW(),
+  CALL core_Action('Permit', p_intPermitID, v_Stage,
+    IF(p_boolIsSaveStage, IF(v_TakesPayment = 1 AND p_intNewStageID IN (114, 115), 105, p_intNewStageID), NULL), p_intAttendantID, NOW(),
     p_strEventNotes, p_intReasonID, p_pstrStatus, p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
   UPDATE tbl_Permit p LEFT JOIN tbl_PermitType t ON t.int_PermitTypeID = p.int_PermitTypeID
   SET p.dt_Start = p_dtIssueDate, p.dt_End = p_dtValidUntil, p.dt_DOA = COALESCE(p_dtDOA, p.dt_DOA),

@@ -196,17 +196,15 @@ Public Class PermitsTests
     End Sub
 
     <Fact>
-    Public Sub RenewPermitCPMLeavesNothingChangedWhenAStepFails()
-        ' Paying the fee exactly adds no admin fee, so the permit is renewed (114) but not in the payment stage 105 that
-        ' the payment expects: the payment fails with 001 and the renewal is rolled back with it.
+    Public Sub RenewPermitCPMTakesTheExactFee()
+        ' No admin fee: the renewal waits at 'renewal payment due' (105) and the payment moves it to 'renewed' (114).
         Dim number = NewNumber()
         Dim id = NewPermit(701, Today.AddDays(10), number:=number)
         Dim response As RenewPermitResponse = Soap.Call(GetType(CPMSWSTest), "RenewPermitTest", number, Now.AddMinutes(-1), "T5", 50D)
-        Assert.Equal("600", response.ResponseCode)
-        Assert.Equal(701, CInt(PermitValue("int_StageID", id)))
-        Assert.Equal(Today.AddDays(10), CDate(PermitValue("dt_End", id)))
+        Assert.Equal("000", response.ResponseCode)
+        Assert.Equal(114, CInt(PermitValue("int_StageID", id)))
         Assert.Equal(0D, CDec(PermitValue("mon_Balance", id)))
-        Assert.Equal(0L, Convert.ToInt64(Db.Scalar("SELECT COUNT(*) FROM tbl_Event WHERE nv_ObjectType = 'Permit' AND int_ObjectID = @p0", id)))
+        Assert.Equal(50D, CDec(Db.Scalar("SELECT mon_Amount FROM tbl_PermitPayment WHERE nv_ObjectType = 'Permit' AND int_ObjectID = @p0", id)))
 
         Dim missing As RenewPermitResponse = Soap.Call(GetType(CPMSWSTest), "RenewPermitTest", NewNumber(), Now.AddMinutes(-1), "T6", 50D)
         Assert.Equal("601", missing.ResponseCode)
@@ -266,7 +264,8 @@ Public Class PermitsTests
             .dtDOA = Today, .strEventNotes = "renewed", .intNewStageId = 114, .boolIsSaveStage = True, .pstrStatus = "Open", .pstrDescCol = "RenewPermit", .nvLocaleID = "en"}
         Dim response As RenewPermitResponseInfo = Soap.Call(GetType(RenewPermit), "RenewPermit", request)
         Assert.Equal("000", response.ErrorCode)
-        Assert.Equal(114, CInt(PermitValue("int_StageID", id)))
+        ' The resident permit's type takes payment: renewed, it waits at 'renewal payment due'.
+        Assert.Equal(105, CInt(PermitValue("int_StageID", id)))
         Assert.Equal(Today.AddYears(1), CDate(PermitValue("dt_End", id)))
         Assert.Equal(50D, CDec(PermitValue("mon_Balance", id)))
 

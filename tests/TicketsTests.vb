@@ -263,11 +263,20 @@ Public Class TicketsTests
         Check(Soap.Call(GetType(EditTicket), "EditAllTicketDetails", request), "000", "Ticket details updated successfully.")
         Assert.Equal("Audi", Col(ticket, "nv_Make"))
 
-        ' The overview sends no parameters, so there is nothing to change.
+        request = Edit("EditTicketOverview", ticket)
+        request.nvMake = "Skoda" : request.nvHandHeld = "HH001" : request.monContraventionCost = 50D : request.monAdditionalCharge = 10D
+        request.monBalanceOutstanding = 60D : request.nvVehicleOwnerName = "Otto Owner" : request.nvVehicleOwnerAddr1 = "2 High St"
         Check(Soap.Call(GetType(EditTicket), "EditTicketOverview", request), "000", "PCN details updated successfully.")
+        Assert.Equal("Skoda", Col(ticket, "nv_Make"))
+        Assert.Equal("HH001", Col(ticket, "nv_HandHeldID"))
+        Assert.Equal(60D, CDec(Col(ticket, "mon_Amount")))
+        Assert.Equal(60D, CDec(Col(ticket, "mon_Balance")))
+        Assert.Equal("Otto Owner", Contact("Ticket", ticket, 1, "nv_ContactName"))
+        request.nvHandHeld = "HH-UNKNOWN"
+        Check(Soap.Call(GetType(EditTicket), "EditTicketOverview", request), "003")
 
         Dim other = Edit("EditTicketTopPane", NewTicket(100))
-        other.nvTicketNumber = request.nvTicketNumber
+        other.nvTicketNumber = CStr(Col(ticket, "nv_PCNNumber"))
         Check(Soap.Call(GetType(EditTicket), "EditTicketTopPane", other), "001")
         Db.Scalar("UPDATE tbl_Ticket SET bit_Cancelled = 1 WHERE int_TicketID = @p0", ticket)
         Check(Soap.Call(GetType(EditTicket), "EditTicketDetails", Edit("EditTicketDetails", ticket)), "002")

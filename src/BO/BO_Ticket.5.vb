@@ -276,6 +276,67 @@ Partial Public Class BO_Ticket
     Public Sub editTicketOverview()
         Dim arParams(29) As System.Data.SqlClient.SqlParameter
 
+        arParams(0) = New System.Data.SqlClient.SqlParameter("@strOperation", SqlDbType.NVarChar, 100)
+        arParams(0).Value = "editTicketOverview"
+        arParams(1) = New System.Data.SqlClient.SqlParameter("@int_TicketID", SqlDbType.BigInt)
+        arParams(1).Value = _editRequestInfo.intTicketID
+        arParams(2) = New System.Data.SqlClient.SqlParameter("@nv_Make", SqlDbType.NVarChar, 50)
+        arParams(2).Value = IIf(_editRequestInfo.nvMake = String.Empty, Convert.DBNull, _editRequestInfo.nvMake)
+        arParams(3) = New System.Data.SqlClient.SqlParameter("@nv_Model", SqlDbType.NVarChar, 50)
+        arParams(3).Value = IIf(_editRequestInfo.nvModel = String.Empty, Convert.DBNull, _editRequestInfo.nvModel)
+        arParams(4) = New System.Data.SqlClient.SqlParameter("@nv_Colour", SqlDbType.NVarChar, 20)
+        arParams(4).Value = IIf(_editRequestInfo.nvColour = String.Empty, Convert.DBNull, _editRequestInfo.nvColour)
+        arParams(5) = New System.Data.SqlClient.SqlParameter("@int_AttendantID", SqlDbType.Int)
+        arParams(5).Value = _editRequestInfo.intAttendantId
+        arParams(6) = New System.Data.SqlClient.SqlParameter("@int_LocationID", SqlDbType.Int)
+        arParams(6).Value = _editRequestInfo.intLocationId
+        arParams(7) = New System.Data.SqlClient.SqlParameter("@int_ContraventionID", SqlDbType.Int)
+        arParams(7).Value = _editRequestInfo.intContraventionId
+        arParams(8) = New System.Data.SqlClient.SqlParameter("@nv_SpecialIndicator", SqlDbType.NVarChar, 50)
+        arParams(8).Value = IIf(_editRequestInfo.nvSpecialIndicator = String.Empty, Convert.DBNull, _editRequestInfo.nvSpecialIndicator)
+        arParams(9) = New System.Data.SqlClient.SqlParameter("@int_Priority", SqlDbType.Int)
+        arParams(9).Value = IIf(_editRequestInfo.intPriority.HasValue, _editRequestInfo.intPriority, Convert.DBNull)
+        arParams(10) = New System.Data.SqlClient.SqlParameter("@dt_DateandTimeIssued", SqlDbType.DateTime)
+        arParams(10).Value = _editRequestInfo.dtDateandTimeIssued
+        arParams(11) = New System.Data.SqlClient.SqlParameter("@nv_BitValues", SqlDbType.NVarChar, 8)
+        arParams(11).Value = IIf(_editRequestInfo.nvBitValues = String.Empty, Convert.DBNull, _editRequestInfo.nvBitValues)
+        arParams(12) = New System.Data.SqlClient.SqlParameter("@nv_ValvePosition", SqlDbType.NVarChar, 50)
+        arParams(12).Value = IIf(_editRequestInfo.nvValvePosition = String.Empty, Convert.DBNull, _editRequestInfo.nvValvePosition)
+        arParams(13) = New System.Data.SqlClient.SqlParameter("@nv_AffixedVehicle", SqlDbType.NVarChar, 50)
+        arParams(13).Value = IIf(_editRequestInfo.nvAffixedVehicle = String.Empty, Convert.DBNull, _editRequestInfo.nvAffixedVehicle)
+        arParams(14) = New System.Data.SqlClient.SqlParameter("@dt_ObservedFrom", SqlDbType.DateTime)
+        arParams(14).Value = _editRequestInfo.dtObservedFrom
+        arParams(15) = New System.Data.SqlClient.SqlParameter("@int_ObservedMinutes", SqlDbType.Int)
+        arParams(15).Value = IIf(_editRequestInfo.intObservedMinutes = 0, Convert.DBNull, _editRequestInfo.intObservedMinutes)
+        arParams(16) = New System.Data.SqlClient.SqlParameter("@bit_TaxDisplayed", SqlDbType.Bit)
+        arParams(16).Value = _editRequestInfo.boolTaxDisplayed
+        arParams(17) = New System.Data.SqlClient.SqlParameter("@nv_HandHeldID", SqlDbType.NVarChar, 50)
+        arParams(17).Value = IIf(_editRequestInfo.nvHandHeld = String.Empty, Convert.DBNull, _editRequestInfo.nvHandHeld)
+        arParams(18) = New System.Data.SqlClient.SqlParameter("@mon_ContraventionCost", SqlDbType.Money)
+        arParams(18).Value = _editRequestInfo.monContraventionCost
+        arParams(19) = New System.Data.SqlClient.SqlParameter("@mon_AdditionalCharge", SqlDbType.Money)
+        arParams(19).Value = _editRequestInfo.monAdditionalCharge
+        arParams(20) = New System.Data.SqlClient.SqlParameter("@mon_BalanceOutstanding", SqlDbType.Money)
+        arParams(20).Value = _editRequestInfo.monBalanceOutstanding
+        arParams(21) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerName", SqlDbType.NVarChar, 100)
+        arParams(21).Value = IIf(_editRequestInfo.nvVehicleOwnerName = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerName)
+        arParams(22) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerAddr1", SqlDbType.NVarChar, 100)
+        arParams(22).Value = IIf(_editRequestInfo.nvVehicleOwnerAddr1 = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerAddr1)
+        arParams(23) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerAddr2", SqlDbType.NVarChar, 100)
+        arParams(23).Value = IIf(_editRequestInfo.nvVehicleOwnerAddr2 = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerAddr2)
+        arParams(24) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerAddr3", SqlDbType.NVarChar, 100)
+        arParams(24).Value = IIf(_editRequestInfo.nvVehicleOwnerAddr3 = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerAddr3)
+        arParams(25) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerAddr4", SqlDbType.NVarChar, 100)
+        arParams(25).Value = IIf(_editRequestInfo.nvVehicleOwnerAddr4 = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerAddr4)
+        arParams(26) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerAddr5", SqlDbType.NVarChar, 100)
+        arParams(26).Value = IIf(_editRequestInfo.nvVehicleOwnerAddr5 = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerAddr5)
+        arParams(27) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerPostCode", SqlDbType.NVarChar, 100)
+        arParams(27).Value = IIf(_editRequestInfo.nvVehicleOwnerPostCode = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerPostCode)
+        arParams(28) = New System.Data.SqlClient.SqlParameter("@nv_VehicleOwnerCountry", SqlDbType.NVarChar, 100)
+        arParams(28).Value = IIf(_editRequestInfo.nvVehicleOwnerCountry = String.Empty, Convert.DBNull, _editRequestInfo.nvVehicleOwnerCountry)
+        arParams(29) = New System.Data.SqlClient.SqlParameter("@int_UserAssignedTo", SqlDbType.Int)
+        arParams(29).Value = _editRequestInfo.intUserAssignedTo
+
         Try
             SqlHelper.ExecuteNonquery(BO_Common.strConnStr, CommandType.StoredProcedure, "[DBO].[GTKT_SP_EditTicket]", arParams)
             _editResponseInfo.ErrorCode = "000"
