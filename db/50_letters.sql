@@ -3,46 +3,40 @@
 -- move their tickets or permits on; the automated printer configuration and the print-job monitor of those runs.
 USE torriza_council;
 
--- Stages 500..599. 500: a ticket waiting for a mail merge; 501..557: the ticket printed by each mail merge;
--- 590..592: a permit waiting for a letter, its issue letter printed, a letter sent; 596: a ticket letter sent.
+-- Stages 504..591: a ticket or permit whose letter was printed by a mail merge that has no stage of its own in the
+-- life cycle (see tbl_MailMergeType and the stages the merges take below); a printed stage that follows a finish
+-- stage is one too.
 INSERT INTO tbl_Stage (int_StageID, nv_StageName, nv_ObjectType, bit_FinishState) VALUES
-  (500, 'Awaiting mail merge', 'Ticket', 0),
-  (501, 'Notice to owner printed', 'Ticket', 0),
-  (502, 'Charge certificate printed', 'Ticket', 0),
-  (503, 'Debt registration printed', 'Ticket', 0),
   (504, 'CCA TEC out printed', 'Ticket', 0),
   (505, 'WOE TEC out printed', 'Ticket', 0),
   (506, 'Application for warrant printed', 'Ticket', 0),
   (507, 'Order for recovery printed', 'Ticket', 0),
   (508, 'Warrant of execution printed', 'Ticket', 0),
   (509, 'Bailiff instruction printed', 'Ticket', 0),
-  (510, 'Appeal acceptance printed', 'Ticket', 0),
+  (510, 'Appeal acceptance printed', 'Ticket', 1),
   (511, 'Appeal rejection printed', 'Ticket', 0),
   (512, 'Notice of acceptance printed', 'Ticket', 0),
   (513, 'Notice of rejection printed', 'Ticket', 0),
   (514, 'Evidence pack printed', 'Ticket', 0),
-  (515, 'TEC acceptance printed', 'Ticket', 0),
+  (515, 'TEC acceptance printed', 'Ticket', 1),
   (516, 'TEC rejection printed', 'Ticket', 0),
-  (517, 'TEC stat dec acceptance printed', 'Ticket', 0),
+  (517, 'TEC stat dec acceptance printed', 'Ticket', 1),
   (518, 'TEC stat dec rejection printed', 'Ticket', 0),
   (519, '1984 NTO printed', 'Ticket', 0),
   (520, '1984 NTO reminder printed', 'Ticket', 0),
   (521, '1984 NIP printed', 'Ticket', 0),
   (522, 'CCTV PCN printed', 'Ticket', 0),
-  (523, 'Notice to owner printed (TMA 2004)', 'Ticket', 0),
-  (524, 'Charge certificate printed (TMA 2004)', 'Ticket', 0),
-  (525, 'Debt registration printed (TMA 2004)', 'Ticket', 0),
   (526, 'Order for recovery printed (TMA 2004)', 'Ticket', 0),
   (527, 'Warrant of execution printed (TMA 2004)', 'Ticket', 0),
   (528, 'Bailiff instruction printed (TMA 2004)', 'Ticket', 0),
-  (529, 'Appeal acceptance printed (TMA 2004)', 'Ticket', 0),
+  (529, 'Appeal acceptance printed (TMA 2004)', 'Ticket', 1),
   (530, 'Appeal rejection printed (TMA 2004)', 'Ticket', 0),
   (531, 'Notice of acceptance printed (TMA 2004)', 'Ticket', 0),
   (532, 'Notice of rejection printed (TMA 2004)', 'Ticket', 0),
   (533, 'Evidence pack printed (TMA 2004)', 'Ticket', 0),
-  (534, 'TEC out of time acceptance printed (TMA 2004)', 'Ticket', 0),
+  (534, 'TEC out of time acceptance printed (TMA 2004)', 'Ticket', 1),
   (535, 'TEC out of time rejection printed (TMA 2004)', 'Ticket', 0),
-  (536, 'TEC stat dec acceptance printed (TMA 2004)', 'Ticket', 0),
+  (536, 'TEC stat dec acceptance printed (TMA 2004)', 'Ticket', 1),
   (537, 'TEC stat dec rejection printed (TMA 2004)', 'Ticket', 0),
   (538, 'Appeal not contested letter printed', 'Ticket', 0),
   (539, 'Appeal postponement request printed', 'Ticket', 0),
@@ -55,21 +49,16 @@ INSERT INTO tbl_Stage (int_StageID, nv_StageName, nv_ObjectType, bit_FinishState
   (546, 'CCTV bus lane PCN printed', 'Ticket', 0),
   (547, 'CCTV bus lane enforcement notice printed', 'Ticket', 0),
   (548, 'PCN not served letter printed', 'Ticket', 0),
-  (549, 'Informal representation acknowledgement printed', 'Ticket', 0),
-  (550, 'Informal representation acceptance printed', 'Ticket', 0),
+  (550, 'Informal representation acceptance printed', 'Ticket', 1),
   (551, 'Informal representation rejection printed', 'Ticket', 0),
   (552, 'Informal representation out of time letter printed', 'Ticket', 0),
   (553, 'Formal representation acknowledgement printed', 'Ticket', 0),
   (554, 'Pre-debt registration reminder printed', 'Ticket', 0),
   (555, 'Pre-debt registration reminder printed (TMA 2004)', 'Ticket', 0),
   (556, 'Formal representation out of time letter printed', 'Ticket', 0),
-  (557, 'PCN cancelled letter printed', 'Ticket', 0);
+  (557, 'PCN cancelled letter printed', 'Ticket', 1);
 INSERT INTO tbl_Stage (int_StageID, nv_StageName, nv_ObjectType, bit_FinishState) VALUES
-  (590, 'Awaiting permit letter', 'Permit', 0), (591, 'Permit issue letter printed', 'Permit', 0),
-  (592, 'Permit letter sent', 'Permit', 0), (596, 'Letter sent', 'Ticket', 0);
-INSERT INTO tbl_NextStage (int_StageID, int_NextStageID)
-  SELECT 500, int_StageID FROM tbl_Stage WHERE int_StageID BETWEEN 501 AND 557 OR int_StageID = 596;
-INSERT INTO tbl_NextStage (int_StageID, int_NextStageID) VALUES (590, 591), (590, 592), (591, 592);
+  (591, 'Permit issue letter printed', 'Permit', 0);
 
 -- The Code 12 (adjusted) charge of a word letter is applied once to a ticket or permit.
 ALTER TABLE tbl_Ticket ADD COLUMN IF NOT EXISTS bit_AdjustedCharge BIT NOT NULL DEFAULT 0;
@@ -146,9 +135,9 @@ CREATE TABLE tbl_AutomatedPrinterConfiguration (
 
 INSERT INTO tbl_MailMergeType (nv_ProcName, nv_MailMerge, nv_ObjectType, int_ToStageID, nv_Status, bit_Letters) VALUES
   ('GTKT_SP_CorrespondenceMailMerge', 'Letter', 'Ticket', NULL, 'Letter printed', 1),
-  ('GTKT_SP_NTOMailMerge', 'NTO', 'Ticket', 501, 'Notice to owner printed', 0),
-  ('GTKT_SP_ChargeCertificateMailMerge', 'ChargeCert', 'Ticket', 502, 'Charge certificate printed', 0),
-  ('GTKT_SP_DebtRegistrationMailMerge', 'DREG', 'Ticket', 503, 'Debt registration printed', 0),
+  ('GTKT_SP_NTOMailMerge', 'NTO', 'Ticket', 101, 'Notice to owner printed', 0),
+  ('GTKT_SP_ChargeCertificateMailMerge', 'ChargeCert', 'Ticket', 103, 'Charge certificate printed', 0),
+  ('GTKT_SP_DebtRegistrationMailMerge', 'DREG', 'Ticket', 104, 'Debt registration printed', 0),
   ('GTKT_SP_CCATecOutMailMerge', 'CCATecOut', 'Ticket', 504, 'CCA TEC out printed', 0),
   ('GTKT_SP_WOETecOutMailMerge', 'WOETecOut', 'Ticket', 505, 'WOE TEC out printed', 0),
   ('GTKT_SP_AFWMailMerge', 'AFW', 'Ticket', 506, 'Application for warrant printed', 0),
@@ -170,9 +159,9 @@ INSERT INTO tbl_MailMergeType (nv_ProcName, nv_MailMerge, nv_ObjectType, int_ToS
   ('GTKT_SP_1984NTOReminderMailMerge', '1984NTOReminder', 'Ticket', 520, '1984 NTO reminder printed', 0),
   ('GTKT_SP_1984NIPMailMerge', '1984NIP', 'Ticket', 521, '1984 NIP printed', 0),
   ('GTKT_SP_CCTVPCNMailMerge', 'CCTVPCN', 'Ticket', 522, 'CCTV PCN printed', 0),
-  ('GTKT_SP_NTOMailMergeTMA2004', 'NTOTMA2004', 'Ticket', 523, 'Notice to owner printed (TMA 2004)', 0),
-  ('GTKT_SP_ChargeCertificateMailMergeTMA2004', 'ChargeCertTMA2004', 'Ticket', 524, 'Charge certificate printed (TMA 2004)', 0),
-  ('GTKT_SP_DREGMailMergeTMA2004', 'DREGTMA2004', 'Ticket', 525, 'Debt registration printed (TMA 2004)', 0),
+  ('GTKT_SP_NTOMailMergeTMA2004', 'NTOTMA2004', 'Ticket', 400, 'Notice to owner printed (TMA 2004)', 0),
+  ('GTKT_SP_ChargeCertificateMailMergeTMA2004', 'ChargeCertTMA2004', 'Ticket', 404, 'Charge certificate printed (TMA 2004)', 0),
+  ('GTKT_SP_DREGMailMergeTMA2004', 'DREGTMA2004', 'Ticket', 405, 'Debt registration printed (TMA 2004)', 0),
   ('GTKT_SP_OFRMailMergeTMA2004', 'OFRTMA2004', 'Ticket', 526, 'Order for recovery printed (TMA 2004)', 0),
   ('GTKT_SP_WOEMailMergeTMA2004', 'WOETMA2004', 'Ticket', 527, 'Warrant of execution printed (TMA 2004)', 0),
   ('GTKT_SP_BailiffInstMailMergeTMA2004', 'BailiffInstTMA2004', 'Ticket', 528, 'Bailiff instruction printed (TMA 2004)', 0),
@@ -196,7 +185,7 @@ INSERT INTO tbl_MailMergeType (nv_ProcName, nv_MailMerge, nv_ObjectType, int_ToS
   ('GTKT_SP_CCTVBusLaneContraventionPCNMailMerge', 'CCTVBusLaneContravention', 'Ticket', 546, 'CCTV bus lane PCN printed', 0),
   ('GTKT_SP_CCTVBusLaneEnforcementNoticeMailMerge', 'CCTVBusLaneEnforcementNotice', 'Ticket', 547, 'CCTV bus lane enforcement notice printed', 0),
   ('GTKT_SP_PCNNotServedMailMerge', 'PCNNotServed', 'Ticket', 548, 'PCN not served letter printed', 0),
-  ('GTKT_SP_InformalRepresentationAckMailMerge', 'IRA', 'Ticket', 549, 'Informal representation acknowledgement printed', 0),
+  ('GTKT_SP_InformalRepresentationAckMailMerge', 'IRA', 'Ticket', 352, 'Informal representation acknowledgement printed', 0),
   ('GTKT_SP_IRAcceptedMailMerge', 'IRAcc', 'Ticket', 550, 'Informal representation acceptance printed', 0),
   ('GTKT_SP_IRRejectedMailMerge', 'IRRej', 'Ticket', 551, 'Informal representation rejection printed', 0),
   ('GTKT_SP_IRReceivedTimeExpiredMailMerge', 'IRReceivedTimeExp', 'Ticket', 552, 'Informal representation out of time letter printed', 0),
@@ -211,6 +200,32 @@ INSERT INTO tbl_MailMergeType (nv_ProcName, nv_MailMerge, nv_ObjectType, int_ToS
   ('GTKT_SP_MailMergeEventEntry', 'MailMerges', 'Ticket', NULL, 'Mail merge printed', 0),
   ('GTKT_SP_PermitIssueMailMergeEventEntry', 'PermitIssue', 'Permit', NULL, 'Permit issue letter printed', 0),
   ('GTKT_SP_PermitMailMergeEventEntry', 'PermitRenewalReminder', 'Permit', NULL, 'Permit renewal reminder printed', 0);
+
+-- The life-cycle stages at which tickets wait for each merge's letter (permits wait for their issue letter at 'Permit
+-- issued', db/70_permits.sql). A merge moves them from there to its stage: a stage of the life cycle, or its own
+-- printed stage, which leads on as the stage it came from did.
+CREATE TEMPORARY TABLE tmp_MergeWait (nv_MailMerge VARCHAR(100), int_StageID INT);
+INSERT INTO tmp_MergeWait VALUES
+  ('NTO', 100), ('NTO', 102), ('ChargeCert', 101), ('DREG', 103), ('CCATecOut', 103), ('WOETecOut', 111),
+  ('AFW', 104), ('OFR', 104), ('WOE', 111), ('BailiffInst', 106), ('AppealAcc', 308), ('AppealRej', 309),
+  ('NoticeAcc', 302), ('NoticeRej', 303), ('EvidPack', 305), ('TECAccept', 315), ('TECReject', 316),
+  ('TECAcceptStatDec', 313), ('TECRejectStatDec', 314), ('1984NTO', 100), ('1984NTOReminder', 100), ('1984NIP', 100),
+  ('CCTVPCN', 100), ('NTOTMA2004', 100), ('NTOTMA2004', 402), ('NTOTMA2004', 403), ('ChargeCertTMA2004', 400),
+  ('DREGTMA2004', 404), ('OFRTMA2004', 405), ('WOETMA2004', 406), ('BailiffInstTMA2004', 407),
+  ('AppealAccTMA2004', 364), ('AppealRejTMA2004', 365), ('NoticeAccTMA2004', 357), ('NoticeRejTMA2004', 358),
+  ('EvidPackTMA2004', 360), ('TECAcceptOOTTMA2004', 371), ('TECRejectOOTTMA2004', 372),
+  ('TECAcceptStatDecTMA2004', 369), ('TECRejectStatDecTMA2004', 370), ('ANC', 306), ('APR', 307),
+  ('AFWTMA2004', 405), ('ANCTMA2004', 361), ('APRTMA2004', 362), ('AC', 305), ('ACTMA2004', 360),
+  ('CCTVMovingContravention', 100), ('CCTVBusLaneContravention', 100), ('CCTVBusLaneEnforcementNotice', 100),
+  ('PCNNotServed', 408), ('IRA', 351), ('IRAcc', 353), ('IRRej', 354), ('IRReceivedTimeExp', 351), ('FRA', 355),
+  ('PreDebt', 103), ('PreDebtTMA2004', 404), ('FRTimeExp', 355), ('PCNCancelledLetterOut', 108);
+INSERT IGNORE INTO tbl_NextStage (int_StageID, int_NextStageID)
+  SELECT w.int_StageID, m.int_ToStageID FROM tmp_MergeWait w JOIN tbl_MailMergeType m ON m.nv_MailMerge = w.nv_MailMerge;
+INSERT IGNORE INTO tbl_NextStage (int_StageID, int_NextStageID)
+  SELECT m.int_ToStageID, n.int_NextStageID FROM tmp_MergeWait w JOIN tbl_MailMergeType m ON m.nv_MailMerge = w.nv_MailMerge
+    JOIN tbl_NextStage n ON n.int_StageID = w.int_StageID
+  WHERE m.int_ToStageID BETWEEN 504 AND 557 AND n.int_NextStageID <> m.int_ToStageID;
+DROP TEMPORARY TABLE tmp_MergeWait;
 
 DELIMITER //
 

@@ -54,60 +54,76 @@ Public Class LettersTests
             .intEventDescID = 8, .nvOutputFileType = "pdf", .intOrganisationID = 1, .nvLocaleID = "en-GB", .dt_CaseHearingDateValue = Now, .dtWarrantConfirmed = Now})
     End Function
 
-    ''' <summary>Calls a letter-out web method on a new ticket at stage 500; checks the queued letter and returns the ticket.</summary>
+    ''' <summary>Calls a letter-out web method on a new ticket issued (stage 100); checks the queued letter and returns the ticket.</summary>
     Private Shared Function LetterOutOnTicket(Of T As New)(ByVal service As Type, ByVal method As String, ByVal type As String) As Long
-        Dim id = Ticket(500)
-        Dim eventId = Ok(Soap.Call(service, method, Req(Of T)("intTicketID", id, "intStageID", 500)))
+        Dim id = Ticket(100)
+        Dim eventId = Ok(Soap.Call(service, method, Req(Of T)("intTicketID", id, "intStageID", 100)))
         Assert.Equal(type, Db.Scalar("SELECT nv_LetterType FROM tbl_Letter WHERE int_EventID = @p0 AND int_ObjectID = @p1 AND nv_Status = 'Queued' AND nv_CorrespondenceName = 'A Driver'", eventId, id))
         Assert.Equal("Letter sent", Db.Scalar("SELECT nt_Notes FROM tbl_Notes WHERE int_EventID = @p0", eventId))
         Return id
     End Function
 
     <Fact>
-    Public Sub MailMergeServiceMovesTheTicketsOfEveryMerge()
-        Dim keys = CStr(Db.Scalar("SELECT GROUP_CONCAT(nv_MailMerge) FROM tbl_MailMergeType WHERE int_ToStageID BETWEEN 501 AND 557")).Split(","c)
-        Assert.Equal(57, keys.Length)
-        For Each key In keys
-            Dim a = Ticket(500), b = Ticket(500)
-            Assert.Equal("2", Ok(Merge(key, a & "," & b)))
-            Dim target = CInt(Db.Scalar("SELECT int_ToStageID FROM tbl_MailMergeType WHERE nv_MailMerge = @p0", key))
-            Assert.Equal(target, StageOf("Ticket", a))
-            Assert.Equal(target, StageOf("Ticket", b))
+    Public Sub MailMergeServiceTakesTicketsThroughTheirLifeCycle()
+        ' Issued PCNs get their notice to owner, charge certificate and debt registration, under both regimes.
+        Dim t = Ticket(100), tma = Ticket(100)
+        For Each [step] In New Object()() {New Object() {"NTO", t, 101}, New Object() {"ChargeCert", t, 103}, New Object() {"DREGTecOut", t, 104},
+                New Object() {"NTOTMA2004", tma, 400}, New Object() {"ChargeCertTMA2004", tma, 404}, New Object() {"DREGTMA2004", tma, 405}}
+            Assert.Equal("1", Ok(Merge(CStr([step](0)), CStr([step](1)))))
+            Assert.Equal(CInt([step](2)), StageOf("Ticket", CLng([step](1))))
         Next
-        Dim t = Ticket(500)
-        Ok(Merge("DREGTecOut", CStr(t)))
-        Assert.Equal("Debt registration printed", Db.Scalar("SELECT nv_Status FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", t))
+        Assert.Equal("Debt registration printed", Db.Scalar("SELECT nv_Status FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0 ORDER BY int_EventID DESC LIMIT 1", t))
         Assert.Equal("tec.dat", Db.Scalar("SELECT r.nv_TecFileName FROM tbl_MailMergeRun r JOIN tbl_MailMergeItem i ON i.int_MailMergeRunID = r.int_MailMergeRunID " &
-            "WHERE i.nv_ObjectType = 'Ticket' AND i.int_ObjectID = @p0 AND r.vb_StoredData = 'letter'", t))
-        Dim p = Permit(590)
+            "WHERE i.nv_ObjectType = 'Ticket' AND i.int_ObjectID = @p0 AND r.vb_StoredData = 'letter' AND r.nv_ProcName LIKE '%Debt%'", t))
+        ' A letter with no stage of its own leaves the ticket at its printed stage, from which it goes on as before.
+        Dim cctv = Ticket(100)
+        Ok(Merge("CCTVPCN", CStr(cctv)))
+        Assert.Equal(522, StageOf("Ticket", cctv))
+        Ok(Merge("NTO", CStr(cctv)))
+        Assert.Equal(101, StageOf("Ticket", cctv))
+        Dim p = Permit(701)
         Assert.Equal("1", Ok(Merge("PermitIssue", CStr(p))))
         Assert.Equal(591, StageOf("Permit", p))
     End Sub
 
     <Fact>
+    Public Sub EveryMailMergeTakesTicketsFromTheStageTheyWaitAt()
+        Dim keys = CStr(Db.Scalar("SELECT GROUP_CONCAT(nv_MailMerge) FROM tbl_MailMergeType WHERE nv_ObjectType = 'Ticket' AND int_ToStageID IS NOT NULL")).Split(","c)
+        Assert.Equal(57, keys.Length)
+        For Each key In keys
+            Dim target = CInt(Db.Scalar("SELECT int_ToStageID FROM tbl_MailMergeType WHERE nv_MailMerge = @p0", key))
+            Dim waiting = CInt(Db.Scalar("SELECT MIN(int_StageID) FROM tbl_NextStage WHERE int_NextStageID = @p0 AND int_StageID < 500", target))
+            Dim a = Ticket(waiting), b = Ticket(waiting)
+            Assert.Equal("2", Ok(Merge(key, a & "," & b)))
+            Assert.Equal(target, StageOf("Ticket", a))
+            Assert.Equal(target, StageOf("Ticket", b))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MailMergeRefusesObjectsWhoseStageDoesNotAllowTheMerge()
-        Dim a = Ticket(500), b = Ticket(596)
+        Dim a = Ticket(100), b = Ticket(103)
         Dim response = Merge("NTO", a & "," & b)
         Assert.Equal("001", response.ErrorCode)
         Assert.StartsWith("This operation is not permitted on these Tickets", response.ErrorMessage)
-        Assert.Equal(500, StageOf("Ticket", a))
+        Assert.Equal(100, StageOf("Ticket", a))
         Assert.Equal(0L, Convert.ToInt64(Db.Scalar("SELECT COUNT(*) FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", a)))
 
-        Dim p = Permit(592)
+        Dim p = Permit(703)
         response = Merge("PermitIssue", CStr(p))
         Assert.Equal("001", response.ErrorCode)
         Assert.StartsWith("This operation is not permitted on these Permits", response.ErrorMessage)
 
-        Dim ex = MergeEx("NTO", CStr(Ticket(501)), 500, 596)
+        Dim ex = MergeEx("NTO", CStr(Ticket(101)), 100, 101)
         Assert.Equal("001", ex.ErrorCode)
         Assert.Equal("WSTicketsMovedToAnotherState", ex.ErrorMessage)
     End Sub
 
     <Fact>
     Public Sub LetterOutQueuesALetterThatTheLetterMergePrints()
-        Dim a = Ticket(500), b = Ticket(500)
-        Dim first = Ok(Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", a, "intStageID", 500, "nvOperation", "Letter", "intAssignedTo", 1)))
-        Ok(Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", b, "intStageID", 500, "nvOperation", "Letter")))
+        Dim a = Ticket(100), b = Ticket(100)
+        Dim first = Ok(Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", a, "intStageID", 100, "nvOperation", "Letter", "intAssignedTo", 1)))
+        Ok(Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", b, "intStageID", 100, "nvOperation", "Letter")))
         Assert.Equal(1, CInt(Db.Scalar("SELECT int_AssignedTo FROM tbl_Ticket WHERE int_TicketID = @p0", a)))
         Dim letterA = CLng(Db.Scalar("SELECT int_LetterID FROM tbl_Letter WHERE int_EventID = @p0", first))
         Dim letterB = CLng(Db.Scalar("SELECT int_LetterID FROM tbl_Letter WHERE int_ObjectID = @p0 AND nv_ObjectType = 'Ticket'", b))
@@ -121,19 +137,19 @@ Public Class LettersTests
 
     <Fact>
     Public Sub MailMergeServiceExMovesTicketsAndPermitsAndPrintsLetters()
-        Dim a = Ticket(500), b = Ticket(500)
-        Assert.Equal("2", Ok(MergeEx("NTO", a & "," & b, 500, 596)))
-        Assert.Equal(596, StageOf("Ticket", b))
+        Dim a = Ticket(100), b = Ticket(100)
+        Assert.Equal("2", Ok(MergeEx("NTO", a & "," & b, 100, 101)))
+        Assert.Equal(101, StageOf("Ticket", b))
         Assert.Equal("NTO sent|7|8", Db.Scalar("SELECT CONCAT_WS('|', nv_Status, int_EventTypeID, int_EventDescID) FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", a))
 
-        Dim p = Permit(590), q = Permit(590)
-        Ok(MergeEx("PermitIssue", CStr(p), 590, 591))
-        Ok(MergeEx("PermitRenewalReminder", CStr(q), 590, 592))
+        Dim p = Permit(701), q = Permit(701)
+        Ok(MergeEx("PermitIssue", CStr(p), 701, 591))
+        Ok(MergeEx("PermitRenewalReminder", CStr(q), 701, 105))
         Assert.Equal(591, StageOf("Permit", p))
-        Assert.Equal(592, StageOf("Permit", q))
+        Assert.Equal(105, StageOf("Permit", q))
 
-        Dim r = Permit(590)
-        Ok(Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", r, "intStageID", 590)))
+        Dim r = Permit(701)
+        Ok(Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", r, "intStageID", 701)))
         Dim letter = CLng(Db.Scalar("SELECT int_LetterID FROM tbl_Letter WHERE nv_ObjectType = 'Permit' AND int_ObjectID = @p0", r))
         Assert.Equal("1", Ok(MergeEx("PermitLetter", "", 0, 0, CStr(letter))))
         Assert.Equal("Printed", Db.Scalar("SELECT nv_Status FROM tbl_Letter WHERE int_LetterID = @p0", letter))
@@ -141,15 +157,15 @@ Public Class LettersTests
 
     <Fact>
     Public Sub LetterInKeepsTheDocumentReceived()
-        Dim id = Ticket(500)
+        Dim id = Ticket(100)
         Dim eventId = Ok(Soap.Call(GetType(WS.LetterIn), "addToDocuments", New WS.letterInRequestInfo With {.intTicketID = CInt(id), .intAttendantId = 1,
-            .dtEventDateTime = Now, .intStageID = 500, .ntxtNotes = "Reply from the driver", .nvOriginalFilePath = "reply.pdf", .nvDocument = Document}))
+            .dtEventDateTime = Now, .intStageID = 100, .ntxtNotes = "Reply from the driver", .nvOriginalFilePath = "reply.pdf", .nvDocument = Document}))
         Assert.Equal("reply.pdf|letter|Received", Db.Scalar("SELECT CONCAT_WS('|', nv_OriginalFileName, CAST(vb_StoredData AS CHAR), nv_Status) FROM tbl_Letter WHERE int_EventID = @p0 AND nv_Direction = 'In'", eventId))
         Assert.Equal("Reply from the driver", Db.Scalar("SELECT nt_Notes FROM tbl_Notes WHERE int_EventID = @p0", eventId))
 
         ' The letter may put the ticket on hold; the hold's own refusal (a finish stage: 002) comes back after the letter is kept.
-        Dim held = Ticket(500)
-        Ok(Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", held, "intStageID", 500, "bitLetterHold", True, "DaysHold", 14)))
+        Dim held = Ticket(100)
+        Ok(Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", held, "intStageID", 100, "bitLetterHold", True, "DaysHold", 14)))
         Assert.Equal(1, CInt(Db.Scalar("SELECT bit_OnHold FROM tbl_Ticket WHERE int_TicketID = @p0", held)))
         Dim finish = CInt(Db.Scalar("SELECT MIN(int_StageID) FROM tbl_Stage WHERE nv_ObjectType = 'Ticket' AND bit_FinishState = 1"))
         Dim closed = Ticket(finish)
@@ -161,12 +177,12 @@ Public Class LettersTests
 
     <Fact>
     Public Sub PermitLettersGoOutAndComeIn()
-        Dim id = Permit(590)
-        Dim outEvent = Ok(Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", id, "intStageID", 590,
+        Dim id = Permit(701)
+        Dim outEvent = Ok(Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", id, "intStageID", 701,
             "nvOperation", "PermitReminder", "ntxtPermitCorrespodenceTextForMerge", "Your permit")))
         Assert.Equal("PermitReminder|Your permit|Queued", Db.Scalar("SELECT CONCAT_WS('|', nv_LetterType, nt_MergeText, nv_Status) FROM tbl_Letter WHERE int_EventID = @p0", outEvent))
         Dim inEvent = Ok(Soap.Call(GetType(PermitLetterIn), "addToDocuments", New PermitLetterInRequestInfo With {.intPermitID = CInt(id), .intAttendantId = 1,
-            .dtEventDateTime = Now, .intStageID = 590, .ntxtNotes = "Permit holder wrote", .nvOriginalFilePath = "holder.pdf", .nvDocument = Document}))
+            .dtEventDateTime = Now, .intStageID = 701, .ntxtNotes = "Permit holder wrote", .nvOriginalFilePath = "holder.pdf", .nvDocument = Document}))
         Assert.Equal("Permit|holder.pdf", Db.Scalar("SELECT CONCAT_WS('|', nv_ObjectType, nv_OriginalFileName) FROM tbl_Letter WHERE int_EventID = @p0 AND nv_Direction = 'In'", inEvent))
     End Sub
 
@@ -207,71 +223,71 @@ Public Class LettersTests
 
     <Fact>
     Public Sub StatementOfTruthLetterOutMovesTheTicketOn()
-        Dim id = Ticket(500)
+        Dim id = Ticket(100)
         Dim eventId = Ok(Soap.Call(GetType(StatementOfTruthLetterOut), "StatementOfTruthLetterOut", Req(Of StatementOfTruthLetterOutRequestInfo)("intTicketID", id,
-            "intStageID", 500, "intNextStageID", 596, "nvStatus", "SoT sent", "nvDesc", "Statement of truth", "intEventTypeID", 3)))
-        Assert.Equal(596, StageOf("Ticket", id))
-        Assert.Equal("SoT sent|500|596|StatementOfTruth", Db.Scalar("SELECT CONCAT_WS('|', e.nv_Status, e.int_FromStageID, e.int_ToStageID, l.nv_LetterType) " &
+            "intStageID", 100, "intNextStageID", 101, "nvStatus", "SoT sent", "nvDesc", "Statement of truth", "intEventTypeID", 3)))
+        Assert.Equal(101, StageOf("Ticket", id))
+        Assert.Equal("SoT sent|100|101|StatementOfTruth", Db.Scalar("SELECT CONCAT_WS('|', e.nv_Status, e.int_FromStageID, e.int_ToStageID, l.nv_LetterType) " &
             "FROM tbl_Event e JOIN tbl_Letter l ON l.int_EventID = e.int_EventID WHERE e.int_EventID = @p0", eventId))
     End Sub
 
     <Fact>
     Public Sub WordLetterOutSavesTheStageAndTheAdjustedCharge()
-        Dim id = Ticket(500)
-        Dim eventId = Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 500,
-            "intNextStage", 596, "bitSaveStage", True, "bitAdjustedCharges", True, "nvStatusType", "Word letter", "nvCorrespondenceCountry", "UK")))
-        Assert.Equal(596, StageOf("Ticket", id))
+        Dim id = Ticket(100)
+        Dim eventId = Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 100,
+            "intNextStage", 101, "bitSaveStage", True, "bitAdjustedCharges", True, "nvStatusType", "Word letter", "nvCorrespondenceCountry", "UK")))
+        Assert.Equal(101, StageOf("Ticket", id))
         Assert.Equal(1, CInt(Db.Scalar("SELECT bit_AdjustedCharge FROM tbl_Ticket WHERE int_TicketID = @p0", id)))
         Assert.Equal("WordLetter|UK", Db.Scalar("SELECT CONCAT_WS('|', nv_LetterType, nv_CorrespondenceCountry) FROM tbl_Letter WHERE int_EventID = @p0", eventId))
     End Sub
 
     <Fact>
     Public Sub WordPermitLetterOutSavesThePermitsStage()
-        Dim id = Permit(590)
-        Dim eventId = Ok(Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 590,
-            "intNextStage", 592, "bitSaveStage", True)))
-        Assert.Equal(592, StageOf("Permit", id))
+        Dim id = Permit(701)
+        Dim eventId = Ok(Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 701,
+            "intNextStage", 702, "bitSaveStage", True)))
+        Assert.Equal(702, StageOf("Permit", id))
         Assert.Equal("Permit", Db.Scalar("SELECT nv_ObjectType FROM tbl_Letter WHERE int_EventID = @p0", eventId))
     End Sub
 
     <Fact>
     Public Sub WordLettersApplyTheChargeOnceAndCheckTheStages()
-        Dim id = Ticket(500)
+        Dim id = Ticket(100)
         Dim pcn = CStr(Db.Scalar("SELECT nv_PCNNumber FROM tbl_Ticket WHERE int_TicketID = @p0", id))
-        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 500, "bitAdjustedCharges", True)))
-        Dim again As WordLetterOutResponseInfo = Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 500, "bitAdjustedCharges", True))
+        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 100, "bitAdjustedCharges", True)))
+        Dim again As WordLetterOutResponseInfo = Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 100, "bitAdjustedCharges", True))
         Assert.Equal("002", again.ErrorCode)
         Assert.Equal("A Code 12 Charge cannot be applied to " & pcn & ".", again.ErrorMessage)
 
-        Dim notAllowed As WordLetterOutResponseInfo = Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 500, "intNextStage", 592, "bitSaveStage", True))
+        Dim notAllowed As WordLetterOutResponseInfo = Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 100, "intNextStage", 104, "bitSaveStage", True))
         Assert.Equal("100", notAllowed.ErrorCode)
-        Dim noPrevious As WordLetterOutResponseInfo = Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", Permit(590), "intStageID", 590, "nvOperation", "ReturnToPreviousStage"))
+        Dim noPrevious As WordLetterOutResponseInfo = Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", Permit(701), "intStageID", 701, "nvOperation", "ReturnToPreviousStage"))
         Assert.Equal("003", noPrevious.ErrorCode)
         Assert.StartsWith("This PVT can not be send back to the previous stage", noPrevious.ErrorMessage)
 
-        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 500, "intNextStage", 596, "bitSaveStage", True)))
-        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 596, "nvOperation", "ReturnToPreviousStage")))
-        Assert.Equal(500, StageOf("Ticket", id))
+        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 100, "intNextStage", 101, "bitSaveStage", True)))
+        Ok(Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", id, "intStageID", 101, "nvOperation", "ReturnToPreviousStage")))
+        Assert.Equal(100, StageOf("Ticket", id))
     End Sub
 
     <Fact>
     Public Sub LettersRefuseAnObjectMovedByAnotherUser()
-        Dim t = Ticket(596), p = Permit(592)
+        Dim t = Ticket(101), p = Permit(702)
         Dim calls As New List(Of Object) From {
-            Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", p, "intStageID", 590)),
-            Soap.Call(GetType(PermitLetterIn), "addToDocuments", Req(Of PermitLetterInRequestInfo)("intPermitID", p, "intStageID", 590)),
-            Soap.Call(GetType(NoticeOfAcceptanceLetterOut), "NoticeOfAcceptanceLetterOut", Req(Of NoticeOfAcceptanceLetterOutRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(NoticeOfAcceptanceLetterOutTMA2004), "NoticeOfAcceptanceLetterOutTMA2004", Req(Of NoticeOfAcceptanceLetterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(NOALetterOutInformalRepresentationTMA2004), "NoticeOfAcceptanceLetterOutInformal", Req(Of NoticeOfAcceptanceLetterOutInformalRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(NoticeOfRejectionLetterOut), "NoticeOfrejectionLetterOut", Req(Of NoticeOfRejectionletterOutRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(NoticeOfRejectionLetterOutTMA2004), "NoticeOfrejectionLetterOutTMA2004", Req(Of NoticeOfRejectionletterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(NoticeOfRejectionLetterOutInformalRepTMA2004), "NoticeOfrejectionLetterOutInformalRepresentation", Req(Of NoticeOfRejectionLetterOutInformalRepresentationRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(CancelLetterOutTMA2004), "CancelLetterOutTMA2004", Req(Of CancelLetterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(StatementOfTruthLetterOut), "StatementOfTruthLetterOut", Req(Of StatementOfTruthLetterOutRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", t, "intStageID", 500)),
-            Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", p, "intStageID", 590))}
+            Soap.Call(GetType(LetterOut), "addToMailMerge", Req(Of letterOutRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(WS.LetterIn), "addToDocuments", Req(Of WS.letterInRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(PermitLetterOut), "addToMailMerge", Req(Of PermitletterOutRequestInfo)("intPermitID", p, "intStageID", 701)),
+            Soap.Call(GetType(PermitLetterIn), "addToDocuments", Req(Of PermitLetterInRequestInfo)("intPermitID", p, "intStageID", 701)),
+            Soap.Call(GetType(NoticeOfAcceptanceLetterOut), "NoticeOfAcceptanceLetterOut", Req(Of NoticeOfAcceptanceLetterOutRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(NoticeOfAcceptanceLetterOutTMA2004), "NoticeOfAcceptanceLetterOutTMA2004", Req(Of NoticeOfAcceptanceLetterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(NOALetterOutInformalRepresentationTMA2004), "NoticeOfAcceptanceLetterOutInformal", Req(Of NoticeOfAcceptanceLetterOutInformalRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(NoticeOfRejectionLetterOut), "NoticeOfrejectionLetterOut", Req(Of NoticeOfRejectionletterOutRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(NoticeOfRejectionLetterOutTMA2004), "NoticeOfrejectionLetterOutTMA2004", Req(Of NoticeOfRejectionletterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(NoticeOfRejectionLetterOutInformalRepTMA2004), "NoticeOfrejectionLetterOutInformalRepresentation", Req(Of NoticeOfRejectionLetterOutInformalRepresentationRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(CancelLetterOutTMA2004), "CancelLetterOutTMA2004", Req(Of CancelLetterOutTMA2004RequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(StatementOfTruthLetterOut), "StatementOfTruthLetterOut", Req(Of StatementOfTruthLetterOutRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(WordLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", t, "intStageID", 100)),
+            Soap.Call(GetType(WordPermitLetterOut), "WordLetterOut", Req(Of WordLetterOutRequestInfo)("intTicketID", p, "intStageID", 701))}
         For Each response In calls
             Assert.Equal("001", response.ErrorCode)
             Assert.Contains("another user", response.ErrorMessage)
@@ -288,7 +304,7 @@ Public Class LettersTests
         Assert.Equal("<Printing><Printer>HP1</Printer></Printing>", Ok(Soap.Call(GetType(AutomatedPrinterConfiguration), "AutomatedPrinterConfiguration",
             New AutomatedPrinterConfigurationRequestInfo With {.intOrganisationID = 1, .OperationName = "getConfiguration", .nvLocaleID = "en-GB"})))
 
-        Dim t = Ticket(500)
+        Dim t = Ticket(100)
         Ok(Merge("NTO", CStr(t)))
         Dim run = CStr(Db.Scalar("SELECT int_MailMergeRunID FROM tbl_MailMergeItem WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0", t))
         Dim monitor = Function(op As String, ids As String) Soap.Call(GetType(PrintJobMonitor), "PrintJobMonitor", New PrintJobMonitorRequestInfo With {
