@@ -56,7 +56,8 @@ ALTER TABLE tbl_Ticket
   ADD COLUMN IF NOT EXISTS nv_CaseNumber VARCHAR(50),
   ADD COLUMN IF NOT EXISTS int_HearingTypeID INT,
   ADD COLUMN IF NOT EXISTS dt_CaseHearingDate DATETIME,
-  ADD COLUMN IF NOT EXISTS dt_EvidenceSubmitBy DATETIME;
+  ADD COLUMN IF NOT EXISTS dt_EvidenceSubmitBy DATETIME,
+  ADD COLUMN IF NOT EXISTS mon_AdjustedDifference DECIMAL(19,4) NOT NULL DEFAULT 0;
 
 CREATE TABLE IF NOT EXISTS tbl_Contravention (
   int_ContraventionID INT AUTO_INCREMENT PRIMARY KEY,
@@ -683,7 +684,10 @@ BEGIN
   SELECT CONCAT('Moved to ', (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = p_intStageId), '.');
 END //
 
--- Moves a ticket at p_intStageId to p_intNextStageID, with an optional next stage date and charge.
+-- Moves a ticket at p_intStageId to p_intNextStageID when p_bitSaveStageID (else the event stays at its stage), with an
+-- optional next stage date and additional charge. A Code 12 charge (p_nvCode12Charge) sets the ticket's charge to that
+-- amount, the balance changing by the same difference, which mon_AdjustedDifference keeps until p_bitClearAdjustCharge
+-- takes it back. With p_bitCloseOnZeroBalance a balance come to 0 closes the ticket (109) instead.
 -- 001: cancelled or moved; 002: the stage is not allowed next.
 CREATE PROCEDURE GTKT_SP_SetPCNToAlternateStage(p_intAttendantID INT, p_int_TicketID BIGINT, p_intStageId INT,
   p_dtEventDateTime DATETIME, p_strNotes TEXT, p_intReasonId INT, p_nvStatus VARCHAR(20), p_intEventTypeID INT,
@@ -693,16 +697,34 @@ CREATE PROCEDURE GTKT_SP_SetPCNToAlternateStage(p_intAttendantID INT, p_int_Tick
   p_bitCloseOnZeroBalance BIT, p_nvLocaleID VARCHAR(10), p_nvDesc VARCHAR(100))
 BEGIN
   DECLARE v_EventID BIGINT;
+  DECLARE v_Amount DECIMAL(19,4);
+  DECLARE v_Balance DECIMAL(19,4);
+  DECLARE v_Difference DECIMAL(19,4);
+  DECLARE v_Adjusted INT;
+  DECLARE v_Next INT DEFAULT IF(p_bitSaveStageID = 1, p_intNextStageID, NULL);
   CALL tkt_Check(p_int_TicketID, p_intStageId, '001', '001', NULL);
-  IF NOT EXISTS (SELECT 1 FROM tbl_NextStage WHERE int_StageID = p_intStageId AND int_NextStageID = p_intNextStageID) THEN
+  SELECT mon_Amount, mon_Balance, mon_AdjustedDifference, bit_AdjustedCharge INTO v_Amount, v_Balance, v_Difference, v_Adjusted
+    FROM tbl_Ticket WHERE int_TicketID = p_int_TicketID;
+  IF p_bitClearAdjustCharge = 1 THEN
+    SET v_Amount = v_Amount - v_Difference, v_Balance = v_Balance - v_Difference, v_Difference = 0, v_Adjusted = 0;
+  END IF;
+  IF p_nvCode12Charge IS NOT NULL THEN
+    SET v_Balance = v_Balance + p_nvCode12Charge - v_Amount, v_Difference = v_Difference + p_nvCode12Charge - v_Amount,
+      v_Amount = p_nvCode12Charge, v_Adjusted = 1;
+  END IF;
+  SET v_Amount = v_Amount + COALESCE(p_monAdditionalCharge, 0), v_Balance = v_Balance + COALESCE(p_monAdditionalCharge, 0);
+  IF p_bitCloseOnZeroBalance = 1 AND v_Balance = 0 THEN
+    SET v_Next = 109;
+  END IF;
+  IF v_Next IS NOT NULL AND NOT EXISTS (SELECT 1 FROM tbl_NextStage WHERE int_StageID = p_intStageId AND int_NextStageID = v_Next) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
   END IF;
-  CALL core_Action('Ticket', p_int_TicketID, p_intStageId, p_intNextStageID, p_intAttendantID, p_dtEventDateTime, p_strNotes,
+  CALL core_Action('Ticket', p_int_TicketID, p_intStageId, v_Next, p_intAttendantID, p_dtEventDateTime, p_strNotes,
     p_intReasonId, COALESCE(p_nvStatus, 'Stage set'), p_nvDesc, p_intEventTypeID, p_intEventDescID, p_intOperationID, v_EventID);
-  UPDATE tbl_Ticket SET dt_NextStageDate = COALESCE(p_dtNextStageDate, dt_NextStageDate),
-    mon_Amount = mon_Amount + COALESCE(p_monAdditionalCharge, 0), mon_Balance = mon_Balance + COALESCE(p_monAdditionalCharge, 0)
+  UPDATE tbl_Ticket SET dt_NextStageDate = COALESCE(p_dtNextStageDate, dt_NextStageDate), mon_Amount = v_Amount,
+    mon_Balance = v_Balance, mon_AdjustedDifference = v_Difference, bit_AdjustedCharge = v_Adjusted
   WHERE int_TicketID = p_int_TicketID;
-  SELECT CONCAT('PCN moved to ', (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = p_intNextStageID), '.');
+  SELECT CONCAT('PCN moved to ', (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = COALESCE(v_Next, p_intStageId)), '.');
 END //
 
 -- The state machine: a ticket whose stage's time is up moves to its stage's automatic next stage
@@ -782,7 +804,8 @@ BEGIN
   SELECT 'PCN re-issued.';
 END //
 
--- Restarts the current stage's clock. 001: cancelled; 002: moved.
+-- Restarts the current stage's clock; the answer gives the next stage date in the .NET format p_nvReturnDateFormat (its
+-- dd, MM and yyyy; dd/MM/yyyy when none is sent). 001: cancelled; 002: moved.
 CREATE PROCEDURE GTKT_SP_RestartState(p_intTicketId BIGINT, p_intAttendantID INT, p_strNotes TEXT, p_dtEventDateTime DATETIME,
   p_nvStateName VARCHAR(100), p_dtNextStateDate DATETIME, p_intStageId INT, p_nvReturnDateFormat VARCHAR(50), p_intReasonId INT,
   p_intUserAssignedTo INT, p_nvLocaleID VARCHAR(50))
@@ -792,7 +815,8 @@ BEGIN
     p_intReasonId, 'State restarted', p_nvStateName, v_EventID);
   UPDATE tbl_Ticket SET dt_NextStageDate = p_dtNextStateDate, int_AssignedTo = COALESCE(p_intUserAssignedTo, int_AssignedTo)
   WHERE int_TicketID = p_intTicketId;
-  SELECT CONCAT('State restarted. Next stage date: ', DATE_FORMAT(p_dtNextStateDate, '%d/%m/%Y'), '.');
+  SELECT CONCAT('State restarted. Next stage date: ', DATE_FORMAT(p_dtNextStateDate, REPLACE(REPLACE(REPLACE(
+    COALESCE(NULLIF(p_nvReturnDateFormat, ''), 'dd/MM/yyyy'), 'yyyy', '%Y'), 'MM', '%m'), 'dd', '%d')), '.');
 END //
 
 -- The keeper's details from the licensing authority. 003: no such ticket.

@@ -337,14 +337,15 @@ BEGIN
     int_RVID = COALESCE(p_RVID, int_RVID), dt_PoundCharge = COALESCE(p_PoundCharge, dt_PoundCharge), dt_Updated = NOW();
 END //
 
+-- Records a removal action's event on the ticket: its description is p_Desc, else the removal stage's name.
 CREATE PROCEDURE misc_RemovalEvent(p_TicketID BIGINT, p_AttendantID INT, p_EventDateTime DATETIME, p_Notes TEXT,
-  p_ReasonID INT, p_Status VARCHAR(200), p_EventTypeID INT, p_EventDescID INT, p_OperationID INT)
+  p_ReasonID INT, p_Status VARCHAR(200), p_EventTypeID INT, p_EventDescID INT, p_OperationID INT, p_Desc VARCHAR(1000))
 BEGIN
   DECLARE v_Stage INT;
   DECLARE v_Event BIGINT;
   SELECT int_StageID INTO v_Stage FROM tbl_Ticket WHERE int_TicketID = p_TicketID;
   CALL core_RecordEvent('Ticket', p_TicketID, p_AttendantID, p_EventDateTime, v_Stage, v_Stage, p_ReasonID, p_Status,
-    (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = misc_RemovalStage(p_TicketID)),
+    COALESCE(NULLIF(p_Desc, ''), (SELECT nv_StageName FROM tbl_Stage WHERE int_StageID = misc_RemovalStage(p_TicketID))),
     p_EventTypeID, p_EventDescID, p_OperationID, p_Notes, v_Event);
 END //
 
@@ -384,7 +385,7 @@ BEGIN
   CALL misc_SetRemoval(p_intTicketID, NULLIF(p_intAssignedPound, 0), '', NULLIF(p_intAssignedEnforcementVehicle, 0), NULL);
   UPDATE tbl_VehicleRemoval SET nv_VSRCode = p_nvVSRCode WHERE int_TicketID = p_intTicketID;
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle marked for removal', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle marked for removal', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -399,7 +400,7 @@ BEGIN
   CALL misc_RemovalMove(p_intTicketID, 421, '001');
   CALL misc_SetRemoval(p_intTicketID, p_intAssignedPound, NULL, p_intAssignedEnforcementVehicle, NULL);
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle removed, en route to pound', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle removed, en route to pound', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -412,7 +413,7 @@ BEGIN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '003';
   END IF;
   CALL misc_RemovalMove(p_intTicketID, 422, '001');
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle received at pound', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle received at pound', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -477,7 +478,7 @@ BEGIN
   END IF;
   CALL misc_SetRemoval(p_intTicketID, NULLIF(p_intAssignedPound, 0), '', NULLIF(p_intAssignedEnforcementVehicle, 0), NULL);
   CALL misc_AddCharge(p_intTicketID, p_monAdditionalCharge);
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle moved to another location', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle moved to another location', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -501,7 +502,7 @@ BEGIN
   END IF;
   CALL misc_RemovalMove(p_intTicketID, 425, '003');
   CALL misc_RecalculateCharge(p_intTicketID, p_monRecalculateCharge);
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle disposed of', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle disposed of', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -515,7 +516,7 @@ BEGIN
   END IF;
   CALL misc_RemovalMove(p_intTicketID, 426, '003');
   CALL misc_RecalculateCharge(p_intTicketID, p_monRecalculateCharge);
-  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle removal cancelled', NULL, NULL, NULL);
+  CALL misc_RemovalEvent(p_intTicketID, p_intAttendantID, p_dtEventDateTime, p_strNotes, p_intReasonID, 'Vehicle removal cancelled', NULL, NULL, NULL, NULL);
   CALL misc_RemovalName(p_intTicketID);
 END //
 
@@ -548,8 +549,9 @@ BEGIN
   SELECT 'Logged out';
 END //
 
--- Sets a removal's stage, pound, bay and removal vehicle: 001 the bay holds another vehicle, 002 the removal
--- vehicle is carrying another vehicle to the pound. Returns the new removal stage's name.
+-- Sets a removal's stage, pound, bay and removal vehicle, the action to take going into the event's notes: 001 the bay
+-- holds another vehicle, 002 the removal vehicle is carrying another vehicle to the pound. Returns the new removal
+-- stage's name.
 CREATE PROCEDURE GTKT_SP_ChangePVTRemovalStage(p_intObjectID BIGINT, p_intAttendantID INT, p_strNotes TEXT,
   p_nvLocaleID VARCHAR(10), p_intStageId INT, p_intReasonId INT, p_intPoundID INT, p_pstrDescCol VARCHAR(200),
   p_pintEventDescID INT, p_pintEventTypeID INT, p_intOperationID INT, p_pstrStatus VARCHAR(50), p_intNewRemovalStageID INT,
@@ -566,8 +568,9 @@ BEGIN
   END IF;
   UPDATE tbl_Ticket SET int_ClampRemStageID = p_intNewRemovalStageID WHERE int_TicketID = p_intObjectID;
   CALL misc_SetRemoval(p_intObjectID, v_Pound, p_nvBayNumber, NULLIF(p_intRVID, 0), p_dtPoundChargeDate);
-  CALL misc_RemovalEvent(p_intObjectID, p_intAttendantID, NULL, p_strNotes, p_intReasonId,
-    COALESCE(NULLIF(p_pstrStatus, ''), 'Removal stage changed'), p_pintEventTypeID, p_pintEventDescID, p_intOperationID);
+  CALL misc_RemovalEvent(p_intObjectID, p_intAttendantID, NULL, CONCAT_WS('; ', p_strNotes, NULLIF(p_nvActionToTake, '')),
+    p_intReasonId, COALESCE(NULLIF(p_pstrStatus, ''), 'Removal stage changed'), p_pintEventTypeID, p_pintEventDescID,
+    p_intOperationID, p_pstrDescCol);
   CALL misc_RemovalName(p_intObjectID);
 END //
 

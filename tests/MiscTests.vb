@@ -516,7 +516,8 @@ Public Class MiscTests
     Private Shared Function ChangeRemovalStage(ByVal ticket As Long, ByVal stage As Integer, ByVal bay As String, ByVal rv As Long) As ChangePVTRemovalStageResponseInfo
         Return Soap.Call(GetType(ChangePVTRemovalStage), "ChangePVTRemovalStage", New ChangePVTRemovalStageRequestInfo With {
             .intObjectID = CInt(ticket), .intAttendantID = 1, .intStageID = 400, .intNewRemovalStageID = stage, .intPoundID = 1, .nvBayNumber = bay,
-            .intRVID = CInt(rv), .dtPoundChargeDate = Today, .strStatus = "Removal stage set", .nvLocaleID = "en-GB"})
+            .intRVID = CInt(rv), .dtPoundChargeDate = Today, .strStatus = "Removal stage set", .nvLocaleID = "en-GB",
+            .strDescCol = "Moved into the pound", .sActionToTake = "Release on payment"})
     End Function
 
     <Fact>
@@ -529,6 +530,8 @@ Public Class MiscTests
         Assert.Equal("Accepted at pound", response.ErrorMessage)
         Assert.Equal(423, CInt(Col(ticket, "int_ClampRemStageID")))
         Assert.Equal(bay, Db.Scalar("SELECT nv_BayNumber FROM tbl_VehicleRemoval WHERE int_TicketID = @p0", ticket))
+        Assert.Equal("Moved into the pound|Release on payment", Db.Scalar("SELECT CONCAT_WS('|', e.nv_Desc, n.nt_Notes) FROM tbl_Event e " &
+            "JOIN tbl_Notes n ON n.int_EventID = e.int_EventID WHERE e.nv_ObjectType = 'Ticket' AND e.int_ObjectID = @p0", ticket))
     End Sub
 
     <Fact>

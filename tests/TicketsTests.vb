@@ -396,6 +396,8 @@ Public Class TicketsTests
             .strStateName = "Notice to owner", .dtNextStateDate = New Date(2030, 5, 6), .intStageID = 101, .strReturnDateFormat = "dd/MM/yyyy", .nvLocaleID = "en-GB"}
         Check(Soap.Call(GetType(RestartState), "RestartState", request), "000", "State restarted. Next stage date: 06/05/2030.")
         Assert.Equal(New Date(2030, 5, 6), CDate(Col(ticket, "dt_NextStageDate")))
+        request.strReturnDateFormat = "MM/dd/yyyy"
+        Check(Soap.Call(GetType(RestartState), "RestartState", request), "000", "State restarted. Next stage date: 05/06/2030.")
         request.intStageID = 100
         Check(Soap.Call(GetType(RestartState), "RestartState", request), "002", "WSPCNMovedToAnotherState")
     End Sub
@@ -448,6 +450,23 @@ Public Class TicketsTests
         request.intStageID = 101
         request.intNextStageID = 106
         Check(Soap.Call(GetType(SetPCNToAlternateStage), "SetPCNToAlternateStage", request), "002")
+    End Sub
+
+    <Fact>
+    Public Sub SetPcnToAlternateStageAdjustsTheCode12ChargeAndClosesOnZeroBalance()
+        Dim ticket = NewTicket(101, amount:=70D, balance:=60D)
+        Dim request As New SetPCNToAlternateStageRequestInfo With {.intAttendantId = 1, .intTicketID = CInt(ticket), .intStageID = 101, .dtEventDateTime = Now,
+            .strNotes = "Code 12", .nvStatus = "Code 12", .intNextStageID = 103, .bitSaveStageID = False, .dtNextStageDate = New Date(2030, 3, 4), .nvCode12Charge = 50D, .nvLocaleID = "en-GB", .nvDesc = "Set"}
+        Check(Soap.Call(GetType(SetPCNToAlternateStage), "SetPCNToAlternateStage", request), "000")
+        Assert.Equal(101, Stage(ticket))
+        Assert.Equal("50|40|1", Db.Scalar("SELECT CONCAT_WS('|', FORMAT(mon_Amount, 0), FORMAT(mon_Balance, 0), bit_AdjustedCharge + 0) FROM tbl_Ticket WHERE int_TicketID = @p0", ticket))
+        request.nvCode12Charge = 0D : request.bitClearAdjustCharge = True
+        Check(Soap.Call(GetType(SetPCNToAlternateStage), "SetPCNToAlternateStage", request), "000")
+        Assert.Equal("70|60|0", Db.Scalar("SELECT CONCAT_WS('|', FORMAT(mon_Amount, 0), FORMAT(mon_Balance, 0), bit_AdjustedCharge + 0) FROM tbl_Ticket WHERE int_TicketID = @p0", ticket))
+        request.nvCode12Charge = 10D : request.bitClearAdjustCharge = False : request.bitCloseOnZeroBalance = True : request.bitSaveStageID = True
+        Check(Soap.Call(GetType(SetPCNToAlternateStage), "SetPCNToAlternateStage", request), "000", "PCN moved to Closed.")
+        Assert.Equal(109, Stage(ticket))
+        Assert.Equal(0D, CDec(Col(ticket, "mon_Balance")))
     End Sub
 
     <Fact>
