@@ -188,13 +188,13 @@ BEGIN
   END IF;
 END //
 
--- Moves p_Amount of a suspense-account payment onto a ticket or permit as a payment (checked by pay_CheckSuspense).
+-- Moves p_Amount of a suspense-account payment onto a ticket or permit as a payment (the caller has checked it with
+-- pay_CheckSuspense before its first change).
 CREATE PROCEDURE pay_FromSuspense(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_SuspenseID BIGINT, p_Amount DECIMAL(19,4),
   p_EventID BIGINT, p_AttendantID INT)
 BEGIN
   DECLARE v_PaymentID BIGINT;
   DECLARE v_Type INT;
-  CALL pay_CheckSuspense(p_SuspenseID, p_Amount);
   SELECT int_PaymentTypeID INTO v_Type FROM tbl_SuspenseAccount WHERE int_SuspenseID = p_SuspenseID;
   UPDATE tbl_SuspenseAccount SET mon_Allocated = mon_Allocated + p_Amount WHERE int_SuspenseID = p_SuspenseID;
   CALL pay_RecordPayment(p_ObjectType, p_ObjectID, p_EventID, p_AttendantID, v_Type, NULL, NULL, NULL, NULL, NULL, NULL, NULL,

@@ -451,15 +451,18 @@ BEGIN
   DECLARE v_Stage INT;
   DECLARE v_EventID BIGINT;
   DECLARE v_TakesPayment TINYINT;
-  SELECT IF(p.bit_Cancelled OR s.bit_FinishState, NULL, p.int_StageID), COALESCE(t.bit_ProcessPayment, 0) INTO v_Stage, v_TakesPayment
-  FROM tbl_Permit p LEFT JOIN tbl_Stage s ON s.int_StageID = p.int_StageID LEFT JOIN tbl_PermitType t ON t.int_PermitTypeID = p.int_PermitTypeID
+  SELECT IF(p.bit_Cancelled OR s.bit_FinishState, NULL, p.int_StageID), COALESCE(t.bit_ProcessPayment, 0)
+    INTO v_Stage, v_TakesPayment
+  FROM tbl_Permit p LEFT JOIN tbl_Stage s ON s.int_StageID = p.int_StageID
+    LEFT JOIN tbl_PermitType t ON t.int_PermitTypeID = p.int_PermitTypeID
   WHERE p.int_PermitID = p_intPermitID;
   IF v_Stage IS NULL THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '001';
   END IF;
   CALL core_Action('Permit', p_intPermitID, v_Stage,
-    IF(p_boolIsSaveStage, IF(v_TakesPayment = 1 AND p_intNewStageID IN (114, 115), 105, p_intNewStageID), NULL), p_intAttendantID, NOW(),
-    p_strEventNotes, p_intReasonID, p_pstrStatus, p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID, p_intOperationID, v_EventID);
+    IF(p_boolIsSaveStage, IF(v_TakesPayment = 1 AND p_intNewStageID IN (114, 115), 105, p_intNewStageID), NULL),
+    p_intAttendantID, NOW(), p_strEventNotes, p_intReasonID, p_pstrStatus, p_pstrDescCol, p_pintEventTypeID, p_pintEventDescID,
+    p_intOperationID, v_EventID);
   UPDATE tbl_Permit p LEFT JOIN tbl_PermitType t ON t.int_PermitTypeID = p.int_PermitTypeID
   SET p.dt_Start = p_dtIssueDate, p.dt_End = p_dtValidUntil, p.dt_DOA = COALESCE(p_dtDOA, p.dt_DOA),
     p.nt_Notes = COALESCE(p_strNotes, p.nt_Notes),

@@ -67,10 +67,10 @@ Public Class LettersTests
     Public Sub MailMergeServiceTakesTicketsThroughTheirLifeCycle()
         ' Issued PCNs get their notice to owner, charge certificate and debt registration, under both regimes.
         Dim t = Ticket(100), tma = Ticket(100)
-        For Each [step] In New Object()() {New Object() {"NTO", t, 101}, New Object() {"ChargeCert", t, 103}, New Object() {"DREGTecOut", t, 104},
-                New Object() {"NTOTMA2004", tma, 400}, New Object() {"ChargeCertTMA2004", tma, 404}, New Object() {"DREGTMA2004", tma, 405}}
-            Assert.Equal("1", Ok(Merge(CStr([step](0)), CStr([step](1)))))
-            Assert.Equal(CInt([step](2)), StageOf("Ticket", CLng([step](1))))
+        For Each [step] In {Tuple.Create("NTO", t, 101), Tuple.Create("ChargeCert", t, 103), Tuple.Create("DREGTecOut", t, 104),
+                Tuple.Create("NTOTMA2004", tma, 400), Tuple.Create("ChargeCertTMA2004", tma, 404), Tuple.Create("DREGTMA2004", tma, 405)}
+            Assert.Equal("1", Ok(Merge([step].Item1, CStr([step].Item2))))
+            Assert.Equal([step].Item3, StageOf("Ticket", [step].Item2))
         Next
         Assert.Equal("Debt registration printed", Db.Scalar("SELECT nv_Status FROM tbl_Event WHERE nv_ObjectType = 'Ticket' AND int_ObjectID = @p0 ORDER BY int_EventID DESC LIMIT 1", t))
         Assert.Equal("tec.dat", Db.Scalar("SELECT r.nv_TecFileName FROM tbl_MailMergeRun r JOIN tbl_MailMergeItem i ON i.int_MailMergeRunID = r.int_MailMergeRunID " &
