@@ -117,13 +117,6 @@ CREATE TABLE tbl_Contact (
   dt_Created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
-CREATE TABLE tbl_TicketAttachment (
-  int_TicketAttachmentID BIGINT AUTO_INCREMENT PRIMARY KEY,
-  int_TicketID BIGINT NOT NULL,
-  nv_OriginalFileName VARCHAR(500),
-  bin_Attachment LONGBLOB
-);
-
 CREATE TABLE tbl_ProofOfOwnership (
   int_ProofOfOwnershipID BIGINT AUTO_INCREMENT PRIMARY KEY,
   int_TicketID BIGINT NOT NULL,
@@ -319,11 +312,14 @@ BEGIN
   SET v_TicketID = LAST_INSERT_ID();
   CALL tkt_SetAddress(v_TicketID, 1, p_OwnerName, p_OwnerAddr1, p_OwnerAddr2, p_OwnerAddr3, p_OwnerAddr4, p_OwnerAddr5,
     p_OwnerPostCode, p_OwnerCountry, p_AttendantID);
-  INSERT INTO tbl_TicketAttachment (int_TicketID, nv_OriginalFileName, bin_Attachment)
-    SELECT v_TicketID, f, b FROM (SELECT p_FileName1 f, p_Attachment1 b UNION ALL SELECT p_FileName2, p_Attachment2
-      UNION ALL SELECT p_FileName3, p_Attachment3 UNION ALL SELECT p_FileName4, p_Attachment4) a WHERE b IS NOT NULL;
   CALL core_RecordEvent('Ticket', v_TicketID, p_AttendantID, p_Issued, NULL, p_StageID, NULL, 'PCN issued', p_Operation,
     NULL, NULL, NULL, p_Notes, v_EventID);
+  -- The photos sent with it are the ticket's photographs (tbl_ObjectAttachment, db/20_events.sql), of its issue event.
+  INSERT INTO tbl_ObjectAttachment (nv_ObjectType, int_ObjectID, int_EventID, nv_AttachmentType, nv_OriginalFileName,
+    bin_Attachment, int_AttendantID)
+    SELECT 'Ticket', v_TicketID, v_EventID, 'P', f, b, p_AttendantID FROM (SELECT p_FileName1 f, p_Attachment1 b UNION ALL
+      SELECT p_FileName2, p_Attachment2 UNION ALL SELECT p_FileName3, p_Attachment3 UNION ALL SELECT p_FileName4, p_Attachment4) a
+    WHERE b IS NOT NULL;
   SELECT 'PCN added successfully.' AS strResult, v_TicketID AS intTicketId;
 END //
 

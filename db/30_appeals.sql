@@ -47,6 +47,17 @@ INSERT INTO tbl_NextStage (int_StageID, int_NextStageID) VALUES
   (363, 362), (363, 364), (363, 365), (363, 366), (363, 318), (363, 319),
   (367, 369), (367, 370), (368, 371), (368, 372), (370, 350), (372, 350);
 
+-- How the life cycle reaches these flows: from the stages at which a ticket awaits them to their first stages; and
+-- where a flow ends against the driver, on to the stage at which enforcement resumes (the letters printed after those
+-- stages lead on as they do, db/50_letters.sql).
+INSERT INTO tbl_NextStage (int_StageID, int_NextStageID) VALUES
+  -- pre-TMA: representations against the notice to owner, statutory declarations against the registered debt
+  (101, 300), (101, 301), (102, 300), (102, 301), (104, 311), (104, 312),
+  -- TMA 2004: challenges against the PCN, formal representations against the NTO, stat decs against the registered debt
+  (100, 350), (100, 351), (100, 352), (400, 355), (400, 356), (405, 367), (405, 368),
+  -- appeal refused or withdrawn, court decided for the council: the charge certificate
+  (309, 103), (310, 103), (318, 103), (318, 404), (365, 404), (366, 404);
+
 -- Appeals to the adjudicator: one row per appeal, its status following the actions on it.
 CREATE TABLE tbl_Appeal (
   int_AppealID BIGINT AUTO_INCREMENT PRIMARY KEY,

@@ -227,15 +227,22 @@ INSERT IGNORE INTO tbl_NextStage (int_StageID, int_NextStageID)
   WHERE m.int_ToStageID BETWEEN 504 AND 557 AND n.int_NextStageID <> m.int_ToStageID;
 DROP TEMPORARY TABLE tmp_MergeWait;
 
+-- From every open ticket stage a ticket may be written off (107), cancelled (108, 110) or closed (109), as from the
+-- first stages of the life cycle; a ticket written off may go back to the stage it came from.
+INSERT IGNORE INTO tbl_NextStage (int_StageID, int_NextStageID)
+  SELECT s.int_StageID, n.int_StageID FROM tbl_Stage s JOIN tbl_Stage n ON n.int_StageID IN (107, 108, 109, 110)
+  WHERE s.nv_ObjectType = 'Ticket' AND s.bit_FinishState = 0 AND s.int_StageID <> n.int_StageID;
+INSERT IGNORE INTO tbl_NextStage (int_StageID, int_NextStageID) SELECT 107, int_StageID FROM tbl_NextStage WHERE int_NextStageID = 107;
+
 DELIMITER //
 
--- The stage of a ticket or permit, NULL when there is none or it is cancelled.
-CREATE FUNCTION letters_StageOf(p_ObjectType VARCHAR(50), p_ObjectID BIGINT) RETURNS INT
+-- The stage of a ticket or permit, NULL when there is none or it is cancelled (with p_Cancelled: a ticket not cancelled).
+CREATE FUNCTION letters_StageOf(p_ObjectType VARCHAR(50), p_ObjectID BIGINT, p_Cancelled BOOL) RETURNS INT
   READS SQL DATA
 BEGIN
   DECLARE v_Stage INT;
   IF p_ObjectType = 'Ticket' THEN
-    SELECT IF(bit_Cancelled, NULL, int_StageID) INTO v_Stage FROM tbl_Ticket WHERE int_TicketID = p_ObjectID;
+    SELECT IF(bit_Cancelled <> p_Cancelled, NULL, int_StageID) INTO v_Stage FROM tbl_Ticket WHERE int_TicketID = p_ObjectID;
   ELSE
     SELECT IF(bit_Cancelled, NULL, int_StageID) INTO v_Stage FROM tbl_Permit WHERE int_PermitID = p_ObjectID;
   END IF;
@@ -403,9 +410,12 @@ BEGIN
   DECLARE v_N INT DEFAULT 1;
   DECLARE v_ID BIGINT;
   DECLARE v_Event BIGINT;
+  DECLARE v_Cancelled BOOL;
   SELECT nv_ObjectType, int_ToStageID, nv_Status, bit_Letters INTO v_Type, v_Target, v_Status, v_Letters
     FROM tbl_MailMergeType WHERE nv_ProcName = p_Proc;
   SET v_Target = COALESCE(NULLIF(p_NextStageID, 0), v_Target);
+  -- The cancelled-PCN letter goes to tickets cancelled at the stage it waits at; other merges take open objects.
+  SET v_Cancelled = v_Target <=> (SELECT int_ToStageID FROM tbl_MailMergeType WHERE nv_MailMerge = 'PCNCancelledLetterOut');
   IF v_Letters = 1 THEN
     CALL letters_SplitIds(p_LetterIDs);
     DROP TEMPORARY TABLE IF EXISTS tmp_letters_letters;
@@ -416,10 +426,10 @@ BEGIN
   ELSE
     CALL letters_SplitIds(p_ObjectIDs);
   END IF;
-  IF EXISTS (SELECT 1 FROM tmp_letters_ids i WHERE letters_StageOf(v_Type, i.id) IS NULL
-       OR (NULLIF(p_MergeStageID, 0) IS NOT NULL AND letters_StageOf(v_Type, i.id) <> p_MergeStageID)
-       OR (v_Target IS NOT NULL AND letters_StageOf(v_Type, i.id) <> v_Target AND NOT EXISTS (SELECT 1 FROM tbl_NextStage n
-             WHERE n.int_StageID = letters_StageOf(v_Type, i.id) AND n.int_NextStageID = v_Target))) THEN
+  IF EXISTS (SELECT 1 FROM tmp_letters_ids i WHERE letters_StageOf(v_Type, i.id, v_Cancelled) IS NULL
+       OR (NULLIF(p_MergeStageID, 0) IS NOT NULL AND letters_StageOf(v_Type, i.id, v_Cancelled) <> p_MergeStageID)
+       OR (v_Target IS NOT NULL AND letters_StageOf(v_Type, i.id, v_Cancelled) <> v_Target AND NOT EXISTS (SELECT 1
+             FROM tbl_NextStage n WHERE n.int_StageID = letters_StageOf(v_Type, i.id, v_Cancelled) AND n.int_NextStageID = v_Target))) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '100';
   END IF;
   IF v_Org IS NULL THEN
@@ -435,8 +445,11 @@ BEGIN
   SET v_Run = LAST_INSERT_ID();
   WHILE v_N <= v_Count DO
     SELECT id INTO v_ID FROM tmp_letters_ids WHERE n = v_N;
-    CALL core_Action(v_Type, v_ID, letters_StageOf(v_Type, v_ID), v_Target, p_AttendantID, p_EventDateTime, NULL, NULL,
+    -- core_Action moves open objects: a cancelled ticket is moved as an open one, then cancelled again.
+    UPDATE tbl_Ticket SET bit_Cancelled = 0 WHERE v_Cancelled AND int_TicketID = v_ID;
+    CALL core_Action(v_Type, v_ID, letters_StageOf(v_Type, v_ID, FALSE), v_Target, p_AttendantID, p_EventDateTime, NULL, NULL,
       COALESCE(NULLIF(p_Status, ''), v_Status), p_Desc, p_EventTypeID, p_EventDescID, NULL, v_Event);
+    UPDATE tbl_Ticket SET bit_Cancelled = 1 WHERE v_Cancelled AND int_TicketID = v_ID;
     INSERT INTO tbl_MailMergeItem (int_MailMergeRunID, nv_ObjectType, int_ObjectID, int_EventID) VALUES (v_Run, v_Type, v_ID, v_Event);
     SET v_N = v_N + 1;
   END WHILE;

@@ -522,7 +522,7 @@ END //
 
 -- Changes the dates of payments of a ticket (source type 1: a permit). p_strModifiedDates lists "paymentID~date" pairs
 -- separated by "|". 001 when the object is not at p_intStageId, 002 when a payment listed is not one of its payments
--- in force.
+-- in force or its date is not a date.
 CREATE PROCEDURE GTKT_SP_ModifyPaymentDateGeneric(p_intTicketId BIGINT, p_intAttendantID INT, p_strNotes TEXT,
   p_strModifiedDates VARCHAR(4000), p_intStageId INT, p_intReasonId INT, p_intSourceType INT, p_pstrDescCol VARCHAR(200),
   p_pintEventDescID INT, p_pintEventTypeID INT, p_intOperationID INT, p_pstrStatus VARCHAR(50), p_nvLocaleID VARCHAR(10))
@@ -539,7 +539,7 @@ BEGIN
     IF NOT EXISTS (SELECT 1 FROM tbl_Payment WHERE v_Type = 'Ticket' AND int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT)
         AND nv_ObjectType = v_Type AND int_ObjectID = p_intTicketId AND bit_Undone = 0 UNION ALL SELECT 1 FROM tbl_PermitPayment
         WHERE v_Type = 'Permit' AND int_PaymentID = CAST(SUBSTRING_INDEX(v_Item, '~', 1) AS INT) AND nv_ObjectType = v_Type
-        AND int_ObjectID = p_intTicketId AND bit_Undone = 0) THEN
+        AND int_ObjectID = p_intTicketId AND bit_Undone = 0) OR CAST(SUBSTRING_INDEX(v_Item, '~', -1) AS DATETIME) IS NULL THEN
       SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '002';
     END IF;
   END WHILE;

@@ -192,6 +192,41 @@ Public Class AppealsTests
         Assert.Equal("Returned from rejected statutory declaration", Status("tbl_StatDec", t))
     End Sub
 
+    ' ---- from the life cycle: a PCN issued (100) goes into a representation and on to the charge certificate ----
+
+    ''' <summary>Takes the ticket through each (web service, method, stage seen, stage reached) in turn.</summary>
+    Private Shared Sub Steps(ByVal ticket As Long, ByVal ParamArray steps() As Tuple(Of Type, String, Integer, Integer))
+        For Each [step] In steps
+            Assert.Equal("000", CStr(Act([step].Item1, [step].Item2, ticket, [step].Item3).ErrorCode))
+            Assert.Equal([step].Item4, StageOf(ticket))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub APcnGoesIntoARepresentationAgainstTheNoticeToOwner()
+        Dim t = TicketsTests.Issue()
+        Assert.Equal("1", CStr(LettersTests.Merge("NTO", CStr(t)).ErrorMessage))
+        Steps(t, Tuple.Create(GetType(MarkInRepresentation), "MarkInRepresentation", 101, 301),
+            Tuple.Create(GetType(MarkNoticeOfRejectionReady), "MarkNoticeOfRejectionReady", 301, 303),
+            Tuple.Create(GetType(MarkInAppeal), "MarkInAppeal", 303, 304),
+            Tuple.Create(GetType(AppealRefused), "MarkAppealRejectionReady", 304, 309))
+        Assert.Equal("1", CStr(LettersTests.Merge("ChargeCert", CStr(t)).ErrorMessage))
+        Assert.Equal(103, StageOf(t))
+    End Sub
+
+    <Fact>
+    Public Sub APcnGoesIntoAnInformalThenAFormalRepresentationTMA2004()
+        Dim t = TicketsTests.Issue()
+        Steps(t, Tuple.Create(GetType(MarkInformalRepresentationReceivedTMA2004), "MarkInformalRepresentationReceivedTMA2004", 100, 351),
+            Tuple.Create(GetType(MarkInformalRepresentationRejectedTMA2004), "MarkInformalRepresentationRejectedTMA2004", 351, 354),
+            Tuple.Create(GetType(MarkFormalRepresentationReceivedTMA2004), "MarkFormalRepresentationReceivedTMA2004", 354, 355),
+            Tuple.Create(GetType(MarkNoticeOfRejectionReadyTMA2004), "MarkNoticeOfRejectionReadyTMA2004", 355, 358),
+            Tuple.Create(GetType(MarkInAppealTMA2004), "cv", 358, 359),
+            Tuple.Create(GetType(AppealRefusedTMA2004), "MarkAppealRejectionReadyTMA2004", 359, 365))
+        Assert.Equal("1", CStr(LettersTests.Merge("ChargeCertTMA2004", CStr(t)).ErrorMessage))
+        Assert.Equal(404, StageOf(t))
+    End Sub
+
     ' ---- court ----
 
     <Fact>

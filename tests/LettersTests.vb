@@ -41,7 +41,7 @@ Public Class LettersTests
         Return r
     End Function
 
-    Private Shared Function Merge(ByVal key As String, ByVal ids As String, Optional ByVal letters As String = Nothing) As mailMergeResponseInfo
+    Friend Shared Function Merge(ByVal key As String, ByVal ids As String, Optional ByVal letters As String = Nothing) As mailMergeResponseInfo
         Return Soap.Call(GetType(MailMergeService), "performMailMergeUpdates", New mailMergeRequestInfo With {.nvMailMerge = key, .nvObjectID = ids,
             .nvCorrespondenceID = letters, .intAttendantId = 1, .dtEventDateTime = Now, .intStoredMIMEType = 1, .intOutputMIMEType = 2,
             .nvOriginalFileName = key & ".docx", .VBStoredData = Document, .intOrganisationID = 1, .nvTecFileName = "tec.dat"})
@@ -92,11 +92,26 @@ Public Class LettersTests
         Assert.Equal(57, keys.Length)
         For Each key In keys
             Dim target = CInt(Db.Scalar("SELECT int_ToStageID FROM tbl_MailMergeType WHERE nv_MailMerge = @p0", key))
-            Dim waiting = CInt(Db.Scalar("SELECT MIN(int_StageID) FROM tbl_NextStage WHERE int_NextStageID = @p0 AND int_StageID < 500", target))
+            Dim waiting = CInt(Db.Scalar("SELECT MIN(int_StageID) FROM tbl_NextStage WHERE int_NextStageID = @p0 AND int_StageID < 500 AND int_StageID <> 107", target))
             Dim a = Ticket(waiting), b = Ticket(waiting)
+            Db.Scalar("UPDATE tbl_Ticket SET bit_Cancelled = 1 WHERE int_StageID = 108 AND int_TicketID IN (@p0, @p1)", a, b)
             Assert.Equal("2", Ok(Merge(key, a & "," & b)))
             Assert.Equal(target, StageOf("Ticket", a))
             Assert.Equal(target, StageOf("Ticket", b))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PcnCancelledLetterGoesToTheTicketsCancelled()
+        Dim a = TicketsTests.Issue(), b = TicketsTests.Issue()
+        For Each t In {a, b}
+            Ok(Soap.Call(GetType(CancelTicket), "Cancel", New cancelTicketRequestInfo With {.intTicketID = CInt(t), .intAttendantID = 1,
+                .dtEventDateTime = Now, .intStageID = 100, .nvLocaleID = "en-GB"}))
+        Next
+        Assert.Equal("1", Ok(Merge("PCNCancelledLetterOut", CStr(a))))
+        Assert.Equal("1", Ok(MergeEx("PCNCancelledLetterOut", CStr(b), 108, 557)))
+        For Each t In {a, b}
+            Assert.Equal("557|1", Db.Scalar("SELECT CONCAT(int_StageID, '|', bit_Cancelled + 0) FROM tbl_Ticket WHERE int_TicketID = @p0", t))
         Next
     End Sub
 

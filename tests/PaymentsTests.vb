@@ -331,6 +331,21 @@ Public Class PaymentsTests
     End Sub
 
     <Fact>
+    Public Sub ModifyPaymentDatesChecksEveryDateBeforeChangingAny()
+        Dim ticket = TicketsTests.Issue()
+        Assert.Equal("000", Pay(ticket, 100, 20D, 70D, 100).ErrorCode)
+        Assert.Equal("000", Pay(ticket, 100, 30D, 50D, 100).ErrorCode)
+        Dim ids = CStr(Db.Scalar("SELECT GROUP_CONCAT(int_PaymentID ORDER BY int_PaymentID) FROM tbl_Payment WHERE int_ObjectID = @p0 AND nv_ObjectType = 'Ticket'", ticket)).Split(","c)
+        Dim before = Events("Ticket", ticket)
+        Dim response As ModifyPaymentDateResponseInfo = Soap.Call(GetType(ModifyPaymentDate), "ModifyPaymentDates", New ModifyPaymentDateRequestInfo With {
+            .intTicketID = CInt(ticket), .intAttendantID = 1, .intStageID = 100, .strModifiedDates = ids(0) & "~2024-01-02|" & ids(1) & "~not-a-date",
+            .strStatus = "Open", .strDescCol = "Modify payment dates", .nvLocaleID = "en-GB"})
+        Assert.Equal("002", response.ErrorCode)
+        Assert.Equal(0L, Convert.ToInt64(Db.Scalar("SELECT COUNT(*) FROM tbl_Payment WHERE int_PaymentID = @p0 AND dt_PaymentDate = '2024-01-02'", ids(0))))
+        Assert.Equal(before, Events("Ticket", ticket))
+    End Sub
+
+    <Fact>
     Public Sub ReceiptsAreAttachedToTicketAndPermitPayments()
         Dim ticket = NewTicket(600, 0D)
         Dim onTicket As AddPaymentReceiptResponseInfo = Soap.Call(GetType(AddPaymentReceipt), "addPaymentReceipt", New AddPaymentReceiptRequestInfo With {

@@ -5,7 +5,8 @@ Public Class TicketsTests
 
     ' Stages seeded by db/10_tickets.sql: 100 PCN issued, 101 notice to owner, 102 keeper enquiry, 103 charge
     ' certificate, 104 debt registered, 111 warrant requested, 106 warrant issued, 107 written off, 108 cancelled,
-    ' 109 closed, 110 cancelled with letter (108..110 finish), 120 awaiting payment (no next stage); fines 180 -> 181.
+    ' 109 closed, 110 cancelled with letter (108..110 finish), 120 awaiting payment; fines 180 -> 181. Every open stage may
+    ' go to 107..110 (db/50_letters.sql).
     Private Shared Function NewTicket(ByVal stage As Integer, Optional ByVal reg As String = "AB12CDE", Optional ByVal amount As Decimal = 70D, Optional ByVal balance As Decimal = 70D) As Long
         Return Db.Insert("INSERT INTO tbl_Ticket (nv_PCNNumber, int_OrganisationID, int_StageID, nv_VRM, mon_Amount, mon_Balance, int_LocationID, int_ContraventionID, dt_Issued) VALUES (@p0, 1, @p1, @p2, @p3, @p4, 1, 1, NOW())",
             "TK" & Guid.NewGuid().ToString("N").Substring(0, 12), stage, reg, amount, balance)
@@ -35,6 +36,11 @@ Public Class TicketsTests
             .strVehicleOwnerName = "Olga Owner", .strVehicleOwnerAddr1 = "1 Main Road", .strVehicleOwnerPostCode = "AB1 2CD", .intUserAssignedTo = 1}
     End Function
 
+    ''' <summary>Issues a new PCN (stage 100) through AddTicket.addTicket and returns its id.</summary>
+    Friend Shared Function Issue() As Long
+        Return CType(Soap.Call(GetType(AddTicket), "addTicket", NewPcn("P" & Guid.NewGuid().ToString("N").Substring(0, 10))), addTicketResponseInfo).intTicketId
+    End Function
+
     <Fact>
     Public Sub AddTicketIssuesPcnsAndCitations()
         Dim pcn = "P" & Guid.NewGuid().ToString("N").Substring(0, 10)
@@ -53,7 +59,9 @@ Public Class TicketsTests
         response = Soap.Call(GetType(AddTicket), "addTicket", citation)
         Check(response, "000")
         Assert.Equal(45D, CDec(Col(response.intTicketId, "mon_Amount")))
-        Assert.Equal("photo.jpg", Db.Scalar("SELECT nv_OriginalFileName FROM tbl_TicketAttachment WHERE int_TicketID = @p0", CLng(response.intTicketId)))
+        Dim photos As GetPhotographResponse = Soap.Call(GetType(CPMSPvt3), "GetPhotograph", New GetPhotographRequest With {.ticketnumber = "C" & pcn})
+        Assert.Equal("photo.jpg", photos.Photos.Single().ImageName)
+        Assert.Equal(citation.binAttachment1, photos.Photos.Single().Image)
 
         Check(Soap.Call(GetType(AddTicket), "addTicket", NewPcn(pcn)), "001", "PCNAlreadyExists")
         Check(Soap.Call(GetType(AddTicket), "addTicket", NewPcn("N" & pcn, "HH-UNKNOWN")), "002", "HandheldNotPresent")
@@ -180,9 +188,9 @@ Public Class TicketsTests
 
         Check(Cancel(ticket, 108), "001", "PCNCancelled")
         Check(Cancel(NewTicket(101), 100), "002", "WSAssinTicketError2")
-        Dim waiting = NewTicket(120)
-        Check(Cancel(waiting, 120), "100", "OperationNotpermitted")
-        Assert.Equal(120, Stage(waiting))
+        Dim closed = NewTicket(109)
+        Check(Cancel(closed, 109), "100", "OperationNotpermitted")
+        Assert.Equal(109, Stage(closed))
     End Sub
 
     <Fact>
@@ -327,7 +335,7 @@ Public Class TicketsTests
         Check(Finish(ticket, 100), "000", "PCN closed.")
         Assert.Equal(109, Stage(ticket))
         Check(Finish(ticket, 100), "002", "WSFinishStateMovedState")
-        Check(Finish(NewTicket(120), 120), "003", "WSFinishStateNotPermitted")
+        Check(Finish(NewTicket(109), 109), "003", "WSFinishStateNotPermitted")
     End Sub
 
     <Fact>
@@ -498,6 +506,24 @@ Public Class TicketsTests
         Check(Soap.Call(GetType(ReturnFromWriteOff), "ReturnFromWriteOff", back), "000", "PCN returned from write-off.")
         Assert.Equal(103, Stage(ticket))
         Assert.Equal(New Date(2030, 2, 1), CDate(Col(ticket, "dt_NextStageDate")))
+    End Sub
+
+    <Fact>
+    Public Sub TicketsServedATma2004NoticeAreCancelledClosedAndWrittenOff()
+        Dim tickets = {Issue(), Issue(), Issue(), Issue()}
+        Assert.Equal("4", LettersTests.Merge("NTOTMA2004", String.Join(",", tickets)).ErrorMessage)
+        Check(Cancel(tickets(0), 400), "000")
+        Check(Soap.Call(GetType(CancelAndSendLetter), "cancelAndSendLetter", New cancelAndSendLetterRequestInfo With {.intTicketID = CInt(tickets(1)),
+            .intAttendantID = 1, .dtEventDateTime = Now, .intStageID = 400, .strDriverName = "Dan Driver", .nvLocaleID = "en-GB"}), "000")
+        Check(Finish(tickets(2), 400), "000")
+        Assert.Equal({108, 110, 109}, tickets.Take(3).Select(Function(t) Stage(t)).ToArray())
+
+        Check(Soap.Call(GetType(WriteOff), "dr", New WriteOffRequestInfo With {.intAttendantId = 1, .intTicketID = CInt(tickets(3)), .intStageID = 400,
+            .dtEventDateTime = Now, .strNotes = "Gone away", .monAmountOwned = "70.00", .monAmountPaid = "0.00", .nvLocaleID = "en-GB"}), "000")
+        Assert.Equal(107, Stage(tickets(3)))
+        Check(Soap.Call(GetType(ReturnFromWriteOff), "ReturnFromWriteOff", New ReturnFromWriteOffRequestInfo With {.intAttendantId = 1,
+            .intTicketID = CInt(tickets(3)), .intStageID = 107, .dtEventDateTime = Now, .strNotes = "Found", .dtNextStageDate = Now.AddDays(28)}), "000")
+        Assert.Equal(400, Stage(tickets(3)))
     End Sub
 
 End Class
