@@ -42,7 +42,7 @@ Public Class addPrePayRequestInfo
     Dim _nveCardNumber As String = String.Empty
     Dim _intOrganisationID As Integer = 0
     Dim _intStageID As Integer = 0
-    Dim _nvStatusType As String = String.Empty
+    Dim _nvStatusType As Integer = 0
     Dim _monAdditionalCharges As Decimal = Decimal.Zero
     Dim _monAdditionalTaxCharges As Decimal = Decimal.Zero
     Dim _monAmount As Decimal = Decimal.Zero

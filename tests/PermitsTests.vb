@@ -466,6 +466,10 @@ Public Class PermitsTests
             .Name = "Ann", .Phone = "0100", .intPaymentTypeID = 1, .dtPaymentDate = Now, .nvLocaleID = "en"})
         Assert.Equal("000", added.ErrorCode)
         Assert.Equal(20D, CDec(Db.Scalar("SELECT mon_Amount FROM tbl_PermitPayment WHERE nv_ObjectType = 'PrePayCard' AND int_ObjectID = @p0", added.ID)))
+        ' A card sent without its status type is added too.
+        Assert.Equal("000", CType(Soap.Call(GetType(AddPrePayCard), "addPrePayCard", New addPrePayRequestInfo With {.nveCardNumber = "E" & NewNumber(),
+            .intOrganisationID = 1, .intStageID = 730, .monAmount = 5, .monBalance = 5, .intAttendantID = 1, .strNotes = "new card", .inteCardTypeID = 1,
+            .Name = "Bo", .Phone = "0100", .intPaymentTypeID = 1, .dtPaymentDate = Now, .nvLocaleID = "en"}), addPrePayResponseInfo).ErrorCode)
 
         Dim request As New UndoPrePaidCardRequestInfo With {.inteCardID = added.ID, .intAttendantID = 1, .strNotes = "undo", .intStageID = 731,
             .strStatus = "Closed", .strDescCol = "UndoPrePaidCard", .nvLocaleID = "en"}
