@@ -132,7 +132,7 @@ Namespace BO
                                             ByRef lpSource As IntPtr, _
                                             ByVal dwMessageId As Integer, _
                                             ByVal dwLanguageId As Integer, _
-                                            ByRef lpBuffer As [String], _
+                                            ByRef lpBuffer As IntPtr, _
                                             ByVal nSize As Integer, _
                                             ByRef Arguments As IntPtr) As Integer
 
@@ -142,7 +142,7 @@ Namespace BO
         Private Const msgSize As Integer = 255
 
         Private Shared Function GetErrorMessage(ByVal errorCode As Integer) As String
-            Dim lpMsgBuf As String = String.Empty
+            Dim lpMsgBuf As IntPtr = IntPtr.Zero
             Dim dwFlags As Integer = FORMAT_MESSAGE_ALLOCATE_BUFFER Or FORMAT_MESSAGE_FROM_SYSTEM Or FORMAT_MESSAGE_IGNORE_INSERTS
 
             Dim ptrlpSource As IntPtr = IntPtr.Zero
@@ -153,9 +153,14 @@ Namespace BO
                 Throw New System.Exception("Failed to format message for error code " & errorCode.ToString & ". ")
             End If
 
-            Return lpMsgBuf
+            ' FormatMessage allocated the text with LocalAlloc, so it is copied and then freed with LocalFree.
+            Dim strMessage As String = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(lpMsgBuf, retVal)
+            LocalFree(lpMsgBuf)
+            Return strMessage
 
         End Function
+
+        Private Declare Function LocalFree Lib "kernel32.dll" (ByVal hMem As IntPtr) As IntPtr
 
         Private Declare Function CloseHandle Lib "kernel32.dll" Alias "CloseHandle" ( _
             ByVal handle As IntPtr) As Boolean
