@@ -43,12 +43,13 @@ Public Class BO_Attachments : Implements IDisposable
         params(2) = New SqlParameter("@nvAttachmentType", SqlDbType.NVarChar, 2)
         params(2).Value = strFileType
 
-        Dim objReader As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_Attachments]", params)
+        Using objReader As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_Attachments]", params)
         objReader.Read()
 
         _nvOriginalFileName = CType(objReader.GetValue(1), String)
 
         objImg = CType(objReader.GetValue(0), Byte())
+        End Using
 
         Return objImg
 
@@ -68,11 +69,15 @@ Public Class BO_Attachments : Implements IDisposable
 
         objReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_Attachments]", params)
 
+        Try
         If objReader.HasRows Then
             While objReader.Read()
                 temp = temp + objReader.GetValue(0).ToString + ","
             End While
         End If
+        Finally
+            objReader.Close()
+        End Try
 
         params = Nothing
         getPhotoIdCollectionByEventId = temp
