@@ -5,7 +5,7 @@ Imports torriZa.DAL
 
 
 Namespace BO
-Public Class BO_Common
+Partial Public Class BO_Common
     Inherits System.Web.Services.WebService
 
     ''' <summary>
