@@ -37,9 +37,9 @@ Public Class BO_Common
     Private Shared _intResolution As Integer
 
     ''' <summary>
-    ''' Runs once, before first use of any shared member. Settings are read in this order. If one
-    ''' Integer.Parse or conversion fails on a missing or non-numeric value, every setting after it
-    ''' keeps its default: Nothing for strings, 0 for numbers, and the session list stays Nothing.
+    ''' Runs once, before first use of any shared member. Settings are read in this order. A missing
+    ''' or non-numeric value for a numeric setting leaves that setting at 0, and the settings after it
+    ''' are still read.
     ''' </summary>
     Shared Sub New()
 
@@ -48,18 +48,18 @@ Public Class BO_Common
             _strDefaultLocalization = System.Configuration.ConfigurationManager.AppSettings("DefaultLocalization")
             _strCodeBasePath = System.Configuration.ConfigurationManager.AppSettings("CodeBasePath")
             _strAppName = System.Configuration.ConfigurationManager.AppSettings("AppName")
-            _intSleepDuration = Integer.Parse(System.Configuration.ConfigurationManager.AppSettings("SleepDuration"))
-            _intWatchDogDelay = Integer.Parse(System.Configuration.ConfigurationManager.AppSettings("WatchDogDelay"))
-            _intDefaultSearchDays = Integer.Parse(System.Configuration.ConfigurationManager.AppSettings("DefaultSearchDays"))
+            Integer.TryParse(System.Configuration.ConfigurationManager.AppSettings("SleepDuration"), _intSleepDuration)
+            Integer.TryParse(System.Configuration.ConfigurationManager.AppSettings("WatchDogDelay"), _intWatchDogDelay)
+            Integer.TryParse(System.Configuration.ConfigurationManager.AppSettings("DefaultSearchDays"), _intDefaultSearchDays)
             _strTrialOrPaid = System.Configuration.ConfigurationManager.AppSettings("TrialOrPaid")
             _strUserKey = System.Configuration.ConfigurationManager.AppSettings("UserKey")
             _strServerKey = System.Configuration.ConfigurationManager.AppSettings("ServerKey")
             _strRegCodeKey = System.Configuration.ConfigurationManager.AppSettings("RegCodeKey")
-            ' The setting string is converted implicitly to the Integer field. For example, "5000"
-            ' becomes 5000, and a non-numeric value throws into the Catch below.
-            _intSlideshowInterval = System.Configuration.ConfigurationManager.AppSettings("SlideshowInterval")
+            ' The setting string is parsed into the Integer field. For example, "5000"
+            ' becomes 5000, and a missing or non-numeric value leaves 0.
+            Integer.TryParse(System.Configuration.ConfigurationManager.AppSettings("SlideshowInterval"), _intSlideshowInterval)
             _strSessionsDictionary = New List(Of String)
-            _intResolution = System.Configuration.ConfigurationManager.AppSettings("Resolution")
+            Integer.TryParse(System.Configuration.ConfigurationManager.AppSettings("Resolution"), _intResolution)
 
         Catch ex As Exception
 
