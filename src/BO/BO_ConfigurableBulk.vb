@@ -71,6 +71,7 @@ Namespace BO
                     End While
 
                 Catch ex As Exception
+                    strResult = strResult + ex.Message + "<br/>"
 
                 End Try
             End If
