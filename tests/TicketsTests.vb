@@ -120,9 +120,9 @@ Public Class TicketsTests
         Check(Soap.Call(GetType(AddUPdateContact), "AddUpdateContact", request), "000", "Contact updated successfully.")
         Assert.Equal("0202", Db.Scalar("SELECT nv_PhoneNo FROM tbl_Contact WHERE int_ContactID = @p0", id))
 
-        ' The caller reports a database error with code 000 and its text.
+        ' The caller reports a database error with code 111 and its text.
         request.intContactID = 0
-        Check(Soap.Call(GetType(AddUPdateContact), "AddUpdateContact", request), "000", "The contact does not exist.")
+        Check(Soap.Call(GetType(AddUPdateContact), "AddUpdateContact", request), "111", "The contact does not exist.")
     End Sub
 
     <Fact>

@@ -110,11 +110,11 @@ Public Class BO_Contact
             _AddUpdateContactResponseInfo.ErrorCode = "000"
             _AddUpdateContactResponseInfo.ErrorMessage = message
         Catch ex As SqlException
-            _AddUpdateContactResponseInfo.ErrorCode = "000"
+            _AddUpdateContactResponseInfo.ErrorCode = "111"
             _AddUpdateContactResponseInfo.ErrorMessage = ex.Message
         Catch ex As Exception
-            ' "111" marks failures that are not SqlExceptions, such as a failed conversion of the
-            ' scalar result.
+            ' "111" marks failures, including those that are not SqlExceptions, such as a failed
+            ' conversion of the scalar result.
             _AddUpdateContactResponseInfo.ErrorCode = "111"
             _AddUpdateContactResponseInfo.ErrorMessage = ex.Message
         Finally
