@@ -235,7 +235,9 @@ Public Class AppealsTests
         For Each bytes In {New Byte() {1, 2, 3}, New Byte() {4, 5}}
             Dim request As New AddCourtFileRequestInfo With {.intAttendantID = 1, .intMenuID = 1, .intEZoneId = 1, .nv_FileName = name,
                 .int_TicketCount = bytes.Length, .dt_CaseHearingDate = New Date(2031, 7, 8), .bi_FileData = bytes}
-            Assert.Equal("000", CType(Soap.Call(GetType(AddCourtFile), "AddCourtFile", request), AddCourtFileResponseInfo).ErrorCode)
+            Dim response As AddCourtFileResponseInfo = Soap.Call(GetType(AddCourtFile), "AddCourtFile", request)
+            Assert.Equal("000", response.ErrorCode)
+            Assert.Equal(CStr(Db.Scalar("SELECT int_CourtFileID FROM tbl_CourtFile WHERE nv_FileName = @p0", name)), response.ErrorMessage)
         Next
         Assert.Equal(1L, Convert.ToInt64(Db.Scalar("SELECT COUNT(*) FROM tbl_CourtFile WHERE nv_FileName = @p0 AND dt_CaseHearingDate = '2031-07-08'", name)))
         Assert.Equal(2L, Convert.ToInt64(Db.Scalar("SELECT LENGTH(bi_FileData) FROM tbl_CourtFile WHERE nv_FileName = @p0", name)))

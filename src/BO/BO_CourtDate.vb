@@ -72,7 +72,7 @@ Public Class BO_CourtDate
         Try
             Dim LineNo As String = SqlHelper.ExecuteNonQuery(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_CourtFile]", params)
             objAddCourtFileResponseInfo.ErrorCode = "000"
-            objAddCourtFileResponseInfo.ErrorMessage = LineNo
+            objAddCourtFileResponseInfo.ErrorMessage = Convert.ToString(params(7).Value)
 
 
         Catch ex1 As SqlClient.SqlException
