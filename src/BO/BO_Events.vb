@@ -114,6 +114,7 @@ Public Class BO_Events : Implements IDisposable
         Dim dtreader As SqlDataReader
         Dim strHistory As String = Nothing
         dtreader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_viewHistoryDetails]", parameter)
+        Try
 
         If dtreader.HasRows Then
             dtreader.Read()
@@ -128,6 +129,9 @@ Public Class BO_Events : Implements IDisposable
             ' nvResult has no DBNull check, so a null value yields an empty string, not Nothing.
             strHistory = dtreader("nvResult").ToString
         End If
+        Finally
+            dtreader.Close()
+        End Try
 
         parameter = Nothing
         dtreader = Nothing
