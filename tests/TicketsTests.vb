@@ -171,6 +171,11 @@ Public Class TicketsTests
         response = Soap.Call(GetType(AutoGenerateFineNumber), "ce", New AutoGenerateFineNumberRequestInfo With {.intOrganisationID = CInt(org), .intAttendantId = 1})
         Check(response, "003")
         Assert.Equal("", response.strFineNumber)
+
+        ' A Z at the end of the letters wraps to A and carries left.
+        Db.Scalar("UPDATE tbl_Configuration SET nv_FinePrefix = 'FN', nv_FineNumPattern = 'FFAA99', nv_FineNumber = 'FNAZ99' WHERE int_OrganisationID = @p0", org)
+        response = Soap.Call(GetType(AutoGenerateFineNumber), "ce", New AutoGenerateFineNumberRequestInfo With {.intOrganisationID = CInt(org), .intAttendantId = 1})
+        Assert.Equal("FNBA00", response.strFineNumber)
     End Sub
 
     Private Shared Function Cancel(ByVal ticket As Long, ByVal stage As Integer) As cancelTicketResponseInfo

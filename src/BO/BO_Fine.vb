@@ -214,9 +214,9 @@ Public Class BO_Fine
 
 
             ' Walks the number from right to left and builds it reversed. A 9 becomes 0 and a Z
-            ' stays Z, and in both cases the carry moves left. The first other digit or letter is
+            ' becomes A, and in both cases the carry moves left. The first other digit or letter is
             ' raised by one code point and ends the carry. Non-alphanumerics are copied unchanged.
-            ' Example: "A9Z" becomes "B0Z".
+            ' Example: "A9Z" becomes "B0A".
             For intIndex = strPermitNumber.Length - 1 To 0 Step -1
                 If Not ischarGen Then
                     If Char.IsLetter(strPermitNumber.Chars(intIndex)) Then
@@ -224,7 +224,7 @@ Public Class BO_Fine
                             strNewPermitNumber = strNewPermitNumber + ChrW(Asc(strPermitNumber.Chars(intIndex)) + 1)
                             ischarGen = True
                         Else
-                            strNewPermitNumber = strNewPermitNumber + strPermitNumber.Chars(intIndex)
+                            strNewPermitNumber = strNewPermitNumber + "A"
                         End If
                     ElseIf Char.IsDigit(strPermitNumber.Chars(intIndex)) Then
                         If Not strPermitNumber.Chars(intIndex) = "9" Then
@@ -352,12 +352,12 @@ Public Class BO_Fine
 
     ''' <summary>
     ''' Returns True only when the skip file was read and no entry matched, ignoring case. A read
-    ''' failure returns False, the same as a match.
+    ''' failure is passed on to the caller as an exception.
     ''' </summary>
     Public Function ValidatePermitNumberIfExists(ByVal strNewGeneratedNumber As String) As Boolean
 
         Try
-            Dim sr As StreamReader = New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + "PermitNumberSkipFile\PermitNumberSkipFile.txt")
+            Using sr As StreamReader = New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + "PermitNumberSkipFile\PermitNumberSkipFile.txt")
             Dim line As String = String.Empty
             Dim strSplitArr As String()
             line = sr.ReadToEnd()
@@ -371,8 +371,9 @@ Public Class BO_Fine
                 End If
             Next
             Return True
+            End Using
         Catch ex As Exception
-            Return False
+            Throw
         End Try
 
     End Function
