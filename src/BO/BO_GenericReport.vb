@@ -194,7 +194,7 @@ Public Class BO_GenericReport
         arrParams(4).Value = _dtToDate
 
         ' The scalar result is not read; only the write matters.
-        SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_GenericReportViewer]", arrParams)
+        SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_GenericReport]", arrParams)
         arrParams = Nothing
     End Sub
 
