@@ -44,10 +44,13 @@ Public Class UsersTests
 
     <Fact>
     Public Sub GroupsAreAddedAndEditedAndNamesStayUnique()
+        ' A long operation list, past 2000 characters, is stored whole.
+        Dim operations = String.Join(",", Enumerable.Range(1, 600))
         Dim added As AddNewGroupResponseInfo = Soap.Call(GetType(AddNewGroup), "AddNewGroup", New AddNewGroupRequestInfo With {.ntxtGroupName = "Wardens",
-            .intPasswordPolicy = 1, .dtEventDateTime = Now, .ntxtstrOperation = "1,2", .ntxtstrMenu = "3", .nvLocaleID = "en-GB", .intLoggedAttendantID = 1})
+            .intPasswordPolicy = 1, .dtEventDateTime = Now, .ntxtstrOperation = operations, .ntxtstrMenu = "3", .nvLocaleID = "en-GB", .intLoggedAttendantID = 1})
         Assert.Equal("000", added.ErrorCode)
         Dim id = CInt(added.ErrorMessage)
+        Assert.Equal(operations, Db.Scalar("SELECT nt_Operations FROM tbl_Group WHERE int_GroupID = @p0", id))
 
         Dim again As AddNewGroupResponseInfo = Soap.Call(GetType(AddNewGroup), "AddNewGroup", New AddNewGroupRequestInfo With {.ntxtGroupName = "Wardens",
             .dtEventDateTime = Now, .nvLocaleID = "en-GB", .intLoggedAttendantID = 1})

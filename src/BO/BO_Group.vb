@@ -60,7 +60,7 @@ Namespace BO
             Dim sqlParemeters(9) As SqlParameter
 
             ' ADO.NET cuts longer values to the declared size when sending, so 2000 characters is
-            ' the most this call passes for the name, operation and menu strings.
+            ' the most this call passes for the name, and 4000 for the operation and menu strings.
             sqlParemeters(0) = New SqlParameter("@ntxtGroupName", SqlDbType.NVarChar, 2000)
             sqlParemeters(0).Value = AddNewGroupRequestInfo.ntxtGroupName
 
@@ -73,10 +73,10 @@ Namespace BO
             sqlParemeters(3) = New SqlParameter("@dtEventDateTime", SqlDbType.DateTime)
             sqlParemeters(3).Value = AddNewGroupRequestInfo.dtEventDateTime
 
-            sqlParemeters(4) = New SqlParameter("@ntxtstrOperation", SqlDbType.NVarChar, 2000)
+            sqlParemeters(4) = New SqlParameter("@ntxtstrOperation", SqlDbType.NVarChar, 4000)
             sqlParemeters(4).Value = AddNewGroupRequestInfo.ntxtstrOperation
 
-            sqlParemeters(5) = New SqlParameter("@ntxtstrMenu", SqlDbType.NVarChar, 2000)
+            sqlParemeters(5) = New SqlParameter("@ntxtstrMenu", SqlDbType.NVarChar, 4000)
             sqlParemeters(5).Value = AddNewGroupRequestInfo.ntxtstrMenu
 
             sqlParemeters(6) = New SqlParameter("@nvLocaleID", SqlDbType.NVarChar, 10)
