@@ -72,7 +72,7 @@ Public Class BO_LetterStrings : Implements IDisposable
 
         Dim objLetterStringText As Object = ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LetterStrings]", sqlPrmtr)
 
-        Me._ntxtLetterString = IIf(IsDBNull(objLetterStringText), "", objLetterStringText.ToString().Trim())
+        Me._ntxtLetterString = If(objLetterStringText Is Nothing OrElse IsDBNull(objLetterStringText), "", objLetterStringText.ToString().Trim())
 
         sqlPrmtr = Nothing
 
