@@ -634,6 +634,7 @@ Public Class BO_Payment
         Dim sdrParkingEvents As SqlDataReader
         sdrParkingEvents = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_GetPaymentEvents]", arisParam)
         Dim paymentEentArrList As New ArrayList
+        Try
         Do While sdrParkingEvents.Read()
 
             Dim currentEvent As ParkingEvent = New ParkingEvent()
@@ -678,6 +679,9 @@ Public Class BO_Payment
 
             paymentEentArrList.Add(currentEvent)
         Loop
+        Finally
+            sdrParkingEvents.Close()
+        End Try
 
         GetParkingEvents = CType(paymentEentArrList.ToArray(GetType(ParkingEvent)), ParkingEvent())
     End Function
@@ -757,6 +761,7 @@ Public Class BO_Payment
             Dim message As String = CStr(SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_UndoPayment]", arisParam))
             _UndoPaymentResponseInfo.ErrorCode = "000"
             _UndoPaymentResponseInfo.ErrorMessage = message
+            UndoPayement = True
         Catch sqlEx As SqlException
             Dim sException As String = sqlEx.Message
             _UndoPaymentResponseInfo.ErrorCode = CStr(sqlEx.Number)
@@ -833,6 +838,7 @@ Public Class BO_Payment
             Dim message As String = CStr(SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_UndoPaymentForPermit]", arisParam))
             _UndoPaymentForPermitResponseInfo.ErrorCode = "000"
             _UndoPaymentForPermitResponseInfo.ErrorMessage = message
+            UndoPaymentForPermit = True
         Catch sqlEx As SqlException
             Dim sException As String = sqlEx.Message
             _UndoPaymentForPermitResponseInfo.ErrorCode = CStr(sqlEx.Number)
@@ -897,6 +903,7 @@ Public Class BO_Payment
             Dim message As String = CStr(SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_UndoPrePaidCard]", arisParam))
             _UndoPrePaidCardResponseInfo.ErrorCode = "000"
             _UndoPrePaidCardResponseInfo.ErrorMessage = message
+            UndoPrePaidCard = True
         Catch sqlEx As SqlException
             Dim sException As String = sqlEx.Message
             _UndoPrePaidCardResponseInfo.ErrorCode = CStr(sqlEx.Number)
