@@ -25,7 +25,7 @@ CREATE TABLE tbl_PaymentProcessor (
   nv_PaymentServerUrl VARCHAR(400), nv_PayUrl VARCHAR(400), nv_MerchantID VARCHAR(100), nv_AccountLogon VARCHAR(100),
   nv_SharedSecret VARCHAR(100), nv_LocationName VARCHAR(200), nv_CustomerName VARCHAR(200), nv_CurrencyCode VARCHAR(10),
   int_VerificationTimeout INT NOT NULL DEFAULT 30, int_SmallestUnit INT NOT NULL DEFAULT 1,
-  nv_normalPassword VARCHAR(100), nv_rebatePassword VARCHAR(100)
+  nv_normalPassword VARCHAR(100), nv_rebatePassword VARCHAR(100), nv_refundPassword VARCHAR(100)
 );
 
 -- Payments (and refunds/reversals as negative amounts) of tickets; nv_Source says where one came from. Permits' payments
@@ -97,10 +97,10 @@ INSERT INTO tbl_PaymentType (int_PaymentTypeID, nv_PaymentType, bit_None) VALUES
 INSERT INTO tbl_CardType (int_CardTypeID, nv_CardType, nv_Symbol) VALUES
   (1, 'Visa', 'Visa'), (2, 'Mastercard', 'Mastercard'), (3, 'American Express', 'AMEX');
 INSERT INTO tbl_PaymentProcessor (int_OrganisationID, nv_ProcessorName, nv_PaymentServerUrl, nv_PayUrl, nv_MerchantID,
-  nv_AccountLogon, nv_SharedSecret, nv_LocationName, nv_CustomerName, nv_CurrencyCode, nv_normalPassword, nv_rebatePassword) VALUES
-  (1, 'Realex', 'http://127.0.0.1:8080/realauth', '', 'testmerchant', 'internet', 'secret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw'),
-  (1, 'PayServe', 'http://127.0.0.1:8080/PayserveThirdPartyInterface.asmx', '', 'testmerchant', 'torriza', 'secret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw'),
-  (1, 'Realex-HPP', 'http://127.0.0.1:8080/hpp', 'http://127.0.0.1:8080/hpp/pay', 'hppmerchant', 'internet', 'hppsecret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw');
+  nv_AccountLogon, nv_SharedSecret, nv_LocationName, nv_CustomerName, nv_CurrencyCode, nv_normalPassword, nv_rebatePassword, nv_refundPassword) VALUES
+  (1, 'Realex', 'http://127.0.0.1:8080/realauth', '', 'testmerchant', 'internet', 'secret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw', 'fpw'),
+  (1, 'PayServe', 'http://127.0.0.1:8080/PayserveThirdPartyInterface.asmx', '', 'testmerchant', 'torriza', 'secret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw', 'fpw'),
+  (1, 'Realex-HPP', 'http://127.0.0.1:8080/hpp', 'http://127.0.0.1:8080/hpp/pay', 'hppmerchant', 'internet', 'hppsecret', 'Test Council', 'Test Council', 'GBP', 'pw', 'rpw', 'fpw');
 
 -- Stages of the payment tests: a ticket issued (600) may be paid (601) and closed (602, finish); a permit (610) may be
 -- paid (611) and closed (612, finish).
@@ -234,7 +234,8 @@ BEGIN
     SELECT int_OrganisationID INTO v_Org FROM tbl_Ticket WHERE int_TicketID = p_intObjectID;
   END IF;
   SELECT int_ProcessorID, nv_PaymentServerUrl, nv_PayUrl, nv_MerchantID, nv_AccountLogon, nv_SharedSecret, nv_LocationName,
-    nv_CustomerName, nv_CurrencyCode, int_VerificationTimeout, int_SmallestUnit, nv_normalPassword, nv_rebatePassword
+    nv_CustomerName, nv_CurrencyCode, int_VerificationTimeout, int_SmallestUnit, nv_normalPassword, nv_rebatePassword,
+    nv_refundPassword
   FROM tbl_PaymentProcessor WHERE nv_ProcessorName = p_nvProcessorName AND int_OrganisationID = v_Org;
 END //
 

@@ -324,7 +324,7 @@ Partial Public Class BO_Permit
             _intSmallestUnit = Integer.Parse(_paymentInfo("int_SmallestUnit"))
             _nvnormalPassword = _paymentInfo("nv_normalPassword").ToString
             _nvrebatePassword = _paymentInfo("nv_rebatePassword").ToString
-            _nvrefundPassword = _paymentInfo("nv_CurrencyCode").ToString
+            _nvrefundPassword = _paymentInfo("nv_refundPassword").ToString
 
             Return True
 
@@ -354,7 +354,7 @@ Partial Public Class BO_Permit
             objResponse = objThirdPartyPaymentGatewayCore.Request(objRequest)
             blCall = True
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("Payment gateway request failed for client reference " & objRequest.ClientReference & ": " & ex.ToString())
         End Try
 
         If blCall = False Then
@@ -385,7 +385,7 @@ Partial Public Class BO_Permit
         objPaymentRequestInfo.LocationName = _payPermitRequestInfo.nvPayeeAddress
         objPaymentRequestInfo.ApacsMessageType = PayServeEnums.ApacsMessageType._B2
 
-        objPaymentRequestInfo.Amount = _payPermitRequestInfo.monPermitCost
+        objPaymentRequestInfo.Amount = _payPermitRequestInfo.monPermitTotal
         objPaymentRequestInfo.TransactionDate = Date.Now
 
         Dim etCurrCode As Integer
