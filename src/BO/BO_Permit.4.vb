@@ -300,9 +300,9 @@ Namespace BO
                 End If
 
                 ' This walks right to left and stops at the first position that can be bumped. A 9
-                ' wraps to 0 and carries left. A Z carries left but stays Z. Other characters are
+                ' wraps to 0 and a Z to A, and both carry left. Other characters are
                 ' copied unchanged. The string is built reversed. Example: "0099" gives "0100",
-                ' and "A9Z" gives "B0Z".
+                ' and "A9Z" gives "B0A".
                 For i = strlastPart.Length - 1 To 0 Step -1
                     If Not blnIncremented Then
                         If Char.IsLetter(strlastPart(i)) Then
@@ -310,7 +310,7 @@ Namespace BO
                                 strNewGeneratedNumber = strNewGeneratedNumber & ChrW(Asc(strlastPart(i)) + 1)
                                 blnIncremented = True
                             Else
-                                strNewGeneratedNumber = strNewGeneratedNumber & strlastPart(i)
+                                strNewGeneratedNumber = strNewGeneratedNumber & "A"
                             End If
                         ElseIf Char.IsDigit(strlastPart(i)) Then
                             If strlastPart(i) <> "9" Then
@@ -378,7 +378,7 @@ Namespace BO
         ''' Returns True when the number is not on the skip list and may be issued.
         ''' </summary>
         Public Function ValidatePermitNumberIfExists(strNewGeneratedNumber As String) As Boolean
-            Dim objStreamReader As StreamReader
+            Dim objStreamReader As StreamReader = Nothing
             Dim strSkipNumberList As String = String.Empty
             Dim alSplitList As String()
             Dim number As String
@@ -399,8 +399,12 @@ Namespace BO
 
                 Return True
             Catch ex As Exception
-                ' Any failure reading the file counts as a blocked number.
-                Return False
+                ' A failure reading the file is passed on to the caller.
+                Throw
+            Finally
+                If objStreamReader IsNot Nothing Then
+                    objStreamReader.Close()
+                End If
             End Try
         End Function
 
