@@ -69,6 +69,7 @@ Partial Public Class BO_Permit
             ' On success, ErrorMessage carries whatever the procedure returned, not an error text.
             _revokeResponseInfo.ErrorCode = "000"
             _revokeResponseInfo.ErrorMessage = strDetails
+            Return True
         Catch ex As SqlException
             Dim getError As String = ex.Message
             If getError = "001" Then
