@@ -34,7 +34,7 @@ Partial Public Class BO_Permit
         _arParams(9).Value = _AssociateSuspendedPaymentForPermitRequestInfo.strDescCol
         _arParams(10) = New SqlParameter("@pintEventDescID", SqlDbType.Int)
         _arParams(10).Value = _AssociateSuspendedPaymentForPermitRequestInfo.intEventDescID
-        _arParams(11) = New SqlParameter("@pintEventTypeID", SqlDbType.Money)
+        _arParams(11) = New SqlParameter("@pintEventTypeID", SqlDbType.Int)
         _arParams(11).Value = _AssociateSuspendedPaymentForPermitRequestInfo.intEventTypeID
         _arParams(12) = New SqlParameter("@pintSecondEventDescID", SqlDbType.Int)
         _arParams(12).Value = _AssociateSuspendedPaymentForPermitRequestInfo.intSecondEventDescID
@@ -208,7 +208,7 @@ Partial Public Class BO_Permit
         ' instant.
         dt = DateTime.Now
 
-        Dim _drObject As SqlDataReader
+        Dim _drObject As SqlDataReader = Nothing
         Dim _arParams() As SqlParameter
         Dim permitRenewable As Boolean = False
         _arParams = New SqlParameter(19) {}
@@ -284,6 +284,7 @@ Partial Public Class BO_Permit
                     .ResponseMessage = "Record found"
                     ' A second reader is opened for the fee. If it returns no row, renewalFees
                     ' keeps its prior value and the fee check below uses that value.
+                    _drObject.Close()
                     _drObject = SqlHelper.ExecuteReader(BO_Common.strConnStr, "GTKT_SP_PermitPaymentCalculation_Renew", _arParams)
                     If (_drObject.Read) Then
                         .renewalFees = _drObject("monTotalPayment")
@@ -332,6 +333,9 @@ Partial Public Class BO_Permit
             End With
             Return objResponse
         Finally
+            If _drObject IsNot Nothing Then
+                _drObject.Close()
+            End If
             _arParams = Nothing
         End Try
     End Function
