@@ -61,6 +61,7 @@ Partial Public Class BO_Permit
 
             ' Only the first row of the search is used. No row means the permit does not exist.
             If Not reader.Read() Then
+                reader.Close()
                 responseStruct.ObjRes.ResponseCode = CStr(601)
                 responseStruct.ObjRes.ResponseLevel = "ERROR"
                 responseStruct.ObjRes.ResponseMessage = "Permit not found"
@@ -71,11 +72,12 @@ Partial Public Class BO_Permit
                 dtDateOfApplication = CDate(reader("dt_DateOfApplication"))
                 dtValidUntil = CDate(reader("dt_ValidUntil"))
                 processPaymentFromADSite = CBool(reader("ProcessPayment_ADWebSite"))
+                reader.Close()
                 responseStruct.LogStr &= "finished call to GTKT_SP_SearchPermitsNew. " + vbCrLf
 
                 'Calculate paymentAmount for permit
                 prams = New SqlParameter(14) {}
-                prams(0) = New SqlParameter("@nvOperation", SqlDbType.BigInt)
+                prams(0) = New SqlParameter("@nvOperation", SqlDbType.NVarChar)
                 prams(0).Value = "GetRenewPermitCalculation"
                 prams(1) = New SqlParameter("@intPermitID", SqlDbType.BigInt)
                 prams(1).Value = intPermitID
@@ -89,6 +91,7 @@ Partial Public Class BO_Permit
                 If reader.Read() Then
                     paymentAmount = reader("monTotalPayment")
                 End If
+                reader.Close()
                 responseStruct.LogStr &= "finished call to GTKT_SP_PermitPaymentCalculation_Renew. " + vbCrLf
 
                 'validate payment amount
