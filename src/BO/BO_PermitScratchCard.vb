@@ -251,6 +251,7 @@ Public Class BO_PermitScratchCard
             ResponseInfoInstance = PayServeThirdPartyCore.Request(RequestnfoInstance)
             res = True
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("Payment gateway request failed for client reference " & RequestnfoInstance.ClientReference & ": " & ex.ToString())
         End Try
         If res = False Then
             intResponseCode = 9000
@@ -427,7 +428,7 @@ Public Class BO_PermitScratchCard
         oSqlParameters(17).Value = Me.IssueScratchCardPermitRequestInfo.nvLocaleId
 
         Try
-            Dim oOutput As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_IssueScratchCardPermit]", oSqlParameters)
+            Using oOutput As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_IssueScratchCardPermit]", oSqlParameters)
             ' If the procedure returns no rows, the response keeps the values it already held. No
             ' error code is set.
             If oOutput.HasRows Then
@@ -438,6 +439,7 @@ Public Class BO_PermitScratchCard
                 ' reported as "111".
                 _IssueScratchCardPermitResponseInfo.intScratchCardSaleID = Int32.Parse(CStr(oOutput("SalesId")))
             End If
+            End Using
         Catch ex As SqlException
             Dim strErrrorCode As String = ex.Message
 
