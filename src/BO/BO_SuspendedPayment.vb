@@ -166,7 +166,7 @@ Public Class BO_SuspendedPayment
         prmArray(2) = New SqlParameter("@mon_PaymentAmount", SqlDbType.Money)
         prmArray(2).Value = _monPaymentAmount
         prmArray(3) = New SqlParameter("@nvPaymentReference", SqlDbType.NVarChar, 100)
-        prmArray(3).Value = IIf(_strPaymentReference.Equals(String.Empty), DBNull.Value, _strPaymentReference)
+        prmArray(3).Value = IIf(String.IsNullOrEmpty(_strPaymentReference), DBNull.Value, _strPaymentReference)
         prmArray(4) = New SqlParameter("@intStageID", SqlDbType.Int)
         prmArray(4).Value = _intStageID
         prmArray(5) = New SqlParameter("@int_AttendantID", SqlDbType.Int)
