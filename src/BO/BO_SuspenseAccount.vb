@@ -238,6 +238,7 @@ Namespace BO
                 responseObj = myCore.Request(requestObj)
                 successPayment = True
             Catch exc As Exception
+                System.Diagnostics.Trace.TraceError("Payment gateway request failed for client reference " & requestObj.ClientReference & ": " & exc.ToString())
             End Try
 
             If (Not successPayment) Then
@@ -342,7 +343,7 @@ Namespace BO
 
             orderID = System.DateTime.Now.ToString("yyyyMMddHHmmss") + "-" + pcnNumber + "-" + "02"
             Dim tReq As TransactionRequest = New TransactionRequest(_nvMerchantID, _nvnormalPassword, _nvrebatePassword, _nvrefundPassword, _nvPaymentServerUrl)
-            Dim tResp As TransactionResponse = tReq.Authorize("internet", orderID, _nvCurrencyCode, CUInt(reqInfo.monPaymentAmount), cc)
+            Dim tResp As TransactionResponse = tReq.Authorize("internet", orderID, _nvCurrencyCode, CUInt(reqInfo.monPaymentAmount * _intSmallestUnit), cc)
             Return tResp
         End Function
 
@@ -375,7 +376,7 @@ Namespace BO
                     _intSmallestUnit = Int32.Parse(dr("int_SmallestUnit"))
                     _nvnormalPassword = dr("nv_normalPassword").ToString
                     _nvrebatePassword = dr("nv_rebatePassword").ToString
-                    _nvrefundPassword = dr("nv_CurrencyCode").ToString
+                    _nvrefundPassword = dr("nv_refundPassword").ToString
 
                     Return -1
                 Else
