@@ -237,7 +237,7 @@ Partial Public Class BO_Ticket
             blnSuccess = True
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("Payment gateway request failed for client reference " & requestInfo.ClientReference & ": " & ex.ToString())
         End Try
         If Not blnSuccess Then
 
