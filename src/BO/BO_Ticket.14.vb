@@ -239,6 +239,7 @@ Partial Public Class BO_Ticket
             strResult = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkAppealWithdrawn]", params)
             _MarkAppealWithdrawnResponseInfo.ErrorCode = "000"
             _MarkAppealWithdrawnResponseInfo.ErrorMessage = strResult
+            MarkAppealWithdrawn = True
         Catch sqlex As SqlException
             Dim strError As String
             strError = sqlex.Message
