@@ -343,7 +343,7 @@ Namespace BO
                     _intSmallestUnit = Integer.Parse(drpayment.Item("int_SmallestUnit"))
                     _nvnormalPassword = drpayment("nv_normalPassword").ToString()
                     _nvrebatePassword = drpayment("nv_rebatePassword").ToString()
-                    _nvrefundPassword = drpayment("nv_CurrencyCode").ToString()
+                    _nvrefundPassword = drpayment("nv_refundPassword").ToString()
                     Return True
                 End If
                 Return False
@@ -371,9 +371,9 @@ Namespace BO
             ' this instance before this call.
             Dim request As TransactionRequest = New TransactionRequest(_nvMerchantID, _nvnormalPassword, _nvrebatePassword, _nvrefundPassword, _nvPaymentServerUrl)
             Dim response As TransactionResponse
-            ' The total is converted as is, with no scaling by _intSmallestUnit; a fractional
-            ' value is rounded and a negative one throws OverflowException.
-            response = request.Authorize("internet", orderID, _nvCurrencyCode, Convert.ToUInt32(reqInfo.monPaymentTotal), realexCard)
+            ' The total is scaled by _intSmallestUnit before conversion; a fractional result is
+            ' rounded and a negative one throws OverflowException.
+            response = request.Authorize("internet", orderID, _nvCurrencyCode, Convert.ToUInt32(reqInfo.monPaymentTotal * _intSmallestUnit), realexCard)
 
             Return response
 
