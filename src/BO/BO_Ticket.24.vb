@@ -20,7 +20,7 @@ Namespace BO
         Public Sub ConfigurableAction()
             Dim sqlParameters As List(Of SqlParameter)
             sqlParameters = _configurableRequestInfo.sqlParameters
-            Dim paramCount As Integer = sqlParameters.Count
+            Dim paramCount As Integer = If(sqlParameters Is Nothing, 0, sqlParameters.Count)
             Dim storedProcedure As String = _configurableRequestInfo.strStoredProcedureName
 
             ' Slots 0 to 11 hold the fixed arguments and the caller's extra parameters are copied
@@ -117,8 +117,8 @@ Namespace BO
             parameters(3) = New SqlParameter("@nvAuthCode", SqlDbType.NVarChar, 20)
             parameters(3).Value = Convert.DBNull
 
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader
                 ' One procedure serves several lookups, chosen by @nvOperation. All four arguments
                 ' are always sent, and those the operation does not use are SQL NULL.
                 dr = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_GetIVRTicketDetails", parameters)
@@ -147,10 +147,11 @@ Namespace BO
                 Else
                     invalidateResponse(objResponse)
                 End If
-                dr = Nothing
             Catch ex As Exception
                 invalidateResponse(objResponse)
             Finally
+                If dr IsNot Nothing Then dr.Close()
+                dr = Nothing
                 parameters = Nothing
             End Try
 
@@ -176,8 +177,8 @@ Namespace BO
 
             Dim strImageUrls As String
 
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader
                 dr = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_GetIVRTicketDetails", parameters)
                 If Not dr Is Nothing And dr.HasRows Then
                     If dr.Read Then
@@ -223,10 +224,11 @@ Namespace BO
                 Else
                     invalidateResponse(objResponse)
                 End If
-                dr = Nothing
             Catch ex As Exception
                 invalidateResponse(objResponse)
             Finally
+                If dr IsNot Nothing Then dr.Close()
+                dr = Nothing
                 parameters = Nothing
             End Try
 
@@ -275,6 +277,7 @@ Namespace BO
 
             ' The row is read without checking the result. If the ticket number matches nothing,
             ' the column reads below throw to the caller.
+            Try
             dr.Read()
             With objRequest
                 .intTicketID = Integer.Parse(CStr(dr("int_TicketID")))
@@ -287,6 +290,9 @@ Namespace BO
                 .dtEventDateTime = Date.Parse(CStr(dr("dt_QuotedDate")))
                 .nvCurrencyCode = CStr(dr("nv_Currency"))
             End With
+            Finally
+                dr.Close()
+            End Try
             getTicketDetailsForIVR = objRequest
         End Function
 
@@ -370,8 +376,8 @@ Namespace BO
             ' error code even when the procedure fails.
             responseStruct.ObjRes = New PayCPMSTicketResponse
             responseStruct.LogStr += "SqlParameter array loaded, calling GTKT_SP_ADP_PayPCN " & vbCrLf
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader
                 dr = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_ADP_PayPCN", parameters)
                 dr.Read()
                 With responseStruct.ObjRes
@@ -392,6 +398,7 @@ Namespace BO
                 End With
                 Throw ex
             Finally
+                If dr IsNot Nothing Then dr.Close()
                 parameters = Nothing
             End Try
 
@@ -419,8 +426,8 @@ Namespace BO
 
             responseStruct.ObjRes = New UnPayCPMSTicketResponse
             responseStruct.LogStr += "SqlParameter array loaded, calling GTKT_SP_ADP_UnPayPCN " & vbCrLf
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader
                 dr = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_ADP_UnPayPCN", parameters)
                 dr.Read()
                 With responseStruct.ObjRes
@@ -441,6 +448,7 @@ Namespace BO
                 End With
                 Throw ex
             Finally
+                If dr IsNot Nothing Then dr.Close()
                 parameters = Nothing
             End Try
 
@@ -518,8 +526,8 @@ Namespace BO
             parameters(0).Value = objRequest.TicketNumber
 
             Dim objResponse As New GetPVTStatusResponse
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader
                 dr = SqlHelper.ExecuteReader(strConnStr, "GTKT_SP_ADP_GetPVTStatus", parameters)
                 With objResponse
                     ' If no row comes back, the response keeps its default values and no error
@@ -540,6 +548,7 @@ Namespace BO
                     .ResponseMessage = "Internal Error"
                 End With
             Finally
+                If dr IsNot Nothing Then dr.Close()
                 parameters = Nothing
             End Try
 
