@@ -468,7 +468,7 @@ Namespace BO
 
             End If
 
-            Dim dataReader As SqlDataReader
+            Dim dataReader As SqlDataReader = Nothing
             Try
                 If _addRequestInfo.nvOperation = "ADDCitation" Then
                     ' ADDCitation is routed to a different stored procedure than every other
@@ -494,11 +494,11 @@ Namespace BO
                             ' intTicketId is read as text and parsed, so a NULL or non-numeric
                             ' value from the procedure ends up in the "111" handler.
                             _addResponseInfo.intTicketId = Integer.Parse(dataReader("intTicketId").ToString())
+                            addPCN = True
 
                         End If
                     End If
                 End If
-                dataReader = Nothing
             Catch eSQL As SqlClient.SqlException
                 Dim msg As String = eSQL.Message
                 ' The procedures report known failures by raising an error whose message text is
@@ -524,6 +524,10 @@ Namespace BO
                 _addResponseInfo.ErrorCode = "111"
                 _addResponseInfo.ErrorMessage = e.Message
             Finally
+                If Not dataReader Is Nothing Then
+                    dataReader.Close()
+                End If
+                dataReader = Nothing
                 sqlParam = Nothing
             End Try
         End Function 'addPCN()
