@@ -84,6 +84,7 @@ Partial Public Class BO_Ticket
             _cancelResponseInfo.ErrorCode = "000"
             ' "000" marks success, and the message carries whatever the procedure returned.
             _cancelResponseInfo.ErrorMessage = cancel
+            Return True
         Catch ex As SqlException
             'A rich text message is shown on the UI instead of an alert message.
             Dim strSQLExceptionMessage = ex.Message
@@ -174,6 +175,7 @@ Partial Public Class BO_Ticket
             result = Convert.ToString(SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_CancelAndSendLetter]", arParams))
             _cancelAndsendLetterResponceInfo.ErrorCode = "000"
             _cancelAndsendLetterResponceInfo.ErrorMessage = result
+            Return True
         Catch ex As SqlException
             'A rich text message is shown on the UI instead of an alert message.
             Dim strSQLExceptionMessage = ex.Message
