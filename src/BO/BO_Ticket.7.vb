@@ -154,12 +154,12 @@ Namespace BO
 
             Try
 
-                ' Every failure is swallowed, so the caller cannot tell whether the login was
+                ' Every failure is passed on to the caller, so it can tell whether the login was
                 ' marked.
                 SqlHelper.ExecuteNonQuery(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LoginSuccessed]", params)
 
             Catch ex As Exception
-
+                Throw
             Finally
                 params = Nothing
             End Try
