@@ -85,19 +85,20 @@ Public Class BO_TicketConfigurationSettings
         arrParams(2) = New SqlParameter("@intOrganisationID", SqlDbType.Int)
         arrParams(2).Value = intOrganisationID
 
-        ' If the procedure returns DBNull, CStr throws, so that case ends in the Catch the same
-        ' way a database error does.
+        ' If the procedure returns DBNull, an empty string is returned; a database error is
+        ' passed on to the caller.
         Try
 
             '''Execute the stored procedure
 
-            Return CStr(SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[BELLEZA_SP_TicketRangeAllocation]", arrParams))
+            Dim objResult As Object = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[BELLEZA_SP_TicketRangeAllocation]", arrParams)
+            If IsDBNull(objResult) Then Return String.Empty
+            Return CStr(objResult)
 
         Catch ex As Exception
 
-            ' An empty string stands for both a failure and a missing prefix, and the exception
-            ' itself is discarded.
-            Return String.Empty
+            ' An empty string stands only for a missing prefix; a failure is passed on.
+            Throw
 
         End Try
 
