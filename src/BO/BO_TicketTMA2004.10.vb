@@ -286,6 +286,7 @@ Partial Public Class BO_TicketTMA2004
             Dim TicketState As String = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_MarkFormalRepresentationReceivedTMA2004]", sqlParameters)
             _MarkFormalRepresentationReceivedTMA2004ResponseInfo.ErrorCode = "000"
             _MarkFormalRepresentationReceivedTMA2004ResponseInfo.ErrorMessage = TicketState
+            MarkFormalRepresentationReceivedTMA2004 = True
 
         Catch ex As System.Data.SqlClient.SqlException
             ' Like the accepted operation, this expects "001" for the state-changed case.
