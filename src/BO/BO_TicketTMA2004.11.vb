@@ -89,6 +89,7 @@ Namespace BO
                 ' ErrorMessage, not an error text.
                 _ProcessDVLAVQ5TMA2004ResponseInfo.ErrorCode = "000"
                 _ProcessDVLAVQ5TMA2004ResponseInfo.ErrorMessage = strResult
+                ProcessDVLAVQ5TMA2004 = True
 
             Catch SQLex
                 ' The stored procedure signals its known failures through the error message text,
