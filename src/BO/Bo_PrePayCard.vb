@@ -121,6 +121,7 @@ Public Class Bo_PrePayCard
                 End If
                 _addPrePayResponseInfo.ErrorCode = "000"
                 _addPrePayResponseInfo.ErrorMessage = resultMessage
+                Return True
 
             Catch sqlEx As SqlException
 
@@ -132,6 +133,7 @@ Public Class Bo_PrePayCard
                 _addPrePayResponseInfo.ErrorMessage = ex.Message
 
             Finally
+                If dr IsNot Nothing Then dr.Close()
                 Erase sqlParam
             End Try
         Catch ex As Exception
