@@ -153,6 +153,7 @@ Public Class Bo_RechargeCard
                 _rcResponse.ErrorCode = "111"
                 _rcResponse.ErrorMessage = ex1.Message
             Finally
+                If DR IsNot Nothing Then DR.Close()
                 prmArry = Nothing
             End Try
         Catch ex As Exception
@@ -439,6 +440,7 @@ Public Class Bo_RechargeCard
                 _rcResponse.ErrorCode = "111"
                 _rcResponse.ErrorMessage = ex1.Message
             Finally
+                If DR IsNot Nothing Then DR.Close()
                 prmArry = Nothing
             End Try
         Catch ex As Exception
