@@ -19,7 +19,7 @@ Public Class PSService
             Try
                 returnArray = _objPayment.GetParkingEvents(startEvent, nmrOfEventsToRd)
             Catch objException As Exception
-
+                Throw
             End Try
         End Using
         Return returnArray
