@@ -160,13 +160,14 @@ Public Class CPMSPermits
                 logString += "---------------------------------------------------------------" & vbCrLf
                 ' Append creates the file if it is absent and writes at its end. FileShare.Write
                 ' lets other writers open the file at the same time, and the mutex orders them.
-                Dim createLogFile As New FileStream(ExternalWSlogFileName, _
+                Using createLogFile As New FileStream(ExternalWSlogFileName, _
                                                     FileMode.Append, _
                                                     FileAccess.Write, _
                                                     FileShare.Write)
                 AddText(createLogFile, logString)
                 createLogFile.Flush()
                 createLogFile.Close()
+                End Using
             Catch ex As Exception
             End Try
             ' This sits outside the Try, so the mutex is released even when opening or writing the
