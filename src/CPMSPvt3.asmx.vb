@@ -83,7 +83,14 @@ Public Class CPMSPvt3
                 End If
 
             Catch ex As Exception
+                response = New GetRealexConfigResponse()
+                With response
 
+                    .ResponseCode = 2
+                    .ResponseLevel = "ERROR"
+                    .ResponseMessage = "INTERNAL ERRROR"
+
+                End With
             End Try
         End Using
 
