@@ -40,18 +40,19 @@ Public Class CPMStoADPWebService
                     payResp = .payTicketADP(objRequest, payResp)
                     resp = payResp.ObjRes
                 Catch ex As SqlClient.SqlException
-                    Dim sqlstr As String
+                    Dim sqlstr As String = String.Empty
                     ' Only "webuser" payments are saved to disk when SQL Server fails. They get
                     ' 180/INFO so the caller can treat the payment as queued. All other
-                    ' identifiers get 190/ERROR.
+                    ' identifiers, and webuser payments that could not be saved, get 190/ERROR.
                     If objRequest.PaymentIdentifier = "webuser" Then
                         sqlstr = save(objRequest)
+                    End If
+                    If Not String.IsNullOrEmpty(sqlstr) Then
                         resp = New PayCPMSTicketResponse
                         resp.ResponseCode = 180
                         resp.ResponseLevel = "INFO"
-                        ' Only the file name goes back to the caller, not the folder. If save
-                        ' fails it returns an empty string, and the message then ends with no
-                        ' name.
+                        ' Only the file name goes back to the caller, not the folder. This
+                        ' branch runs only when save returned a path.
                         resp.ResponseMessage = "DB_BUSY - Payment details are saved for retry to: " & System.IO.Path.GetFileName(sqlstr)
                         payResp.LogStr &= "SQL Server Exception. Exception: " & ex.ToString & vbCrLf
                         payResp.LogStr &= "The request was saved to retry later." & vbCrLf
@@ -134,10 +135,11 @@ Public Class CPMStoADPWebService
                 ' The separator goes only onto this local copy. Callers' strings are unchanged.
                 logString &= "---------------------------------------------------------------" & vbCrLf
                 ' Append creates the file if it is missing and always writes at the end.
-                Dim fs As FileStream = New FileStream(ExternalWSlogFileName, FileMode.Append, FileAccess.Write, FileShare.Write)
-                AddText(fs, logString)
-                fs.Flush()
-                fs.Close()
+                Using fs As FileStream = New FileStream(ExternalWSlogFileName, FileMode.Append, FileAccess.Write, FileShare.Write)
+                    AddText(fs, logString)
+                    fs.Flush()
+                    fs.Close()
+                End Using
             Catch ioEx As Exception
             End Try
             mut.ReleaseMutex()
@@ -193,7 +195,7 @@ Public Class CPMStoADPWebService
                 writer.Close()
             End Using
         Catch ex As Exception
-
+            fullpath = String.Empty
         End Try
         Return fullpath
     End Function
