@@ -30,6 +30,7 @@ Public Class ChangePVTRemovalStage
                 Response.ErrorMessage = ex.Message ' This may not be a centrally Logged
             End Try
         End With
+        bo.Dispose()
         bo = Nothing
         Return Response
     End Function
