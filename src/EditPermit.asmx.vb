@@ -37,7 +37,7 @@ Public Class EditPermit
                 ' becomes the String ErrorCode by implicit conversion, which compiles only with
                 ' Option Strict Off.
                 objResponse.ErrorCode = Err.Number
-                objResponse.ErrorMessage = objRequest.intOrganisationID.ToString()
+                objResponse.ErrorMessage = ex.Message
             End Try
         End With
         objPermit = Nothing
@@ -180,7 +180,7 @@ Public Class EditPermitRequestInfo
     <XmlElement("dtIssueDate")>
     Public Property dtIssueDate() As Date
         Get
-            Return _dtIssueDate
+            Return _dtIssueDate.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtIssueDate = Value
@@ -190,7 +190,7 @@ Public Class EditPermitRequestInfo
     <XmlElement("dtValidUntil")>
     Public Property dtValidUntil() As Date
         Get
-            Return _dtValidUntil
+            Return _dtValidUntil.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtValidUntil = Value
@@ -200,7 +200,7 @@ Public Class EditPermitRequestInfo
     <XmlElement("dtDOA")>
     Public Property dtDOA() As Date
         Get
-            Return _dtDOA
+            Return _dtDOA.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtDOA = Value
