@@ -198,7 +198,7 @@ Public Class EditViewPermitRequestInfo
     <XmlElement("dtIssueDate")>
     Public Property dtIssueDate() As Date
         Get
-            Return _dtIssueDate
+            Return _dtIssueDate.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtIssueDate = Value
@@ -207,7 +207,7 @@ Public Class EditViewPermitRequestInfo
     <XmlElement("dtValidUntil")>
     Public Property dtValidUntil() As Date
         Get
-            Return _dtValidUntil
+            Return _dtValidUntil.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtValidUntil = Value
@@ -216,7 +216,7 @@ Public Class EditViewPermitRequestInfo
     <XmlElement("dtTaxExpiry")>
     Public Property dtTaxExpiry() As Date
         Get
-            Return _dtTaxExpiry
+            Return _dtTaxExpiry.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtTaxExpiry = Value
@@ -225,7 +225,7 @@ Public Class EditViewPermitRequestInfo
     <XmlElement("dtDOA")>
     Public Property dtDOA() As Date
         Get
-            Return _dtDOA
+            Return _dtDOA.GetValueOrDefault()
         End Get
         Set(ByVal Value As Date)
             _dtDOA = Value
