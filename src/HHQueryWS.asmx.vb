@@ -34,6 +34,7 @@ Public Class HHQueryWS
             Try
                 objResponse = _objHandHeldBO.validateTicketRangeAllocation(objRequest)
             Catch ex As Exception
+                Throw
 
             End Try
 
