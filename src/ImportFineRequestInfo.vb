@@ -78,7 +78,7 @@ Public Class ImportFineRequestInfo
     <XmlElement("dtDueDate")>
     Public Property dtDueDate() As Date
         Get
-            Return _dtDueDate
+            Return _dtDueDate.GetValueOrDefault()
         End Get
         Set(value As Date)
             _dtDueDate = value
@@ -93,7 +93,7 @@ Public Class ImportFineRequestInfo
     <XmlElement("dtCourtDate")>
     Public Property dtCourtDate() As Date
         Get
-            Return _dtCourtDate
+            Return _dtCourtDate.GetValueOrDefault()
         End Get
         Set(value As Date)
             _dtCourtDate = value
@@ -104,7 +104,7 @@ Public Class ImportFineRequestInfo
     <XmlElement("dtImportedDateTime")>
     Public Property dtImportedDateTime() As Date
         Get
-            Return _dtImportedDateTime
+            Return _dtImportedDateTime.GetValueOrDefault()
         End Get
         Set(value As Date)
             _dtImportedDateTime = value
@@ -115,7 +115,7 @@ Public Class ImportFineRequestInfo
     <XmlElement("dtEventDateTime")>
     Public Property dtEventDateTime() As Date
         Get
-            Return _dtEventDateTime
+            Return _dtEventDateTime.GetValueOrDefault()
         End Get
         Set(value As Date)
             _dtEventDateTime = value
@@ -126,7 +126,7 @@ Public Class ImportFineRequestInfo
     <XmlElement("dtExtractDate")>
     Public Property dtExtractDate() As Date
         Get
-            Return _dtExtractDate
+            Return _dtExtractDate.GetValueOrDefault()
         End Get
         Set(value As Date)
             _dtExtractDate = value
