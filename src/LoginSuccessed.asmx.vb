@@ -13,7 +13,9 @@ Public Sub updateSuccessBit(ByVal intEventId As Integer)
         Try
             objTicket.LoginSuccessed(intEventId)
         Catch ex As Exception
-
+            Throw
+        Finally
+            objTicket.Dispose()
         End Try
 
         objTicket = Nothing
