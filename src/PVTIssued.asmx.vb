@@ -39,6 +39,8 @@ Public Class PVTIssued
 
             XMLStr = String.Empty
 
+            Throw
+
         End Try
 
         Return XMLStr
