@@ -54,7 +54,13 @@ Namespace PayservePaymentIntegration
                 Me._CurrencyCode = value
             End Set
         End Property
-        Private _ClientReference As String = New Random().Next().ToString()
+        Private Shared ReadOnly _ReferenceRandom As New Random()
+        Private Shared Function NextClientReference() As String
+            SyncLock _ReferenceRandom
+                Return _ReferenceRandom.Next().ToString()
+            End SyncLock
+        End Function
+        Private _ClientReference As String = NextClientReference()
         Public Property ClientReference() As String
             Get
                 Return Me._ClientReference
