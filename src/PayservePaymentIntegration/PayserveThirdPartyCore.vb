@@ -70,8 +70,8 @@ Namespace PayservePaymentIntegration
 
             ' StringBuilder.Replace swaps every occurrence of a placeholder in the template, not
             ' just the first.
-            requestXmlString.Replace("@CustomerName", reqInfo.CustomerName)
-            requestXmlString.Replace("@LocationName", reqInfo.LocationName)
+            requestXmlString.Replace("@CustomerName", System.Security.SecurityElement.Escape(reqInfo.CustomerName))
+            requestXmlString.Replace("@LocationName", System.Security.SecurityElement.Escape(reqInfo.LocationName))
             ' Sends the enum member name with underscores removed. A value with no named member is
             ' sent as its number.
             requestXmlString.Replace("@ApacsMessageType", reqInfo.ApacsMessageType.ToString("G").Replace("_", String.Empty))
@@ -80,7 +80,7 @@ Namespace PayservePaymentIntegration
             ' 12.345 becomes 1234. A negative amount throws OverflowException.
             requestXmlString.Replace("@Amount", CULng(Decimal.Multiply(reqInfo.Amount, 100)).ToString())
             requestXmlString.Replace("@CurrencyCode", reqInfo.CurrencyCode.ToString("G").Replace("_", String.Empty))
-            requestXmlString.Replace("@ClientReference", reqInfo.ClientReference)
+            requestXmlString.Replace("@ClientReference", System.Security.SecurityElement.Escape(reqInfo.ClientReference))
             requestXmlString.Replace("@PAN", reqInfo.PAN)
             ' Month then two-digit year with no separator, so March of a year ending in 27 gives
             ' "0327".
@@ -107,13 +107,17 @@ Namespace PayservePaymentIntegration
                 requestXmlString.Replace("@SecurityData", String.Empty)
             End If
 
-            ' Unlike StartDate, IssueNumber and SecurityData, a Nothing value here leaves the
-            ' placeholder text in the request.
+            ' As with StartDate, IssueNumber and SecurityData, a Nothing value here sends an
+            ' empty value.
             If Not IsNothing(reqInfo.AddressNumerics) Then
                 requestXmlString.Replace("@AddressNumerics", reqInfo.AddressNumerics.ToString())
+            Else
+                requestXmlString.Replace("@AddressNumerics", String.Empty)
             End If
             If Not IsNothing(reqInfo.PostCodeNumerics) Then
                 requestXmlString.Replace("@PostCodeNumerics", reqInfo.PostCodeNumerics.ToString())
+            Else
+                requestXmlString.Replace("@PostCodeNumerics", String.Empty)
             End If
 
             requestXmlString.Replace("@Version", reqInfo.Versions.ToString("G").Replace("_", String.Empty))
