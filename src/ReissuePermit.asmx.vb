@@ -152,7 +152,7 @@ Public Class ReissuePermitRequestInfo
     <System.Xml.Serialization.XmlElement("dtValidUntil")>
     Public Property dtValidUntil() As DateTime
         Get
-            Return _dtValidUntil
+            Return _dtValidUntil.GetValueOrDefault()
         End Get
         Set(ByVal Value As DateTime)
             _dtValidUntil = Value
