@@ -25,6 +25,8 @@ Public Class VehicleReleasedFromPound
             objResponseInfo.ErrorCode = Err.Number
             objResponseInfo.ErrorMessage = ex.Message
 
+        Finally
+            objBO_Ticket.Dispose()
         End Try
 
         objTicketRequest = Nothing
