@@ -21,6 +21,7 @@ Public Class RemoveHoldFromTicket
         Dim objRemove As New RemoveHoldFromTicketResponseInfo()
         Dim objBOTicket As New torriZa.BO.BO_Ticket()
 
+        Try
         With objBOTicket
             ' This is assigned outside the Try, so a failure here reaches the caller as a SOAP
             ' fault rather than as an ErrorCode.
@@ -39,7 +40,9 @@ Public Class RemoveHoldFromTicket
                 objRemove.ErrorMessage = ex.Message
             End Try
         End With
-        ' This only drops the reference and does not call Dispose.
+        Finally
+            objBOTicket.Dispose()
+        End Try
         objBOTicket = Nothing
 
         Return objRemove
