@@ -13,7 +13,7 @@ Public Class WarrantRequestConfirmed
     <WebMethod(Description:="Receives RequestInfo class object which contains required information for Confirming Warrant Request  for the ticket. In return it will return ResponseInfo class object which will tell whether an operation was successfull, if not it will return ErrorCode and ErrorMessage.")> _
     Public Function WarrantRequestConfirmed(ByVal objRequest As WarrantRequestConfirmedRequestInfo) As WarrantRequestConfirmedResponseInfo
         Dim objResponseInfo As New WarrantRequestConfirmedResponseInfo
-        Dim objTicket As New BO_Ticket
+        Using objTicket As New BO_Ticket
         With objTicket
             .WarrantRequestConfirmedRequestInfo = objRequest
             Try
@@ -38,6 +38,7 @@ Public Class WarrantRequestConfirmed
                 objResponseInfo.ErrorMessage = ex.Message
             End Try
         End With
+        End Using
         Return objResponseInfo
     End Function
 End Class
