@@ -44,6 +44,9 @@ Public Class WriteOff
                 ' as text in the String ErrorCode.
                 objResponse.ErrorCode = Err.Number
                 objResponse.ErrorMessage = ex.Message
+            Finally
+                ' Release BO_Ticket resources
+                objBO_Ticket.Dispose()
             End Try
         End With
         objBO_Ticket = Nothing
