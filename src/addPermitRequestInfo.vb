@@ -62,7 +62,7 @@ Public Class addPermitRequestInfo
     <XmlElement("dtIssueDate")> _
     Public Property dtIssueDate() As DateTime
         Get
-            Return _dtIssueDate
+            Return _dtIssueDate.GetValueOrDefault()
         End Get
         Set(ByVal value As DateTime)
             _dtIssueDate = value
@@ -73,7 +73,7 @@ Public Class addPermitRequestInfo
     <XmlElement("dtValidUntil")> _
     Public Property dtValidUntil() As DateTime
         Get
-            Return _dtValidUntil
+            Return _dtValidUntil.GetValueOrDefault()
         End Get
         Set(ByVal value As DateTime)
             _dtValidUntil = value
@@ -84,7 +84,7 @@ Public Class addPermitRequestInfo
     <XmlElement("dtDOA")> _
     Public Property dtDOA() As DateTime
         Get
-            Return _dtDOA
+            Return _dtDOA.GetValueOrDefault()
         End Get
         Set(ByVal value As DateTime)
             _dtDOA = value
