@@ -16,7 +16,9 @@ Public Class ValidateTicket
                 resp = .validateticketEx
                 .saveReleaseDetails(resp)
             Catch ex As Exception
-
+                Throw
+            Finally
+                .Dispose()
             End Try
         End With
         bo = Nothing
