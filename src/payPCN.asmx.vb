@@ -119,7 +119,7 @@ Public Class ReleaseRequest
                             mymonPayment.AdjustBalanceRequestInfo = objadjustBalance
                             mymonPayment.AdjustBalance()
                         Catch ex As Exception
-                            response.PaidStatus = "FAIL"
+                            System.Diagnostics.Trace.TraceError("Balance adjustment after web payment failed for ticket " & objRequest.TicketNumber & ": " & ex.ToString())
                         End Try
                     End If
                 Else
