@@ -384,9 +384,8 @@ Namespace BO
             Dim req As TransactionRequest = New TransactionRequest(_nvMerchantID, _nvnormalPassword, _nvrebatePassword, _nvrefundPassword, _nvPaymentServerUrl)
             ' Convert.ToUInt32 rounds any fractional total to the nearest whole number, with
             ' halves going to even: 12.5 becomes 12 and 13.5 becomes 14. A negative total throws
-            ' OverflowException. The gateway receives the amount in whatever unit monPermitTotal
-            ' already holds.
-            Dim resp As TransactionResponse = req.Authorize("internet", orderId, _nvCurrencyCode, Convert.ToUInt32(reqInfo.monPermitTotal), card)
+            ' OverflowException. The gateway receives the amount in the currency's smallest unit.
+            Dim resp As TransactionResponse = req.Authorize("internet", orderId, _nvCurrencyCode, Convert.ToUInt32(reqInfo.monPermitTotal * _intSmallestUnit), card)
 
             Return resp
         End Function
