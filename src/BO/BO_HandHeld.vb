@@ -77,7 +77,7 @@ Public Class BO_HandHeld
         Dim objResp As New HHQueryWSResponse
         ' When no row matches, the response keeps its default values and statusMessage is never
         ' set to "Success", so callers must check that field.
-        Dim dtrHHQuery As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, "GTKT_SP_HHQueryWS", sqlParams)
+        Using dtrHHQuery As SqlDataReader = SqlHelper.ExecuteReader(BO_Common.strConnStr, "GTKT_SP_HHQueryWS", sqlParams)
         With objResp
             If dtrHHQuery.Read Then
                 .country = dtrHHQuery("nv_VehiclePlateCountry")
@@ -89,6 +89,7 @@ Public Class BO_HandHeld
                 .statusMessage = "Success"
             End If
         End With
+        End Using
         Return objResp
     End Function
 
