@@ -173,6 +173,7 @@ Public Class BO_ScratchCard
             objResponseInfo = objCore.Request(objRequestInfo)
             blnSuccessfulContact = True
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("Payment gateway request failed for client reference " & objRequestInfo.ClientReference & ": " & ex.ToString())
         End Try
 
         If Not blnSuccessfulContact Then
