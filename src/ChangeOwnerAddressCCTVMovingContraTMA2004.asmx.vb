@@ -33,7 +33,7 @@ Public Class ChangeOwnerAddressCCTVMovingContraTMA2004
             .ChangeOwnerAddressCCTVMovingContraTMA2004RequestInfo = objRequest
             Try
                 ' Call ChangeOwnerAddressCCTVMovingContraTMA2004 method in BO
-                .ChangeOwnerAddressCCTVMovingContraTMA2004vention()
+                .ChangeOwnerAddressCCTVMovingContraventionTMA2004()
 
                 ' The fields are copied one by one, so the BO's response object itself never
                 ' leaves this method.

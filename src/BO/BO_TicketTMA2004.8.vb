@@ -116,7 +116,7 @@ Namespace BO
         ''' own procedure and sends no old details. The error texts are copied in all three methods,
         ''' so any change to the wording must be made in each.
         ''' </summary>
-        Public Function ChangeOwnerAddressCCTVMovingContraTMA2004vention() As Boolean
+        Public Function ChangeOwnerAddressCCTVMovingContraventionTMA2004() As Boolean
             ' Fourteen parameters, indices 0 to 13. This matches the bound to the parameter list
             ' for this procedure.
             Dim _SqlPrmts(13) As SqlParameter
