@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" CodeBehind="ChangePVTRemovalStage.2.vb" Class="torriZa.ChangePVTRemovalStage" %>
+<%@ WebService Language="VB" CodeBehind="ChangePVTRemovalStage.asmx.vb" Class="torriZa.ChangePVTRemovalStage" %>

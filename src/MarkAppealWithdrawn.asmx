@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" CodeBehind="MarkAppealWithdrawn.2.asmx.vb" Class="torriZa.MarkAppealWithdrawn" %>
+<%@ WebService Language="VB" CodeBehind="MarkAppealWithdrawn.asmx.vb" Class="torriZa.MarkAppealWithdrawn" %>

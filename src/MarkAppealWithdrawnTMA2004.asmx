@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" CodeBehind="markAppealWithdrawn.asmx.vb" Class="torriZa.MarkAppealWithdrawnTMA2004" %>
+<%@ WebService Language="VB" CodeBehind="MarkAppealWithdrawnTMA2004.asmx.vb" Class="torriZa.MarkAppealWithdrawnTMA2004" %>

@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" CodeBehind="PayPCN.2.asmx.vb" Class="torriZa.PayPCN" %>
+<%@ WebService Language="VB" CodeBehind="PayPCN.asmx.vb" Class="torriZa.PayPCN" %>

@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" CodeBehind="payPCN.asmx.vb" Class="torriZa.ReleaseRequest" %>
+<%@ WebService Language="VB" CodeBehind="ReleaseRequest.asmx.vb" Class="torriZa.ReleaseRequest" %>
