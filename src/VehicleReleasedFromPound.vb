@@ -14,11 +14,10 @@ Public Class VehicleReleasedFromPound
     Public Function VehicleReleasedFromPound(objRequest As VehicleReleasedFromPoundRequestInfo) As VehicleReleasedFromPoundResponseInfo
         Dim objResponseInfo As New VehicleReleasedFromPoundResponseInfo
         Dim objBO_Ticket As New torriZa.BO.BO_Ticket
-        Dim objTicketRequest = objBO_Ticket
-        objTicketRequest.vehicleReleasedFromPoundRequestInfo = objRequest
+        objBO_Ticket.vehicleReleasedFromPoundRequestInfo = objRequest
 
         Try
-            objTicketRequest.VehicleReleasedFromPound()
+            objBO_Ticket.VehicleReleasedFromPound()
             objResponseInfo.ErrorCode = objBO_Ticket.vehicleReleasedFromPoundResponseInfo.ErrorCode
             objResponseInfo.ErrorMessage = objBO_Ticket.vehicleReleasedFromPoundResponseInfo.ErrorMessage
         Catch ex As Exception
@@ -29,7 +28,6 @@ Public Class VehicleReleasedFromPound
             objBO_Ticket.Dispose()
         End Try
 
-        objTicketRequest = Nothing
         objBO_Ticket = Nothing
         Return objResponseInfo
 
