@@ -16,11 +16,7 @@ Public Class PSService
     Public Function GetParkingEvents(startEvent As ULong, nmrOfEventsToRd As Integer) As ParkingEvent()
         Dim returnArray As ParkingEvent() = Nothing
         Using _objPayment As New BO_Payment
-            Try
-                returnArray = _objPayment.GetParkingEvents(startEvent, nmrOfEventsToRd)
-            Catch objException As Exception
-                Throw
-            End Try
+            returnArray = _objPayment.GetParkingEvents(startEvent, nmrOfEventsToRd)
         End Using
         Return returnArray
     End Function

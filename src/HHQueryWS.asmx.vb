@@ -31,12 +31,7 @@ Public Class HHQueryWS
         Dim objResponse As New ValidateTicketRangeResponse
 
         Using _objHandHeldBO As New BO_HandHeld
-            Try
-                objResponse = _objHandHeldBO.validateTicketRangeAllocation(objRequest)
-            Catch ex As Exception
-                Throw
-
-            End Try
+            objResponse = _objHandHeldBO.validateTicketRangeAllocation(objRequest)
 
         End Using
 

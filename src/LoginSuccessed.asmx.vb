@@ -12,8 +12,6 @@ Public Sub updateSuccessBit(ByVal intEventId As Integer)
 
         Try
             objTicket.LoginSuccessed(intEventId)
-        Catch ex As Exception
-            Throw
         Finally
             objTicket.Dispose()
         End Try

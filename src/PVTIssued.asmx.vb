@@ -28,20 +28,9 @@ Public Class PVTIssued
         Dim XMLStr As String = String.Empty
 
         ds = Nothing
-        Try
-            ds = SqlHelper.ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_PVTIssuediPhone]", params)
+        ds = SqlHelper.ExecuteDataset(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_PVTIssuediPhone]", params)
 
-            XMLStr = ds.GetXml
-
-        Catch ex As Exception
-
-            ds = Nothing
-
-            XMLStr = String.Empty
-
-            Throw
-
-        End Try
+        XMLStr = ds.GetXml
 
         Return XMLStr
 

@@ -15,8 +15,6 @@ Public Class ValidateTicket
 
                 resp = .validateticketEx
                 .saveReleaseDetails(resp)
-            Catch ex As Exception
-                Throw
             Finally
                 .Dispose()
             End Try

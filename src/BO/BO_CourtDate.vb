@@ -70,7 +70,7 @@ Public Class BO_CourtDate
         params(8).Value = _AddCourtFileRequestInfo.intEZoneId
 
         Try
-            Dim LineNo As String = SqlHelper.ExecuteNonQuery(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_CourtFile]", params)
+            SqlHelper.ExecuteNonQuery(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_CourtFile]", params)
             objAddCourtFileResponseInfo.ErrorCode = "000"
             objAddCourtFileResponseInfo.ErrorMessage = Convert.ToString(params(7).Value)
 

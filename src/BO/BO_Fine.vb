@@ -356,8 +356,7 @@ Public Class BO_Fine
     ''' </summary>
     Public Function ValidatePermitNumberIfExists(ByVal strNewGeneratedNumber As String) As Boolean
 
-        Try
-            Using sr As StreamReader = New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + "PermitNumberSkipFile\PermitNumberSkipFile.txt")
+        Using sr As StreamReader = New StreamReader(HttpContext.Current.Request.PhysicalApplicationPath + "PermitNumberSkipFile\PermitNumberSkipFile.txt")
             Dim line As String = String.Empty
             Dim strSplitArr As String()
             line = sr.ReadToEnd()
@@ -371,10 +370,7 @@ Public Class BO_Fine
                 End If
             Next
             Return True
-            End Using
-        Catch ex As Exception
-            Throw
-        End Try
+        End Using
 
     End Function
 

@@ -398,9 +398,6 @@ Namespace BO
                 Next
 
                 Return True
-            Catch ex As Exception
-                ' A failure reading the file is passed on to the caller.
-                Throw
             Finally
                 If objStreamReader IsNot Nothing Then
                     objStreamReader.Close()

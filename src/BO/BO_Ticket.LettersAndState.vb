@@ -158,8 +158,6 @@ Namespace BO
                 ' marked.
                 SqlHelper.ExecuteNonQuery(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[GTKT_SP_LoginSuccessed]", params)
 
-            Catch ex As Exception
-                Throw
             Finally
                 params = Nothing
             End Try

@@ -87,20 +87,11 @@ Public Class BO_TicketConfigurationSettings
 
         ' If the procedure returns DBNull, an empty string is returned; a database error is
         ' passed on to the caller.
-        Try
+        '''Execute the stored procedure
 
-            '''Execute the stored procedure
-
-            Dim objResult As Object = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[BELLEZA_SP_TicketRangeAllocation]", arrParams)
-            If IsDBNull(objResult) Then Return String.Empty
-            Return CStr(objResult)
-
-        Catch ex As Exception
-
-            ' An empty string stands only for a missing prefix; a failure is passed on.
-            Throw
-
-        End Try
+        Dim objResult As Object = SqlHelper.ExecuteScalar(BO_Common.strConnStr, CommandType.StoredProcedure, "[dbo].[BELLEZA_SP_TicketRangeAllocation]", arrParams)
+        If IsDBNull(objResult) Then Return String.Empty
+        Return CStr(objResult)
 
     End Function
 

@@ -19,9 +19,7 @@ Public Class RemoveHoldFromTicket
     <WebMethod(Description:="Receives RequestInfo class object which contains required information to Remove Hold From Ticket. In return it will return ResponseInfo class object which will tell whether an operation was successfull, if not it will return ErrorCode and ErrorMessage.")> _
     Public Function RemoveHoldFromTicket(ByVal objRequest As torriZa.WS.RemoveHoldFromTicketRequestInfo) As RemoveHoldFromTicketResponseInfo
         Dim objRemove As New RemoveHoldFromTicketResponseInfo()
-        Dim objBOTicket As New torriZa.BO.BO_Ticket()
-
-        Try
+        Using objBOTicket As New torriZa.BO.BO_Ticket()
         With objBOTicket
             ' This is assigned outside the Try, so a failure here reaches the caller as a SOAP
             ' fault rather than as an ErrorCode.
@@ -40,10 +38,7 @@ Public Class RemoveHoldFromTicket
                 objRemove.ErrorMessage = ex.Message
             End Try
         End With
-        Finally
-            objBOTicket.Dispose()
-        End Try
-        objBOTicket = Nothing
+        End Using
 
         Return objRemove
 
