@@ -174,8 +174,7 @@ Public Class EditPermitRequestInfo
 
     ''' <summary>
     ''' The backing field is Nullable(Of Date) but the property is Date, so reading it before a
-    ''' value is set throws InvalidOperationException. Serializing the request reads every Date
-    ''' property, so dtIssueDate, dtValidUntil and dtDOA must all be set first.
+    ''' value is set gives Date.MinValue, as it does for dtValidUntil and dtDOA.
     ''' </summary>
     <XmlElement("dtIssueDate")>
     Public Property dtIssueDate() As Date

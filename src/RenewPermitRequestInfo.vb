@@ -32,14 +32,12 @@ Public Class RenewPermitRequestInfo
 	Public Property strReg As String
 
 	''' <summary>
-	''' The setter always stores a value, so after any assignment the getter cannot throw.
+	''' Until a value is assigned, the getter gives Date.MinValue.
 	''' </summary>
 	<System.Xml.Serialization.XmlElementAttribute("dtValidUntil")>
 	Public Property dtValidUntil As Date
 		Get
-			' Reading this before a value has been assigned throws InvalidOperationException,
-			' because Value is taken from an empty Nullable.
-			Return _dtValidUntil.Value
+			Return _dtValidUntil.GetValueOrDefault()
 		End Get
 		Set(value As Date)
 			_dtValidUntil = value
@@ -47,12 +45,12 @@ Public Class RenewPermitRequestInfo
 	End Property
 
 	''' <summary>
-	''' This follows the same rule as dtValidUntil: the getter throws until dtDOA has been assigned.
+	''' This follows the same rule as dtValidUntil.
 	''' </summary>
 	<System.Xml.Serialization.XmlElementAttribute("dtDOA")>
 	Public Property dtDOA As Date
 		Get
-			Return _dtDOA.Value
+			Return _dtDOA.GetValueOrDefault()
 		End Get
 		Set(value As Date)
 			_dtDOA = value
